@@ -1,0 +1,4 @@
+Partial Class FormAnalyse
+    Inherits System.Windows.Forms.Form
+
+End Class

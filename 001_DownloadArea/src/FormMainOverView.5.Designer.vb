@@ -1,0 +1,54 @@
+Partial Class FormMainOverView
+    Inherits IxsaLix.Forms.SipSimpleForm
+
+    Friend WithEvents PatSelEnabledToolStripMenuItem As LngSelect.LocalisedControls.ToolStripMenuItem
+    Friend WithEvents PatSelShowToolStripMenuItem As LngSelect.LocalisedControls.ToolStripMenuItem
+    Friend WithEvents ClippingToolStripMenuItem As LngSelect.LocalisedControls.ToolStripMenuItem
+    Friend WithEvents FamCmtToolStripMenuItem As LngSelect.LocalisedControls.ToolStripMenuItem
+    Friend WithEvents AbstractToolStripMenuItem As LngSelect.LocalisedControls.ToolStripMenuItem
+    Friend WithEvents OnePerFamToolStripMenuItem As LngSelect.LocalisedControls.ToolStripMenuItem
+    Friend WithEvents HighlightingToolStripMenuItem As LngSelect.LocalisedControls.ToolStripMenuItem
+    Friend WithEvents EditHLToolStripMenuItem As LngSelect.LocalisedControls.ToolStripMenuItem
+    Friend WithEvents ShowOldStatToolStripMenuItem As LngSelect.LocalisedControls.ToolStripMenuItem
+    Friend WithEvents ShowUpdStatToolStripMenuItem As LngSelect.LocalisedControls.ToolStripMenuItem
+    Friend WithEvents ShowNewStatToolStripMenuItem As LngSelect.LocalisedControls.ToolStripMenuItem
+    Friend WithEvents ShowReadStatToolStripMenuItem As LngSelect.LocalisedControls.ToolStripMenuItem
+    Friend WithEvents ShowNotRelStatToolStripMenuItem As LngSelect.LocalisedControls.ToolStripMenuItem
+    Friend WithEvents ShowUnReadStatToolStripMenuItem As LngSelect.LocalisedControls.ToolStripMenuItem
+    Friend WithEvents LngDEToolStripMenuItem As LngSelect.LocalisedControls.ToolStripMenuItem
+    Friend WithEvents LngENToolStripMenuItem As LngSelect.LocalisedControls.ToolStripMenuItem
+    Friend WithEvents LanguageToolStripMenuItem As LngSelect.LocalisedControls.ToolStripMenuItem
+    Friend WithEvents AutomaticLoginToolStripMenuItem As LngSelect.LocalisedControls.ToolStripMenuItem
+    Friend WithEvents btnShowRead As LngSelect.LocalisedControls.ToolStripMenuItem
+    Friend WithEvents btnShowNotRel As LngSelect.LocalisedControls.ToolStripMenuItem
+    Friend WithEvents btnShowUnRead As LngSelect.LocalisedControls.ToolStripMenuItem
+    Friend WithEvents DownloadToolStripMenuItem As LngSelect.LocalisedControls.ToolStripMenuItem
+    Friend WithEvents DownloadCSVToolStripMenuItem As LngSelect.LocalisedControls.ToolStripMenuItem
+    Friend WithEvents ExcelExportToolStripMenuItem As LngSelect.LocalisedControls.ToolStripMenuItem
+    Friend WithEvents WordExportToolStripMenuItem As LngSelect.LocalisedControls.ToolStripMenuItem
+    Friend WithEvents ExportToolStripMenuItem As LngSelect.LocalisedControls.ToolStripMenuItem
+    Friend WithEvents SetLclFilterToolStripMenuItem As LngSelect.LocalisedControls.ToolStripMenuItem
+    Friend WithEvents PatentSelectionToolStripMenuItem As LngSelect.LocalisedControls.SipToolStripDropDownButtonControl
+    Friend WithEvents ViewToolStripMenuItem As LngSelect.LocalisedControls.SipToolStripDropDownButtonControl
+    Friend WithEvents EditToolStripMenuItem As LngSelect.LocalisedControls.SipToolStripDropDownButtonControl
+    Friend WithEvents FilterToolStripMenuItem As LngSelect.LocalisedControls.SipToolStripDropDownButtonControl
+    Friend WithEvents OptionsToolStripMenuItem As LngSelect.LocalisedControls.SipToolStripDropDownButtonControl
+    Friend WithEvents HelpToolStripMenuItem As LngSelect.LocalisedControls.SipToolStripDropDownButtonControl
+    Friend WithEvents FindToolStripMenuItem As LngSelect.LocalisedControls.SipToolStripDropDownButtonControl
+    Friend WithEvents btnSrch As LngSelect.LocalisedControls.SipToolStripButtonControl
+    Friend WithEvents SipToolStripButtonControl1 As LngSelect.LocalisedControls.SipToolStripButtonControl
+    Friend WithEvents btnForward As LngSelect.LocalisedControls.SipToolStripButtonControl
+    Friend WithEvents btnBack As LngSelect.LocalisedControls.SipToolStripButtonControl
+    Friend WithEvents SipToolStripButtonControl5 As LngSelect.LocalisedControls.SipToolStripButtonControl
+    Friend WithEvents SipToolStripButtonControl6 As LngSelect.LocalisedControls.SipToolStripButtonControl
+    Friend WithEvents SipToolStripButtonControl20 As LngSelect.LocalisedControls.SipToolStripButtonControl
+    Friend WithEvents btnPatNo As LngSelect.LocalisedControls.SipToolStripButtonControl
+    Friend WithEvents btnSrchPatNo As LngSelect.LocalisedControls.SipToolStripButtonControl
+    Friend WithEvents pnlPatNo As System.Windows.Forms.Panel
+    Friend WithEvents txtPatNo As DownloadArea.PatNoTextBox
+    Friend WithEvents btnCitations As LngSelect.LocalisedControls.SipToolStripButtonControl
+    Friend WithEvents btnSearchHistory As LngSelect.LocalisedControls.SipToolStripButtonControl
+    Friend WithEvents SipToolStripButtonControl2 As LngSelect.LocalisedControls.SipToolStripButtonControl
+    Friend WithEvents btnSelect As LngSelect.LocalisedControls.SipToolStripDropDownButtonControl
+    Friend WithEvents btnDownload As LngSelect.LocalisedControls.SipToolStripButtonControl
+End Class

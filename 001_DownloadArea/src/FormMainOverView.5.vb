@@ -1,0 +1,6 @@
+Imports SipServerTree
+
+Partial Public Class FormMainOverView
+    Inherits IxsaLix.Forms.SipSimpleForm
+
+End Class

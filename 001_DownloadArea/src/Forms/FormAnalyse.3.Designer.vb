@@ -1,0 +1,6 @@
+Namespace Forms
+Partial Class FormAnalyse
+    Inherits System.Windows.Forms.Form
+
+End Class
+End Namespace

@@ -1,0 +1,14 @@
+''' <summary>
+''' Implements IWin32Window so that INavForm can be passed wherever an owner window is expected; it
+''' reports mHandle.
+''' </summary>
+Public Class INavWindow
+    Implements System.Windows.Forms.IWin32Window
+
+    Private mHandle As IntPtr
+    Public ReadOnly Property Handle() As System.IntPtr Implements System.Windows.Forms.IWin32Window.Handle
+        Get
+            Return mHandle
+        End Get
+    End Property
+End Class
