@@ -19,7 +19,7 @@ Public Class CSVDownloader
             Dim useIntProxy As Boolean = MeGlob.Glob.Server.SimpleItf.UseInternProxy(SipServerComm.ServerObject.Type.stRtfDoc)
             ' With the ExportMem license bit set, the selected memory IDs from the result list are
             ' used; otherwise the patent selection is used.
-            If (MeGlob.Glob.User.License And SipServerComm.User.License.ExportMem) = SipServerComm.User.License.ExportMem Then
+            If (MeGlob.Glob.User.License And SipServerComm.UserLicense.ExportMem) = SipServerComm.UserLicense.ExportMem Then
                 memIds = MeGlob.Glob.ResultList.GetSelMemIds()
             Else
                 memIds = MeGlob.Glob.PatentSelection.ToArray
@@ -165,7 +165,7 @@ Public Class CSVDownloader
     ''' </summary>
     Private Sub CreateDialog()
         Dim btnCaption As String = MeGlob.Glob.LanguageManager.GetTxt(2368) & ":" & System.Environment.NewLine & "(" & CountToString(memIds.Length) & " " & MeGlob.Glob.LanguageManager.GetTxt(295) & ")"
-        If (MeGlob.Glob.User.License And SipServerComm.User.License.ExportMem) = SipServerComm.User.License.ExportMem Then
+        If (MeGlob.Glob.User.License And SipServerComm.UserLicense.ExportMem) = SipServerComm.UserLicense.ExportMem Then
             btnCaption = MeGlob.Glob.LanguageManager.GetTxt(36) & ":" & System.Environment.NewLine & "(" & CountToString(memIds.Length) & " " & MeGlob.Glob.LanguageManager.GetTxt(295) & ")"
         End If
 

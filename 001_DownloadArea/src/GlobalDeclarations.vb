@@ -141,20 +141,20 @@ Public Class GlobalDeclarations
     Private mLsPicLock As New Object
     ''' <summary>
     ''' Caches one icon per legal-status type. The lock covers the check-then-add, so concurrent
-    ''' first calls never add the same key twice. Registered and any unlisted type both get the
+    ''' first calls never add the same key twice. NotSpecified and any unlisted type both get the
     ''' not-specified icon.
     ''' </summary>
     Public Function GetLSImage(ByVal ls As SipServerComm.LSType) As Drawing.Image
         SyncLock mLsPicLock
             If Not mLsImgLst.ContainsKey(ls) Then
                 Select Case ls
-                    Case LSType.Registered
+                    Case LSType.NotSpecified
                         mLsImgLst.Add(ls, My.Resources.RS_NotSpec_20)
-                    Case LSType.GrantedUnexamined
+                    Case LSType.Granted
                         mLsImgLst.Add(ls, My.Resources.RS_Granted_20)
-                    Case LSType.PublishedUnexamined
+                    Case LSType.Published
                         mLsImgLst.Add(ls, My.Resources.RS_Published_20)
-                    Case LSType.UtilityModel
+                    Case LSType.Utility
                         mLsImgLst.Add(ls, My.Resources.RS_Utility_20)
                     Case LSType.Dead
                         mLsImgLst.Add(ls, My.Resources.RS_Dead_20)

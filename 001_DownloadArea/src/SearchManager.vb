@@ -669,11 +669,11 @@ Partial Public Class SearchManager
             If GetMemNotRel(0, row.Key) Then
                 ' Clearing read also clears not-relevant through ChangeMemStat, so this step goes
                 ' from not-relevant to unread.
-                ChangeMemStat(New Long() {row.Key}, SipServerComm.PatentMember.MemberStatus.read, False)
+                ChangeMemStat(New Long() {row.Key}, PatentMember.MemberStatus.read, False)
             ElseIf GetMemRead(0, row.Key) Then
-                ChangeMemStat(New Long() {row.Key}, SipServerComm.PatentMember.MemberStatus.notrelevant, True)
+                ChangeMemStat(New Long() {row.Key}, PatentMember.MemberStatus.notrelevant, True)
             Else
-                ChangeMemStat(New Long() {row.Key}, SipServerComm.PatentMember.MemberStatus.read, True)
+                ChangeMemStat(New Long() {row.Key}, PatentMember.MemberStatus.read, True)
             End If
         ElseIf cell.ColumnIndex = MeGlob.Glob.ResultList.Columns("colDocCmt").Index Then
             Dim p As PatentMember = Nothing
@@ -1037,19 +1037,19 @@ Partial Public Class SearchManager
     End Function
 
     Public Function GetMemNotRel(ByVal shId As Long, ByVal memId As Long) As Boolean
-        Return MeGlob.Glob.Server.GetMemStat(memId, SipServerComm.PatentMember.MemberStatus.notrelevant)
+        Return MeGlob.Glob.Server.GetMemStat(memId, PatentMember.MemberStatus.notrelevant)
     End Function
 
     Public Function GetMemRead(ByVal shId As Long, ByVal memId As Long) As Boolean
-        Dim isRead As Boolean = MeGlob.Glob.Server.GetMemStat(memId, SipServerComm.PatentMember.MemberStatus.read)
-        Dim isNotRel As Boolean = MeGlob.Glob.Server.GetMemStat(memId, SipServerComm.PatentMember.MemberStatus.notrelevant)
+        Dim isRead As Boolean = MeGlob.Glob.Server.GetMemStat(memId, PatentMember.MemberStatus.read)
+        Dim isNotRel As Boolean = MeGlob.Glob.Server.GetMemStat(memId, PatentMember.MemberStatus.notrelevant)
 
         ' This is True for read and also for not-relevant patents, because not-relevant always
         ' implies read.
         Return (isRead Or isNotRel)
     End Function
 
-    Public Sub ChangeMemStat(ByVal mIds As Long(), ByVal stat As SipServerComm.PatentMember.MemberStatus, ByVal add As Boolean)
+    Public Sub ChangeMemStat(ByVal mIds As Long(), ByVal stat As PatentMember.MemberStatus, ByVal add As Boolean)
         ' Read and not-relevant are linked. Setting not-relevant also sets read. Clearing read
         ' also clears not-relevant. Clearing not-relevant sets read again, so the patent stays
         ' read. Every recursive call ends after at most two levels.
@@ -1153,15 +1153,15 @@ Partial Public Class SearchManager
         ElseIf t = SipPatentView.ButtonClickType.setStatusRead Then
             ' Marking read or not relevant moves on to the next patent. Resetting stays on the
             ' current one.
-            ChangeMemStat(memIds, SipServerComm.PatentMember.MemberStatus.read, True)
+            ChangeMemStat(memIds, PatentMember.MemberStatus.read, True)
             MeGlob.Glob.Search.SelectNextPatent()
         ElseIf t = SipPatentView.ButtonClickType.resetStatusRead Then
-            ChangeMemStat(memIds, SipServerComm.PatentMember.MemberStatus.read, False)
+            ChangeMemStat(memIds, PatentMember.MemberStatus.read, False)
         ElseIf t = SipPatentView.ButtonClickType.setStatusNotRel Then
-            ChangeMemStat(memIds, SipServerComm.PatentMember.MemberStatus.notrelevant, True)
+            ChangeMemStat(memIds, PatentMember.MemberStatus.notrelevant, True)
             MeGlob.Glob.Search.SelectNextPatent()
         ElseIf t = SipPatentView.ButtonClickType.resetStatusNotRel Then
-            ChangeMemStat(memIds, SipServerComm.PatentMember.MemberStatus.notrelevant, False)
+            ChangeMemStat(memIds, PatentMember.MemberStatus.notrelevant, False)
         ElseIf t = SipPatentView.ButtonClickType.selectPat Then
             ' The check is set only when the patent is part of the loaded result list.
             If MeGlob.Glob.ResultList.Rows.ContainsKey(actPat.MemId) Then

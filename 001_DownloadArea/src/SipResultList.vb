@@ -1472,7 +1472,7 @@ Partial Public Class SipResultList
             row(Me.idxFamSgt) = ""
         End If
 
-        If inPatMem.LegalStatus = SipServerComm.LSType.NotDefined Then
+        If inPatMem.LegalStatus = SipServerComm.LSType.NotSet Then
             row(Me.idxLs) = ""
 
         Else

@@ -22,7 +22,7 @@ Public Class Itf
         Else
             Try
                 System.IO.File.Delete(dbPath)
-                FileCopy(INavOptions.ExtendedInterface.Default.ConstPath + "\QuickXmlEmpty.db", dbPath)
+                FileCopy(IO.Path.Combine(INavOptions.ExtendedInterface.Default.ConstPath, "QuickXmlEmpty.db"), dbPath)
             Catch
                 ClearTabs(dbPath)
             End Try

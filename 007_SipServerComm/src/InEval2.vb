@@ -42,7 +42,7 @@ Public Class InEval2
         Dim lid As Long
         Dim message As String = ""
         Dim st As String = xml.Source
-        Me.m_svr.ExecuteProcess(IxsaLix.ServerObject.Type.InEvaluation2, st, message, lid)
+        Me.m_svr.ExecuteProcess(ServerObject.Type.InEvaluation2, st, message, lid)
 
         Return New Manager(message)
     End Function

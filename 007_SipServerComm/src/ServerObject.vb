@@ -56,6 +56,10 @@ Public Class ServerObject
         assignMemsToSegment = 51
         removeFamsFromSegment = 63
         networkLogo = 147
+        SBOMemStat = 48
+        SBOFamComment = 49
+        SBOFullText = 52
+        SBONetworkOptions = 53
     End Enum
 
 End Class

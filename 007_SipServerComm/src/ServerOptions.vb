@@ -374,6 +374,22 @@ Public Class ServerOptions
         Public ValDate As Date
 
         ''' <summary>
+        ''' Stores the value in the field and type that match it: Boolean, Date, String, else number.
+        ''' </summary>
+        Public Sub New(ByVal inName As String, ByVal inVal As Object)
+            Name = inName
+            If TypeOf inVal Is Boolean Then
+                ValBool = inVal : Type = OptionType.BOOL
+            ElseIf TypeOf inVal Is Date Then
+                ValDate = inVal : Type = OptionType.DATE
+            ElseIf TypeOf inVal Is String Then
+                ValStr = inVal : Type = OptionType.STRING
+            Else
+                ValNum = inVal : Type = OptionType.NUMBER
+            End If
+        End Sub
+
+        ''' <summary>
         ''' These numbers go over the wire in the type field and are read back from it, so they must
         ''' not be renumbered.
         ''' </summary>

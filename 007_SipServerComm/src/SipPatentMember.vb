@@ -43,6 +43,13 @@ Public Class SipPatentMember
     Public DocCmtStatList As DocCmtStatusList
     Public DocCmtCmtList As DocCommentList
 
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal inMemId As Long, ByVal inDocId As Long, ByVal inCC As String, ByVal inDocNo As String, ByVal inKD As String)
+        MemId = inMemId : DocId = inDocId : CC = inCC : DocNo = inDocNo : KD = inKD
+    End Sub
+
     Public Enum MemberStatus
         [new] = 1
         updated = 2

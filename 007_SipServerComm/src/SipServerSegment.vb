@@ -27,6 +27,13 @@ Partial Public Class SipServerSegment
     Public IsTopLevel As Boolean
     Public IsMyFolder As Boolean
 
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal inId As Long, ByVal inParId As Long, ByVal inName As String, ByVal inDescription As String)
+        Id = inId : ParId = inParId : Name = inName : Description = inDescription
+    End Sub
+
     ''' <summary>
     ''' Copies field by field. Every member is a value or a string, so the copy shares no mutable
     ''' state with the source.

@@ -85,5 +85,9 @@ Public Class AdditionalFieldData
     Public LModUser As IxsaLix.Types.User
     Public LModTime As Date
     Public Value As String
+
+    Public Sub New(ByVal inFldId As Long, ByVal inValue As String, ByVal inDocId As Long, ByVal inMemId As Long, ByVal inLModUser As IxsaLix.Types.User, ByVal inLModTime As Date)
+        FldId = inFldId : Value = inValue : DocId = inDocId : MemId = inMemId : LModUser = inLModUser : LModTime = inLModTime
+    End Sub
 End Class
 #End Region

@@ -1,4 +1,4 @@
-Imports IxsaLix.Constants.Colors
+Imports IxsaLix.Controls.Constants.Colors
 Namespace Controls
 ''' <summary>
 ''' Paints a gradient background on every control passed in, all sharing this object's style, colour
@@ -8,6 +8,9 @@ Public Class SipControlBackGround
     Public Enum SipControlGradientSyle
         linear = 1
         doubleGradient = 2
+        StandardColor = doubleGradient
+        GreenAndWhite = linear
+        GradientRectangle = linear
     End Enum
     Private meStyle As SipControlGradientSyle = SipControlGradientSyle.doubleGradient
     Private meColorStyle As ColorStyle = ColorStyle.blue

@@ -206,6 +206,18 @@ Namespace Controls
       End If
     End Sub
 
+    ''' <summary>
+    ''' Row from the indent of the level: 20 px for the expand box, then the icon, then the text.
+    ''' </summary>
+    Private Sub SetBounds(ByVal g As System.Drawing.Graphics)
+      Dim x As Integer = Me.Level * Me.TreeView.Indent
+      Dim h As Integer = Me.Bounds.Height
+      meIconBounds = New Rectangle(x + 20, Me.Bounds.Y, Me.GetIconWidth(), h)
+      Dim sz As SizeF = g.MeasureString(Me.Text, Me.Font)
+      meTextBounds = New Rectangle(meIconBounds.Right + 2, Me.Bounds.Y + CInt((h - sz.Height) / 2), CInt(sz.Width) + 2, CInt(sz.Height))
+      meBounds = New Rectangle(x, Me.Bounds.Y, meTextBounds.Right - x + 2, h)
+    End Sub
+
     Protected Overridable Function GetIconWidth() As Long
       Dim lret As Long = 0
       Dim imgL As Image = Me.GetIcon()

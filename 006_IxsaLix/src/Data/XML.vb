@@ -12,7 +12,7 @@ Public Class XML
     ''' TagValue layout they are child elements, and the root and tables carry version attributes
     ''' that mark the layout.
     ''' </summary>
-    Public Class Manager
+    Public Class ManagerBase
 
 #Region "MEMBERS"
         Private meXDoc As New XmlDocument
@@ -188,9 +188,9 @@ Public Class XML
         ''' Duplicates are not filtered, and rows added before this call do not get the new field.
         ''' </summary>
         Public Sub AddField(ByVal inFieldName As String)
-            Dim vList As ArrayList = CType(meFieldList(meActTab.Name), Collections.ArrayList)
+            Dim vList As ArrayList = CType(meFieldList(meActTab.Name), ArrayList)
             If vList Is Nothing Then
-                vList = New Collections.ArrayList
+                vList = New ArrayList
             Else
                 meFieldList.Remove(meActTab.Name)
             End If
@@ -205,7 +205,7 @@ Public Class XML
         ''' </summary>
         Public Sub AddNew()
             Dim vNewRow As XmlNode = AddNode(meActTab, "Row")
-            Dim vList As ArrayList = CType(meFieldList(meActTab.Name), Collections.ArrayList)
+            Dim vList As ArrayList = CType(meFieldList(meActTab.Name), ArrayList)
             Dim vFieldName As String
 
             For Each vFieldName In vList
@@ -616,6 +616,46 @@ Public Class XML
         End Function
 
     End Class 'MANAGER
+
+    ''' <summary>
+    ''' The manager callers create. It adds the accessor forms get_/set_ValNum, ValStr, ValBool and
+    ''' ValDate, which VB does not expose for the properties of the base.
+    ''' </summary>
+    Public Class Manager
+        Inherits ManagerBase
+        Public Sub New()
+        End Sub
+        Public Sub New(ByVal inVersion As Version)
+            MyBase.New(inVersion)
+        End Sub
+        Public Sub New(ByVal inXML As String)
+            MyBase.New(inXML)
+        End Sub
+        Public Shadows Function get_ValNum(ByVal fieldName As String) As Long
+            Return ValNum(fieldName)
+        End Function
+        Public Shadows Sub set_ValNum(ByVal fieldName As String, ByVal inVal As Long)
+            ValNum(fieldName) = inVal
+        End Sub
+        Public Shadows Function get_ValStr(ByVal fieldName As String) As String
+            Return ValStr(fieldName)
+        End Function
+        Public Shadows Sub set_ValStr(ByVal fieldName As String, ByVal inVal As String)
+            ValStr(fieldName) = inVal
+        End Sub
+        Public Shadows Function get_ValBool(ByVal fieldName As String) As Boolean
+            Return ValBool(fieldName)
+        End Function
+        Public Shadows Sub set_ValBool(ByVal fieldName As String, ByVal inVal As Boolean)
+            ValBool(fieldName) = inVal
+        End Sub
+        Public Shadows Function get_ValDate(ByVal fieldName As String) As DateTime
+            Return ValDate(fieldName)
+        End Function
+        Public Shadows Sub set_ValDate(ByVal fieldName As String, ByVal inVal As DateTime)
+            ValDate(fieldName) = inVal
+        End Sub
+    End Class
 
 #Region "HELPER"
     ''' <summary>

@@ -17,7 +17,7 @@ Public Class Log
     ''' </summary>
     Public Shared Sub Write(ByVal inMsg As String)
         If meLogActive = True Then
-            Dim vTh As New Threading.Thread(AddressOf THREAD_Write)
+            Dim vTh As New System.Threading.Thread(AddressOf THREAD_Write)
             vTh.Start(inMsg)
         End If
     End Sub
@@ -29,7 +29,7 @@ Public Class Log
             WriteMutex.WaitOne()
             Try
                 If meLogDirectory.Trim.Length > 0 Then
-                    File.AppendAllText(meLogDirectory & "\" & "Inav6Log.log", Date.Now.ToString & " " & inMsg & Environment.NewLine)
+                    File.AppendAllText(Path.Combine(meLogDirectory, "Inav6Log.log"), Date.Now.ToString & " " & inMsg & Environment.NewLine)
                 End If
             Catch ex As Exception
                 Dim vex As String = ex.Message
