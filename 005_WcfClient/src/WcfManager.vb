@@ -112,7 +112,11 @@ Public Class WcfManager
 
             uri = New EndpointAddress(endPointAdrS)
 
-            Return ChannelFactory(Of Itf).CreateChannel(ws2007HttpBinding, uri)
+            ' Without the transaction flow element Mono leaves no ambient transaction on the calling
+            ' thread, which would make its next SQLite connection fail; the wire format is the same.
+            Dim cb As New Channels.CustomBinding(ws2007HttpBinding)
+            cb.Elements.Remove(Of Channels.TransactionFlowBindingElement)()
+            Return ChannelFactory(Of Itf).CreateChannel(cb, uri)
         Catch exp As System.Exception
             Return Nothing
         End Try

@@ -6,7 +6,8 @@ Imports System.Threading
 ''' <summary>
 ''' Starts the stand-in: loads SampleData.sql, opens the service at 127.0.0.1 and the port config.ini names
 ''' ([Client] WcfPort; config.ini beside the program or the path given as first argument), prints
-''' "LISTENING port" and runs until it is killed.
+''' "LISTENING port" and runs until it is killed or, when a process id follows as second argument, until
+''' that process has ended.
 ''' </summary>
 Public Module Program
 
@@ -34,7 +35,15 @@ Public Module Program
             End Try
         Loop
         Console.WriteLine("LISTENING " & port)
-        Thread.Sleep(Timeout.Infinite)
+        If args.Length < 2 Then Thread.Sleep(Timeout.Infinite)
+        Try
+            Do
+                Process.GetProcessById(CInt(args(1))).Dispose()
+                Thread.Sleep(1000)
+            Loop
+        Catch ex As ArgumentException
+        End Try
+        Environment.Exit(0)
     End Sub
 
     ''' <summary>

@@ -43,16 +43,25 @@ Public Module Users
     End Function
 
     ''' <summary>
-    ''' SBOUserOptions (and the network options): info{action, identity[, allOptions]} + optionList. The owner
-    ''' is the identity field of the info row (usrid for user options). Action 15 stores the rows that carry
-    ''' a type; both actions answer optionList[name, type, value] of the names sent, or all the owner's with
-    ''' allOptions.
+    ''' SBOUserOptions: the options of the user; SBONetworkOptions: those of the user's network. Both
+    ''' info{action, usrid[, allOptions]} + optionList.
     ''' </summary>
-    <Proc(ServerObject.Type.SBOUserOptions), Proc(ServerObject.Type.SBONetworkOptions)>
-    Public Function Options(r As Request) As String
+    <Proc(ServerObject.Type.SBOUserOptions)>
+    Public Function UserOptions(r As Request) As String
+        Return Options(r, "usrid=" & r.User().Str("id"))
+    End Function
+
+    <Proc(ServerObject.Type.SBONetworkOptions)>
+    Public Function NetworkOptions(r As Request) As String
+        Return Options(r, "treeid=" & r.User().Str("treeid"))
+    End Function
+
+    ''' <summary>
+    ''' Action 15 stores the optionList rows that carry a type; both actions answer optionList[name, type,
+    ''' value] of the names sent, or all the owner's with allOptions. Names are trimmed and lower-cased.
+    ''' </summary>
+    Private Function Options(r As Request, owner As String) As String
         Dim i = r.Item("info")
-        If i.ContainsKey("usrid") Then r.User()
-        Dim owner As String = String.Join(";", From kv In i Where kv.Key.ToLower() <> "action" AndAlso kv.Key.ToLower() <> "alloptions" Select kv.Key.ToLower() & "=" & CStr(kv.Value))
         If i.Bool("allOptions") Then Return New Answer().Query("optionList", "SELECT name, type, value FROM opt WHERE owner=? ORDER BY name", owner).ToString()
         Dim a As Answer = New Answer().Table("optionList")
         For Each o In r.Rows("optionList")

@@ -7,7 +7,7 @@ Namespace Controls
   Public Class SmartTextBox
     Inherits SipFlatTextBox
 
-    Protected WithEvents dropDownList As New ContextMenuStrip With {.ShowImageMargin = False}
+    Protected dropDownList As New ContextMenuStrip With {.ShowImageMargin = False}
     Private meInserting As Boolean
 
     ''' <summary>
@@ -20,7 +20,7 @@ Namespace Controls
     Protected Overridable Sub ShowDropDown(ByVal inItemList() As String)
       dropDownList.Items.Clear()
       For Each s As String In inItemList
-        dropDownList.Items.Add(s)
+        dropDownList.Items.Add(s, Nothing, AddressOf Item_Click)
       Next
       dropDownList.Show(Me, New Point(0, Height))
     End Sub
@@ -52,12 +52,12 @@ Namespace Controls
       End If
     End Sub
 
-    Private Sub dropDownList_ItemClicked(ByVal sender As Object, ByVal e As ToolStripItemClickedEventArgs) Handles dropDownList.ItemClicked
+    Private Sub Item_Click(ByVal sender As Object, ByVal e As EventArgs)
       Dim pos As Integer = SelectionStart, s As Integer = WordStart()
       SelectionStart = s
       SelectionLength = pos - s
       meInserting = True
-      SelectedText = e.ClickedItem.Text
+      SelectedText = CType(sender, ToolStripItem).Text
       meInserting = False
       Focus()
     End Sub
