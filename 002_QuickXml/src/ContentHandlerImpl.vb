@@ -146,7 +146,7 @@ Public Class ContentHandlerImpl
             dbPath = INavOptions.ExtendedInterface.Default.QuickXmlDbPath
         End If
         ' A retry after CloseDb or Rollback needs a fresh DbAccess.
-        'MUT
+        If dbAcc Is Nothing Then dbAcc = New DbAccess
         dbAcc.Init(dbPath)
         ' Every write after this point belongs to one transaction until CloseDb or Rollback.
         dbAcc.BeginTrans()
@@ -189,7 +189,7 @@ Public Class ContentHandlerImpl
             ByRef strQName As String _
             ) Implements MSXML2.IVBSAXContentHandler.endElement
         If isOld Then
-            If Not (strLocalName.ToLower.Trim.Equals("rn") Or strLocalName.ToLower.Trim.Equals("search") Or strLocalName.ToLower.Trim.Equals("v")) Then dbAcc.CloseTab(strLocalName)
+            If Not (strLocalName.ToLower.Trim.Equals("rn") Or strLocalName.ToLower.Trim.Equals("search") Or strLocalName.ToLower.Trim.Equals("v")) Then dbAcc.CloseTab(If(LCase$(strLocalName) = LCase$(xmlTblNme), dbTblNme, strLocalName))
         Else
             If LCase$(strLocalName) = "row" Then
                 isField = False

@@ -163,7 +163,7 @@ Err:
 
                 ' ipc_h1 is dropped first so the create below can build it afresh.
                 errIdent = 9
-                'MUT
+                db.Execute("drop table ipc_h1")
 
                 errIdent = 10
                 ' Keeps one row per (icd, ici) with the highest ict. For example, rows (A,1,3) and

@@ -60,6 +60,10 @@ Public Class ServerObject
         SBOFamComment = 49
         SBOFullText = 52
         SBONetworkOptions = 53
+        SBODocData = 70
+        SBODocPages = 71
+        SBOAnalyse = 72
+        SBOApplicantTerms = 73
     End Enum
 
 End Class

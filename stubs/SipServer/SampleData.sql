@@ -32,13 +32,15 @@ CREATE TABLE famsgt(sgtid INT, famid INT, memid INT, usrid INT, lmod TEXT);
 CREATE TABLE sgtsel(sgtid INT, usrid INT, emailflag INT, fltid INT);
 CREATE TABLE sgtntfy(sgtid INT, usrid INT, ntfy INT, prd INT);
 CREATE TABLE flt(id INTEGER PRIMARY KEY, treeid INT, name TEXT);
--- Stored state: options (owner = identity, e.g. usrid=42), result tables and who may read them,
--- additional fields, evaluations, applicant groups, document links
+-- Stored state: options (owner usrid=.. or treeid=..), result tables and who may read them, members'
+-- read status per user, versions of a network's family comments, additional fields, evaluations,
+-- applicant groups, document links
 CREATE TABLE opt(owner TEXT, name TEXT, type INT, value TEXT, PRIMARY KEY(owner, name));
 CREATE TABLE rtab(id INTEGER PRIMARY KEY, usrid INT, crtme TEXT);
 CREATE TABLE rtabmem(tabid INT, pos INT, memid INT);
 CREATE TABLE rtabpub(tabid INT, usrid INT, pms INT);
 CREATE TABLE memstat(usrid INT, memid INT, stat INT, PRIMARY KEY(usrid, memid));
+CREATE TABLE famcmt(famid INT, treeid INT, cmt TEXT, lmod TEXT, lmodusr INT, crtme TEXT, crusr INT);
 CREATE TABLE addfld(id INTEGER PRIMARY KEY, treeid INT, name TEXT);
 CREATE TABLE addfldval(fldid INT, docid INT, value TEXT, usrid INT, lmod TEXT);
 CREATE TABLE evgrp(id INTEGER PRIMARY KEY, treeid INT, parid INT, name TEXT, dsc TEXT, usrid INT);
@@ -543,6 +545,8 @@ INSERT INTO flt VALUES (1, 1, 'Granted only'), (2, 1, 'Europe'), (3, 2, 'All mem
 INSERT INTO opt VALUES ('usrid=42', 'overallviewshowsetting', 2, '1525'),
  ('usrid=42', 'g_lnk_legstatinfo', 4, 'https://register.example/{LG}/{memid}'),
  ('usrid=42', 'downareamarksrchwords', 1, 'true');
+INSERT INTO memstat VALUES (42, 1011, 8), (42, 1061, 16);
+INSERT INTO famcmt VALUES (1, 1, 'Close to our MC100 series.', '20230412142000', 44, '20230412142000', 44);
 INSERT INTO addfld VALUES (1, 1, 'Internal reference'), (2, 1, 'Product line'), (3, 2, 'Project');
 INSERT INTO addfldval VALUES (1, 10111, 'REF-0001', 42, '20230412141000'), (2, 10111, 'Aqua', 42, '20230412141000'),
  (2, 10811, 'Visco', 43, '20230602112000');
