@@ -4,9 +4,8 @@ Imports System.Threading
 ''' <summary>
 ''' A small patent-server stand-in for tests, used as a class fixture: it hosts the client's
 ''' contract WcfClient.Itf on 127.0.0.1 at a free port, writes that port into config.ini in the
-''' test folder, and answers each request through Answer, which the test class sets. Requests keeps
-''' what arrived. The client reconnects after a failed call, so fixtures of several classes can
-''' follow one another.
+''' test folder, makes the client take a new proxy from it, and answers each request through Answer,
+''' which the test class sets. Requests keeps what arrived.
 ''' </summary>
 Public Class TestServer
     Implements IDisposable
@@ -57,6 +56,7 @@ Public Class TestServer
                 Thread.Sleep(100)
             End Try
         Next
+        Call New WcfClient.WcfManager().GetProxyObj(True)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

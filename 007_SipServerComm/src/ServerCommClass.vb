@@ -24,7 +24,7 @@ Public Class ServerCommClass
     ''' </summary>
     Protected Sub CheckStatus(ByVal response As Manager, ByVal expected As String)
         Dim status As String = ""
-        If response.IsValid AndAlso Not response.EOF Then status = response.ValStr("status")
+        If Not response.EOF Then status = response.ValStr("status")
         If String.Compare(status, expected, True) <> 0 Then
             Throw New SipInvalidDataException("Server status '" & status & "', expected '" & expected & "'")
         End If
