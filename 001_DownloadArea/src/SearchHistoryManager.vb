@@ -22,7 +22,7 @@ Public Class SearchHistoryManager
 
   Public Sub New()
     ' Selections made in the history form reach EntrySelected through this handler.
-    AddHandler MeGlob.FormSearchHistory.EntrySelected, AddressOf EntrySelected
+    AddHandler MeGlob.Glob.FormSearchHistory.EntrySelected, AddressOf EntrySelected
   End Sub
 
   Public Enum SearchQueryType
@@ -207,7 +207,7 @@ Public Class SearchHistoryManager
       ' RemoveTempSession sets when no session is open. The setter writes through to the options,
       ' so the choice persists.
       If meActSessionId = -99 Then
-        meActSessionId = MeGlob.Options("DownAreaOpenSH")
+        meActSessionId = MeGlob.Glob.Options("DownAreaOpenSH")
         If meActSessionId = 0 Then
           meActSessionId = -9
         End If
@@ -216,7 +216,7 @@ Public Class SearchHistoryManager
     End Get
     Set(value As Integer)
       meActSessionId = value
-      MeGlob.Options("DownAreaOpenSH") = meActSessionId
+      MeGlob.Glob.Options("DownAreaOpenSH") = meActSessionId
     End Set
   End Property
 
@@ -224,7 +224,7 @@ Public Class SearchHistoryManager
     Dim db As New DialogBox()
     Dim shXml As New XML.Manager(GetSessionList)
     Dim hasActSession As Boolean = False
-    MeGlob.FormSearchHistory.CreateHandle()
+    MeGlob.Glob.FormSearchHistory.CreateHandle()
     If shXml.IsValid Then
       If shXml.SetTable("SHIndex") Then
         While Not shXml.EOF
@@ -240,12 +240,12 @@ Public Class SearchHistoryManager
         ' Xor flips bit &H400 rather than masking it. &H405 gives 5 and loads the entries, and
         ' &H401 gives 1 and drops the temporary session. Any value without that bit gains &H400
         ' and passes.
-        Dim psr = MeGlob.User.License Xor &H400
+        Dim psr = MeGlob.Glob.User.License Xor &H400
         If psr > 4 Then
           Log.Write("SearchHistoryManager::VorAddEntries")
           AddSHEntriesFromXML(shXml.Source)
           Log.Write("SearchHistoryManager::NachAddEntries, Count: " & SHList.Count.ToString)
-          MeGlob.PatentSelection.Init(ActSessionId)
+          MeGlob.Glob.PatentSelection.Init(ActSessionId)
         Else
           RemoveTempSession()
         End If
@@ -273,7 +273,7 @@ Public Class SearchHistoryManager
       End If
     End If
     AddSHEntries(entries.ToArray)
-    MeGlob.FormSearchHistory.SortList()
+    MeGlob.Glob.FormSearchHistory.SortList()
   End Sub
 
   Public Function GetSessionFromId(shId As Long) As String()
@@ -311,7 +311,7 @@ Public Class SearchHistoryManager
 
     ' No numeric session id matched, but the tab may still belong to an entry in the form's list.
     If idx = "" Then
-      If MeGlob.FormSearchHistory.IsSvrTabInList(inSvrTabId) Then
+      If MeGlob.Glob.FormSearchHistory.IsSvrTabInList(inSvrTabId) Then
         idx = "Active Session"
       Else
         idx = "Unknown Session"
@@ -327,14 +327,14 @@ Public Class SearchHistoryManager
       ' Without a loaded result set, the name falls back to "R" plus the idx of the history entry
       ' holding the tab, for example R3. The result is "" when neither is found or on any
       ' exception.
-      If MeGlob.ResultSet(inSvrTabId) Is Nothing Then
-        If MeGlob.FormSearchHistory.IsSvrTabInList(inSvrTabId, shId) Then
+      If MeGlob.Glob.ResultSet(inSvrTabId) Is Nothing Then
+        If MeGlob.Glob.FormSearchHistory.IsSvrTabInList(inSvrTabId, shId) Then
           If SHList.ContainsKey(shId) Then
             tabname = "R" & SHList(shId).idx.ToString
           End If
         End If
       Else
-        tabname = MeGlob.ResultSet(inSvrTabId).Name
+        tabname = MeGlob.Glob.ResultSet(inSvrTabId).Name
       End If
       Return tabname
     Catch ex As Exception
@@ -395,7 +395,7 @@ Public Class SearchHistoryManager
 
     ' While the search form is visible, only cSearch entries are opened into it and other types
     ' are ignored. Otherwise the selected entry is shown.
-    If MeGlob.Search.Visible Then
+    If MeGlob.Glob.Search.Visible Then
       If SHList.ContainsKey(actSelKey) Then
         If SHList(actSelKey).type = SearchQueryType.cSearch Then
           EntrySelected(actSelKey, SearchHistoryManager.SearchListAction.Open)
@@ -431,32 +431,32 @@ Public Class SearchHistoryManager
   Public Sub SelectLastSelected()
     selectTimer.Enabled = False
     If actSelKey = -1 Then
-      MeGlob.FormSearchHistory.SelectLast()
+      MeGlob.Glob.FormSearchHistory.SelectLast()
     Else
-      MeGlob.FormSearchHistory.SelectRow(actSelKey)
+      MeGlob.Glob.FormSearchHistory.SelectRow(actSelKey)
     End If
     selectTimer.Enabled = True
   End Sub
 
   Public Sub SelectNext(Optional nextSearch As Boolean = False)
-    Dim nextKey As Long = MeGlob.FormSearchHistory.GetNextKey(actSelKey, nextSearch)
+    Dim nextKey As Long = MeGlob.Glob.FormSearchHistory.GetNextKey(actSelKey, nextSearch)
     ' Restarting the timer on each move means EntrySelected runs only after the selection has
     ' rested for one second. Stepping quickly through the list triggers no loads.
     selectTimer.Enabled = False
     ' GetNextKey returns 0 when there is no further entry. The selection then stays put, and the
     ' timer still restarts.
     If Not nextKey = 0 Then
-      MeGlob.FormSearchHistory.SelectRow(nextKey)
+      MeGlob.Glob.FormSearchHistory.SelectRow(nextKey)
       actSelKey = nextKey
     End If
     selectTimer.Enabled = True
   End Sub
 
   Public Sub SelectPrevious(Optional prevSearch As Boolean = False)
-    Dim prevKey As Long = MeGlob.FormSearchHistory.GetPrevKey(actSelKey, prevSearch)
+    Dim prevKey As Long = MeGlob.Glob.FormSearchHistory.GetPrevKey(actSelKey, prevSearch)
     selectTimer.Enabled = False
     If Not prevKey = 0 Then
-      MeGlob.FormSearchHistory.SelectRow(prevKey)
+      MeGlob.Glob.FormSearchHistory.SelectRow(prevKey)
       actSelKey = prevKey
     End If
     selectTimer.Enabled = True
@@ -464,8 +464,8 @@ Public Class SearchHistoryManager
 
   Public Sub SelectLast()
     selectTimer.Enabled = False
-    MeGlob.FormSearchHistory.SelectLast()
-    actSelKey = MeGlob.FormSearchHistory.GetLastKey()
+    MeGlob.Glob.FormSearchHistory.SelectLast()
+    actSelKey = MeGlob.Glob.FormSearchHistory.GetLastKey()
     selectTimer.Enabled = True
   End Sub
 
@@ -473,7 +473,7 @@ Public Class SearchHistoryManager
     SHList.Clear()
     ' After Clear a new dictionary is assigned, so code holding the old reference sees it empty.
     SHList = New Dictionary(Of Long, SearchHistoryEntry)()
-    MeGlob.FormSearchHistory.ClearList()
+    MeGlob.Glob.FormSearchHistory.ClearList()
   End Sub
 
   Private Sub EntrySelected(key As Integer, action As SearchListAction)
@@ -483,7 +483,7 @@ Public Class SearchHistoryManager
       Return
     End If
     If Not noEntrySelect Then
-      MeGlob.FormOverView.TogglePatSelButton(False)
+      MeGlob.Glob.FormOverView.TogglePatSelButton(False)
       If SHList.ContainsKey(key) Then
         Dim entry As SearchHistoryEntry = SHList(key)
         ' Entries loaded from the server carry no query until this point. It is fetched on first
@@ -506,35 +506,35 @@ Public Class SearchHistoryManager
 
   Private Sub OpenActionSelected(shEntry As SearchHistoryEntry)
     If shEntry.type = SearchQueryType.patNo Then
-      MeGlob.Search.OpenPatNoDialog(shEntry.searchQuery)
+      MeGlob.Glob.Search.OpenPatNoDialog(shEntry.searchQuery)
     ElseIf shEntry.type = SearchQueryType.cSearch Then
-      MeGlob.Search.ShowSearchFromSearchObject(shEntry.searchObject)
+      MeGlob.Glob.Search.ShowSearchFromSearchObject(shEntry.searchObject)
     End If
   End Sub
 
   Private Sub RerunActionSelected(shEntry As SearchHistoryEntry)
     If shEntry.type = SearchQueryType.patNo Then
-      MeGlob.Search.RunPatNoSearch(PatentNumberParser.GetMemIdListFromXml(shEntry.searchQuery))
+      MeGlob.Glob.Search.RunPatNoSearch(PatentNumberParser.GetMemIdListFromXml(shEntry.searchQuery))
     ElseIf shEntry.type = SearchQueryType.citation Then
       ' A citation is rerun only while the entry it belongs to is still in the list.
       If SHList.ContainsKey(shEntry.belongTo) Then
         OpenActionSelected(shEntry)
-        MeGlob.Search.OpenCitationDialog(New SearchCitationEntry(shEntry.searchQuery), False, False, False)
+        MeGlob.Glob.Search.OpenCitationDialog(New SearchCitationEntry(shEntry.searchQuery), False, False, False)
       End If
     ElseIf shEntry.type = SearchQueryType.cSearch Then
-      MeGlob.Search.RunStdSearch(XmlToSearchObject(shEntry.searchQuery))
+      MeGlob.Glob.Search.RunStdSearch(XmlToSearchObject(shEntry.searchQuery))
     ElseIf shEntry.type = SearchQueryType.resultSetComp Then
-      MeGlob.Search.RunResultSetCompare(shEntry.searchQuery)
+      MeGlob.Glob.Search.RunResultSetCompare(shEntry.searchQuery)
     End If
   End Sub
 
   Private Sub ShowActionSelected(shEntry As SearchHistoryEntry)
     If shEntry.type = SearchQueryType.download Then
-      MeGlob.Search.UploadMember(GetDownloadArrayList(shEntry.searchQuery), True)
+      MeGlob.Glob.Search.UploadMember(GetDownloadArrayList(shEntry.searchQuery), True)
     Else
       ' Entries added while this result set is shown get this entry as their belongTo.
       belongToKey = shEntry.key
-      MeGlob.Search.LoadResultSet(New TypeResult(shEntry.svrTabId, ""), "", False, 0, shEntry.textSearchWords)
+      MeGlob.Glob.Search.LoadResultSet(New TypeResult(shEntry.svrTabId, ""), "", False, 0, shEntry.textSearchWords)
     End If
   End Sub
 
@@ -557,31 +557,31 @@ Public Class SearchHistoryManager
 
       entry.searchQuery = SearchObjectToXml(inObject)
       entry.searchObject = inObject
-      entry.displayName = MeGlob.LanguageManager.GetTxt(305).Replace("Suchen", "Suche")
+      entry.displayName = MeGlob.Glob.LanguageManager.GetTxt(305).Replace("Suchen", "Suche")
     ElseIf inType = SearchQueryType.patNo Then
       entry.searchQuery = inObject.ToString
-      entry.displayName = MeGlob.LanguageManager.GetTxt(2293).Replace(" Nummer:", "nummer")
+      entry.displayName = MeGlob.Glob.LanguageManager.GetTxt(2293).Replace(" Nummer:", "nummer")
     ElseIf inType = SearchQueryType.citation Then
       entry.searchQuery = CType(inObject, SearchCitationEntry).XmlQuery
-      entry.displayName = MeGlob.LanguageManager.GetTxt(978)
+      entry.displayName = MeGlob.Glob.LanguageManager.GetTxt(978)
     ElseIf inType = SearchQueryType.resultSet Then
       ' inObject is the server tab id here. When the result set is known, its name and key replace
       ' the generic label and the passed id.
-      Dim tr As TypeResult = MeGlob.ResultSet(inObject)
+      Dim tr As TypeResult = MeGlob.Glob.ResultSet(inObject)
       entry.svrTabId = inObject
       entry.searchQuery = inObject.ToString
       If tr Is Nothing Then
-        entry.displayName = MeGlob.LanguageManager.GetTxt(1646).Replace(":", "")
+        entry.displayName = MeGlob.Glob.LanguageManager.GetTxt(1646).Replace(":", "")
       Else
         entry.displayName = tr.Name
         entry.svrTabId = tr.Key
       End If
     ElseIf inType = SearchQueryType.download Then
       entry.searchQuery = DownloadSelectionToXml(inObject)
-      entry.displayName = MeGlob.LanguageManager.GetTxt(87)
+      entry.displayName = MeGlob.Glob.LanguageManager.GetTxt(87)
     ElseIf inType = SearchQueryType.resultSetComp Then
       entry.searchQuery = inObject.ToString
-      entry.displayName = MeGlob.LanguageManager.GetTxt(2379).Replace(":", "")
+      entry.displayName = MeGlob.Glob.LanguageManager.GetTxt(2379).Replace(":", "")
     ElseIf inType = SearchQueryType.upload Then
       entry.searchQuery = ""
       entry.displayName = "Upload"
@@ -594,7 +594,7 @@ Public Class SearchHistoryManager
     entry.searchQueryLoaded = True
     AddSHEntry(entry)
     actSelKey = entry.key
-    MeGlob.FormSearchHistory.SelectLast()
+    MeGlob.Glob.FormSearchHistory.SelectLast()
   End Sub
 
   Public Function XmlToSearchObject(inXmlStr As String) As Types.Search.Object
@@ -647,7 +647,7 @@ Public Class SearchHistoryManager
           End If
         End If
       Next
-      MeGlob.FormSearchHistory.AddEntries(shEntries)
+      MeGlob.Glob.FormSearchHistory.AddEntries(shEntries)
     Catch ex As Exception
     End Try
   End Sub
@@ -685,14 +685,14 @@ Public Class SearchHistoryManager
     Else
       GetResultInfo(inSearchResult, shEntry)
     End If
-    MeGlob.FormSearchHistory.SetEntry(shEntry)
+    MeGlob.Glob.FormSearchHistory.SetEntry(shEntry)
     shEntry.textSearchWords = ftTerms
     SHList(inKey) = shEntry
     SendSHEntryToServer(shEntry)
   End Sub
 
   Private Sub SetDownloadSelection(inXml As String)
-    MeGlob.ResultList.CheckedMemIds = GetDownloadArrayList(inXml)
+    MeGlob.Glob.ResultList.CheckedMemIds = GetDownloadArrayList(inXml)
   End Sub
 
   Private Function GetDownloadArrayList(inXml As String) As ArrayList
@@ -800,11 +800,11 @@ Public Class SearchHistoryManager
     Xml.AddField("action")
     Xml.AddField("serverId")
     Xml.AddNew()
-    Xml.ValNum("usrId") = CType(MeGlob.User, KeyNameType).Id
+    Xml.ValNum("usrId") = CType(MeGlob.Glob.User, KeyNameType).Id
     Xml.ValNum("action") = 9 'open SH Entry
     Xml.ValNum("serverId") = shEtyId
 
-    If MeGlob.Server.ExecuteProcess(ServerObject.Type.searchHistory, Xml.Source, result, False) Then
+    If MeGlob.Glob.Server.ExecuteProcess(ServerObject.Type.searchHistory, Xml.Source, result, False) Then
       Return result
     Else
       Return ""
@@ -821,12 +821,12 @@ Public Class SearchHistoryManager
     Xml.AddField("shId")
     Xml.AddField("shName")
     Xml.AddNew()
-    Xml.ValNum("usrId") = CType(MeGlob.User, KeyNameType).Id
+    Xml.ValNum("usrId") = CType(MeGlob.Glob.User, KeyNameType).Id
     Xml.ValNum("action") = 7 'rename Sh
     Xml.ValNum("shId") = shId
     Xml.ValStr("shName") = newName
 
-    Return MeGlob.Server.ExecuteProcess(ServerObject.Type.searchHistory, Xml.Source, result, False)
+    Return MeGlob.Glob.Server.ExecuteProcess(ServerObject.Type.searchHistory, Xml.Source, result, False)
   End Function
 
   Public Sub OpenSession(inId As Long)
@@ -837,7 +837,7 @@ Public Class SearchHistoryManager
     ' The session id and the patent selection are switched before attaching. Both then refer to
     ' the new session even if the attach call fails.
     ActSessionId = inId
-    MeGlob.PatentSelection.Init(ActSessionId)
+    MeGlob.Glob.PatentSelection.Init(ActSessionId)
     'Search history oeffnen
     'Search history aktualisieren
     Xml.AddTable("info")
@@ -845,10 +845,10 @@ Public Class SearchHistoryManager
     Xml.AddField("action")
     Xml.AddField("shId")
     Xml.AddNew()
-    Xml.ValNum("usrId") = CType(MeGlob.User, KeyNameType).Id
+    Xml.ValNum("usrId") = CType(MeGlob.Glob.User, KeyNameType).Id
     Xml.ValNum("action") = 5 'attach SH
     Xml.ValNum("shId") = inId
-    If MeGlob.Server.ExecuteProcess(ServerObject.Type.searchHistory, Xml.Source, result, False) Then
+    If MeGlob.Glob.Server.ExecuteProcess(ServerObject.Type.searchHistory, Xml.Source, result, False) Then
       AddSHEntriesFromXML(result)
     End If
     lst = GetSessionList()
@@ -864,10 +864,10 @@ Public Class SearchHistoryManager
     Xml.AddField("action")
     Xml.AddField("shName")
     Xml.AddNew()
-    Xml.ValNum("usrId") = CType(MeGlob.User, KeyNameType).Id
+    Xml.ValNum("usrId") = CType(MeGlob.Glob.User, KeyNameType).Id
     Xml.ValNum("action") = 3 'save SH
     Xml.ValStr("shName") = inName
-    MeGlob.Server.ExecuteProcess(ServerObject.Type.searchHistory, Xml.Source, result, False)
+    MeGlob.Glob.Server.ExecuteProcess(ServerObject.Type.searchHistory, Xml.Source, result, False)
     lst = GetSessionList()
   End Sub
 
@@ -878,15 +878,15 @@ Public Class SearchHistoryManager
 
     ActSessionId = -9
     'detach temporary sh => sh wird aus dem memory entfernt
-    MeGlob.PatentSelection.Clear()
-    If Not MeGlob.ResultList Is Nothing Then MeGlob.ResultList.ClearCheck()
+    MeGlob.Glob.PatentSelection.Clear()
+    If Not MeGlob.Glob.ResultList Is Nothing Then MeGlob.Glob.ResultList.ClearCheck()
     Xml.AddTable("info")
     Xml.AddField("usrId")
     Xml.AddField("action")
     Xml.AddNew()
-    Xml.ValNum("usrId") = CType(MeGlob.User, KeyNameType).Id
+    Xml.ValNum("usrId") = CType(MeGlob.Glob.User, KeyNameType).Id
     Xml.ValNum("action") = 2 'detach SH
-    MeGlob.Server.ExecuteProcess(ServerObject.Type.searchHistory, Xml.Source, result, False)
+    MeGlob.Glob.Server.ExecuteProcess(ServerObject.Type.searchHistory, Xml.Source, result, False)
     lst = GetSessionList()
   End Sub
   Public Function GetSessionList() As String
@@ -901,7 +901,7 @@ Public Class SearchHistoryManager
     Xml.AddField("action")
     Xml.AddField("INAVVSN")
     Xml.AddNew()
-    Xml.ValNum("usrId") = CType(MeGlob.User, KeyNameType).Id
+    Xml.ValNum("usrId") = CType(MeGlob.Glob.User, KeyNameType).Id
     Xml.ValNum("action") = 1 'get SH List
 
     If withSearchQuery Then
@@ -909,7 +909,7 @@ Public Class SearchHistoryManager
     Else
       Xml.ValNum("INAVVSN") = 600003
     End If
-    MeGlob.Server.ExecuteProcess(ServerObject.Type.searchHistory, Xml.Source, result, False)
+    MeGlob.Glob.Server.ExecuteProcess(ServerObject.Type.searchHistory, Xml.Source, result, False)
     ' Both lists are cleared before the reply is checked, so a reply that is not valid XML leaves
     ' SessionList and EntryList empty.
     SetSessionList(result)
@@ -926,10 +926,10 @@ Public Class SearchHistoryManager
     Xml.AddField("shId")
     Xml.AddField("action")
     Xml.AddNew()
-    Xml.ValNum("usrId") = CType(MeGlob.User, KeyNameType).Id
+    Xml.ValNum("usrId") = CType(MeGlob.Glob.User, KeyNameType).Id
     Xml.ValNum("action") = 4 'remove SH
     Xml.ValNum("shId") = id
-    MeGlob.Server.ExecuteProcess(ServerObject.Type.searchHistory, Xml.Source, result, False)
+    MeGlob.Glob.Server.ExecuteProcess(ServerObject.Type.searchHistory, Xml.Source, result, False)
     GetSessionList()
   End Sub
 
@@ -969,7 +969,7 @@ Public Class SearchHistoryManager
     Xml.AddField("action")
     Xml.AddField("serverId")
     Xml.AddNew()
-    Xml.ValNum("usrId") = CType(MeGlob.User, KeyNameType).Id
+    Xml.ValNum("usrId") = CType(MeGlob.Glob.User, KeyNameType).Id
     Xml.ValNum("action") = 10
     Xml.AddTable("shServerIds")
     Xml.AddField("id")
@@ -977,7 +977,7 @@ Public Class SearchHistoryManager
       Xml.AddNew()
       Xml.ValNum("id") = key
     Next
-    Return MeGlob.Server.ExecuteProcess(ServerObject.Type.searchHistory, Xml.Source, result, False)
+    Return MeGlob.Glob.Server.ExecuteProcess(ServerObject.Type.searchHistory, Xml.Source, result, False)
   End Function
 
   Public Sub SendSHEntryToServer(shEntry As SearchHistoryEntry, Optional isUpdate As Boolean = False)
@@ -992,12 +992,12 @@ Public Class SearchHistoryManager
     Xml.AddField("svrTabid")
     Xml.AddField("serverId")
     Xml.AddNew()
-    Xml.ValNum("usrId") = CType(MeGlob.User, KeyNameType).Id
+    Xml.ValNum("usrId") = CType(MeGlob.Glob.User, KeyNameType).Id
     Xml.ValNum("action") = act
     Xml.ValStr("shCond") = GetXMLFromSHEntry(shEntry)
     Xml.ValNum("svrTabid") = shEntry.svrTabId
     Xml.ValNum("serverId") = shEntry.serverId
-    MeGlob.Server.ExecuteProcess(ServerObject.Type.searchHistory, Xml.Source, result, False)
+    MeGlob.Glob.Server.ExecuteProcess(ServerObject.Type.searchHistory, Xml.Source, result, False)
     Xml.Source = result
     If Xml.IsValid Then
       If Xml.SetTable("Info") Then

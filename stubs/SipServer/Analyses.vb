@@ -78,12 +78,11 @@ Public Module Analyses
     End Function
 
     ''' <summary>
-    ''' SBOApplicantTerms: info{usrid} + atlist[atid]*. Answers ass[atid, auid, name, terms]* for the known
+    ''' SBOApplicantTerms (public data, for any caller): atlist[atid]*. Answers ass[atid, auid, name, terms]* for the known
     ''' name variants: the applicant they belong to and all its name variants joined with "; ".
     ''' </summary>
     <Proc(ServerObject.Type.SBOApplicantTerms)>
     Public Function Terms(r As Request) As String
-        r.User()
         Dim a As Answer = New Answer().Table("ass")
         For Each x In r.Rows("atlist")
             Dim t = Db.First("SELECT t.id atid, a.id auid, a.name, (SELECT group_concat(term, '; ') FROM assterm WHERE assid=a.id) terms FROM assterm t JOIN ass a ON a.id=t.assid WHERE t.id=?", x.Num("atid"))

@@ -27,14 +27,13 @@ Public Module DocumentData
     Private Const LINE_LEN As Integer = 78, PAGE_LINES As Integer = 56
 
     ''' <summary>
-    ''' SBODocPages: info{usrid, cc, docno, kd, page}; without kd the latest publication of that number.
+    ''' SBODocPages (published documents, for any caller): info{cc, docno, kd, page}; without kd the latest publication of that number.
     ''' page -1 answers doc{did, cc, docno, kd, pages, figure}; page n answers page{no, png} with the page
     ''' as a base64 PNG. Page 0 is the front page (bibliographic data and abstract, the figure page);
     ''' the claims and the description follow, PAGE_LINES lines of LINE_LEN characters a page.
     ''' </summary>
     <Proc(ServerObject.Type.SBODocPages)>
     Public Function Pages(r As Request) As String
-        r.User()
         Dim i = r.Item("info")
         Dim d = Db.First("SELECT d.id, m.cc, d.docno, d.kd, d.pubdat, m.appno, m.filed, f.title, f.abst, f.clm, f.dsc, " &
             "(SELECT group_concat(a.name, '; ') FROM famass y JOIN ass a ON a.id=y.assid WHERE y.famid=m.famid) ass, " &
