@@ -1,180 +1,100 @@
 Imports IxsaLix.Data.XML
+Imports IxsaLix.Exceptions
+Imports IxsaLix.Types
 Imports SipServerComm
 Imports Xunit
 
 ''' <summary>
-''' 007_SipServerComm and 003_ServerRequestManager against TestServer, which answers from the
-''' request it gets and keeps what is written to it.
+''' The jobs of 007_SipServerComm and 003_ServerRequestManager through their own classes, against the
+''' SipServer stand-in and its sample data (users see SipServerFixture).
 ''' </summary>
+<Collection("SipServer")>
 Public Class SipServerCommTests
-    Implements IClassFixture(Of TestServer)
 
-    Private Shared meStore As New Dictionary(Of String, String)
+    Private ReadOnly meSvr As New SimpleInterface()
 
-    Public Sub New(ByVal server As TestServer)
-        TestServer.Answer = AddressOf Answer
-        TestServer.Requests.Clear()
-        meStore.Clear()
-        Dim svr As New SimpleInterface()
-        svr.ShowErrorWindow = False
-    End Sub
-
-    ''' <summary>
-    ''' The server side: echoes the process, runs batches, lists a segment's members, and keeps
-    ''' options, member status and family comments per process and user.
-    ''' </summary>
-    Private Shared Function Answer(ByVal procNo As Long, ByVal xml As String, ByRef retId As Long) As String
-        Dim q As New Manager(xml)
-        Dim a As New Manager()
-        q.SetTable("info")
-        Dim usr As Long = q.ValNum("usrid")
-        Select Case CType(procNo, ServerObject.Type)
-            Case ServerObject.Type.Process_ExecuteRequests
-                q.SetTable("RequestList")
-                a.AddTable("ResponseList") : a.AddField("key") : a.AddField("retId") : a.AddField("response")
-                While Not q.EOF
-                    a.AddNew()
-                    a.ValNum("key") = q.ValNum("key")
-                    a.ValStr("response") = q.ValNum("id") & ":" & q.ValNum("procNo") & ":" & q.Value("xmlReq")
-                    q.MoveNext()
-                End While
-            Case ServerObject.Type.InGetPatLstFromSgt
-                Dim sgt As Long = q.ValNum("sgtid")
-                a.AddTable("Result")
-                For Each f As String In {"famId", "memId", "CC", "DocNo", "KD", "muTitle", "muFiled", "muVSN"}
-                    a.AddField(f)
-                Next
-                For Each m As Long In {sgt + 1, sgt + 1, sgt + 2}
-                    a.AddNew()
-                    a.ValNum("famId") = sgt : a.ValNum("memId") = m : a.ValStr("CC") = "EP" : a.ValStr("DocNo") = m.ToString : a.ValStr("KD") = "B1"
-                    a.ValStr("muTitle") = "Pump &amp; valve " & m : a.ValStr("muFiled") = "2019031" & (m - sgt) : a.ValStr("muVSN") = "20240102"
-                Next
-                a.AddTable("occurence") : a.AddField("memid") : a.AddField("txt")
-                a.AddNew() : a.ValNum("memid") = sgt + 2 : a.ValStr("txt") = "a <b>pump</b> here"
-                a.AddNew() : a.ValNum("memid") = sgt + 9 : a.ValStr("txt") = "not listed"
-            Case ServerObject.Type.SBOUserOptions, ServerObject.Type.SBONetworkOptions
-                q.SetTable("optionList")
-                a.AddTable("optionList") : a.AddField("name") : a.AddField("type") : a.AddField("value")
-                While Not q.EOF
-                    Dim key As String = procNo & "/" & usr & "/" & q.ValStr("name")
-                    If q.ValNum("type") > 0 Then
-                        meStore(key) = q.ValNum("type") & "|" & q.Value("value")
-                    ElseIf meStore.ContainsKey(key) Then
-                        a.AddNew() : a.ValStr("name") = q.ValStr("name")
-                        a.ValStr("type") = meStore(key).Split("|"c)(0) : a.ValStr("value") = meStore(key).Split("|"c)(1)
-                    End If
-                    q.MoveNext()
-                End While
-            Case ServerObject.Type.SBOMemStat
-                Dim action As Long = q.ValNum("action")
-                q.SetTable(If(action = 2, "statList", "memlist"))
-                a.AddTable("statList") : a.AddField("memid") : a.AddField("stat")
-                While Not q.EOF
-                    If action = 2 Then
-                        meStore("stat/" & q.ValNum("memid")) = q.ValNum("stat").ToString
-                    ElseIf meStore.ContainsKey("stat/" & q.ValNum("mid")) Then
-                        a.AddNew() : a.ValNum("memid") = q.ValNum("mid") : a.ValStr("stat") = meStore("stat/" & q.ValNum("mid"))
-                    End If
-                    q.MoveNext()
-                End While
-            Case ServerObject.Type.SBOFamComment
-                Dim famId As Long = q.ValNum("famid")
-                a.AddTable("famcmt") : a.AddField("famid") : a.AddField("cmt") : a.AddField("lmod") : a.AddField("lmodusrid") : a.AddField("lmodusrnme")
-                If q.SetTable("famcmt") Then
-                    While Not q.EOF
-                        meStore("cmt/" & q.ValNum("famid")) = usr & "|" & q.Value("cmt")
-                        q.MoveNext()
-                    End While
-                End If
-                If meStore.ContainsKey("cmt/" & famId) Then
-                    a.AddNew() : a.ValNum("famid") = famId : a.ValStr("cmt") = meStore("cmt/" & famId).Split("|"c)(1)
-                    a.ValStr("lmod") = "20240315120000" : a.ValStr("lmodusrid") = meStore("cmt/" & famId).Split("|"c)(0) : a.ValStr("lmodusrnme") = "user"
-                End If
-            Case ServerObject.Type.inDocComment
-                a.AddTable("DocCmtStatList") : a.AddField("id") : a.AddField("name") : a.AddField("val") : a.AddField("color")
-                For Each st As String In {"1|open|10|#FF0000", "2|done|20|#00FF00", "1|again|30|#0000FF"}
-                    a.AddNew() : a.ValStr("id") = st.Split("|"c)(0) : a.ValStr("name") = st.Split("|"c)(1) : a.ValStr("val") = st.Split("|"c)(2) : a.ValStr("color") = st.Split("|"c)(3)
-                Next
-                q.SetTable("doclst")
-                a.AddTable("DocCommentList") : a.AddField("memId") : a.AddField("statId")
-                While Not q.EOF
-                    a.AddNew() : a.ValNum("memId") = q.ValNum("docid") + 1000 : a.ValNum("statId") = q.ValNum("docid") Mod 2 + 1
-                    q.MoveNext()
-                End While
-            Case ServerObject.Type.SBOFullText
-                a.AddTable("fulltext")
-                For Each f As String In {"title", "titlelng", "abst", "abstlng", "clm", "clmlng", "dsc", "dsclng"}
-                    a.AddField(f)
-                Next
-                a.AddNew()
-                For Each f As String In {"title", "abst", "clm", "dsc"}
-                    a.ValStr(f) = f & " of " & q.ValNum("docid") : a.ValStr(f & "lng") = If(f = "clm", "de", "en")
-                Next
-            Case Else
-                If usr <= 0 Then
-                    retId = 5
-                    Return "unknown user " & usr
-                End If
-                a.AddTable("echo") : a.AddField("procno") : a.AddField("usrid") : a.AddNew()
-                a.ValNum("procno") = procNo : a.ValNum("usrid") = usr
-        End Select
-        Return a.Source
-    End Function
-
-    Private Shared Function Info(ByVal usrId As Long) As String
+    Private Shared Function Info(ByVal usrId As Long, ParamArray more() As Object) As String
         Dim x As New Manager()
-        x.AddTable("info") : x.AddField("usrid") : x.AddNew() : x.ValNum("usrid") = usrId
+        x.AddTable("info") : x.AddField("usrid")
+        For i As Integer = 0 To more.Length - 2 Step 2
+            x.AddField(more(i))
+        Next
+        x.AddNew() : x.ValNum("usrid") = usrId
+        For i As Integer = 0 To more.Length - 2 Step 2
+            x.ValStr(more(i)) = more(i + 1).ToString()
+        Next
         Return x.Source
-    End Function
-
-    Private Shared Function Sent(ByVal procNo As ServerObject.Type) As Integer
-        Return TestServer.Requests.FindAll(Function(r) r.Key = procNo).Count
     End Function
 
     <Fact>
     Public Sub SimpleInterfaceSendsRequestByProcessType()
-        Dim svr As New SimpleInterface()
         Dim res As String = ""
-        Dim retId As Long = 0
-        Assert.True(svr.ExecuteProcess(ServerObject.Type.UserAss, Info(42), res, retId))
-        Dim x As New Manager(res)
-        x.SetTable("echo")
-        Assert.Equal(CLng(ServerObject.Type.UserAss), x.ValNum("procno"))
-        Assert.Equal(42L, x.ValNum("usrid"))
-        Assert.Equal(Info(42), TestServer.Requests(0).Value)
+        Dim retId As Long = -1
+        Assert.True(meSvr.ExecuteProcess(ServerObject.Type.InGetAdminInfo, Info(50), res, retId))
+        Assert.Equal(0L, retId)
+        Assert.Equal("Research", Manager.GetValueFromTab(res, "inusrgrp", "grpTerm"))
         ' A refusal gives False with the server's return id and message.
-        Assert.False(svr.ExecuteProcess(ServerObject.Type.UserAss, Info(0), res, retId))
-        Assert.Equal(5L, retId)
-        Assert.Equal("unknown user 0", res)
+        Assert.False(meSvr.ExecuteProcess(ServerObject.Type.InGetAdminInfo, Info(99), res, retId))
+        Assert.NotEqual(0L, retId)
+        Assert.Equal("Unknown user.", res)
     End Sub
 
     <Fact>
     Public Sub ServerRequestManagerSendsBatchAndReturnsAnswersByKey()
         Dim batch As New ServerRequestManager.Itf()
-        batch.Init(42, New SimpleInterface())
-        batch.AddRequest(ServerObject.Type.InGetAdminInfo, "<a>1</a>", 70)
-        batch.AddRequest(ServerObject.Type.UserAss, "<b>2</b>", 30)
+        batch.Init(42, meSvr)
+        batch.AddRequest(ServerObject.Type.InGetAdminInfo, Info(50), 70)
+        batch.AddRequest(ServerObject.Type.networkLogo, Info(42, "action", 1, "treeid", 9), 30)
         Dim answers As Collection = Nothing
         Assert.True(batch.GetResponse(answers))
-        Assert.Equal(2, answers.Count)
-        Assert.Equal("1:" & CLng(ServerObject.Type.InGetAdminInfo) & ":<a>1</a>", CType(answers("70"), ServerRequestManager.ServerResponse).xml)
-        Assert.Equal("2:" & CLng(ServerObject.Type.UserAss) & ":<b>2</b>", CType(answers("30"), ServerRequestManager.ServerResponse).xml)
-        Assert.Equal(1, Sent(ServerObject.Type.Process_ExecuteRequests))
+        Dim a70 As ServerRequestManager.ServerResponse = answers("70"), a30 As ServerRequestManager.ServerResponse = answers("30")
+        Assert.Equal({0L, 1L}, {a70.retId, a30.retId})
+        Assert.Equal("Research", Manager.GetValueFromTab(a70.xml, "inusrgrp", "grpTerm"))
+        Assert.Equal("Unknown network 9.", a30.xml)
+    End Sub
+
+    <Fact>
+    Public Sub ChangePassword_AcceptedAndRefused()
+        Dim pw As New ServerPassword()
+        pw.Change("BJones", "secret43", "newsecret43")
+        Try
+            Assert.Equal("Wrong user name or password.", Assert.Throws(Of Exception)(Sub() pw.Change("bjones", "secret43", "another43")).Message)
+            Assert.Equal("The new password must have at least 6 characters.", Assert.Throws(Of Exception)(Sub() pw.Change("bjones", "newsecret43", "short")).Message)
+        Finally
+            pw.Change("bjones", "newsecret43", "secret43")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub UploadMembers_AndPageTheTableToItsEnd()
+        ' The unknown id 999 and the repeated 1011 are left out.
+        Dim rs As SipResultSet = New SipUploadMember(meSvr).GetServerTab(42, {1011, 1021, 999, 1031, 1011, 1041})
+        Assert.Equal(4L, rs.Count)
+        Dim loader As New SipResultSetLoader(meSvr)
+        Assert.Equal({1011L, 1021L, 1031L}, ServerResultParser.Parse(loader.LoadPatents(42, rs, 0, 3)).Keys)
+        Assert.Equal({1041L}, ServerResultParser.Parse(loader.LoadPatents(42, rs, 3, 3)).Keys)
+        Assert.Equal("all data's read", loader.LoadPatents(42, rs, 4, 3))
+        Assert.Equal(4, ServerResultParser.Parse(loader.Load(42, rs)).Count)
+        ' Another user's table is refused; a refused upload gives the placeholder set.
+        Assert.Empty(ServerResultParser.Parse(loader.Load(44, rs)))
+        Assert.Equal(-99L, New SipUploadMember(meSvr).GetServerTab(99, {1011}).Id)
     End Sub
 
     <Fact>
     Public Sub SearchAnswerIsParsedIntoPatentMembers()
-        Dim mems As Dictionary(Of Long, SipPatentMember) = New SipServerTreeAssign(New SimpleInterface()).GetSegmentPatents(42, 100000000)
-        Assert.Equal({100000001L, 100000002L}, mems.Keys.ToArray())
-        Dim m As SipPatentMember = mems(100000002)
-        ' The repeated row keeps the first and still counts for the rank.
-        Assert.Equal(3L, m.Rank)
-        Assert.Equal("EP 100000002 B1", m.FullName)
-        Assert.Equal("Pump & valve 100000002", m.Title)
-        Assert.Equal(New Date(2019, 3, 12), m.Filed)
-        Assert.Equal(New Date(2024, 1, 2), m.ServerVersion)
-        Assert.Equal("a pump here", m.Clipping)
-        Assert.Null(mems(100000001).Clipping)
+        Dim mems As Dictionary(Of Long, SipPatentMember) = ServerResultParser.Parse(New ExtendedInterface(42, meSvr).UploadMember({1021, 1011}))
+        Assert.Equal({1021L, 1011L}, mems.Keys)
+        Dim m As SipPatentMember = mems(1011)
+        Assert.Equal({2L, 1L}, {m.Rank, m.FamId})
+        Assert.Equal("DE 102011104231 B4", m.FullName)
+        Assert.Equal("Centrifugal pump with magnetic coupling", m.Title)
+        Assert.Equal("Nordtal Pumpen GmbH", m.Applicant)
+        Assert.Equal({New Date(2010, 6, 10), New Date(2016, 12, 15)}, {m.Filed, m.ServerVersion})
+        ' A repeated member keeps its first row and still counts for the rank; snippets become the clipping.
+        mems = ServerResultParser.Parse("<SipRoot SipVersion=""1""><Result TabVersion=""1""><Row><memId>7</memId><muTitle>A &amp;amp; B</muTitle></Row><Row><memId>7</memId></Row><Row><memId>8</memId></Row></Result>" &
+                                        "<occurence TabVersion=""1""><Row><memid>8</memid><txt>a &lt;b&gt;pump&lt;/b&gt;</txt></Row><Row><memid>9</memid><txt>x</txt></Row></occurence></SipRoot>")
+        Assert.Equal({"A & B", Nothing}, {mems(7).Title, mems(7).Clipping})
+        Assert.Equal({"3", "a pump"}, {mems(8).Rank.ToString(), mems(8).Clipping})
     End Sub
 
     <Theory>
@@ -209,77 +129,262 @@ Public Class SipServerCommTests
     End Sub
 
     <Fact>
-    Public Sub OptionsAndOptionListsAreKeptOnTheServer()
-        Dim opts As New ServerUserOptions(42, New SimpleInterface())
+    Public Sub SegmentTree_ReadAddMoveDelete()
+        Dim tree As New SipServerTreeSegment(meSvr)
+        Dim segs As Dictionary(Of Long, SipServerSegment) = tree.GetSegmentList(42)
+        Assert.Equal({"Pumps", "Centrifugal pumps"}, {segs(100000001).Name, segs(100000002).Name})
+        Assert.Equal({True, 4L}, {segs(100000006).IsMyFolder, segs(100000006).Pms})
+        Assert.True(segs(100000007).IsGarbageCollector)
+        ' A parent the user may not read comes as missing; other networks' segments not at all.
+        Assert.Equal(-1001L, segs(100000004).Pms)
+        Assert.False(segs.ContainsKey(100000010))
+        Assert.Equal(1024L, tree.GetSegmentList(45)(100000004).Pms)
+        Dim sgt As SipServerSegment = Nothing
+        Assert.True(tree.AddSegment(42, 100000002, "Magnetic drives", "d", "c", sgt))
+        Assert.Equal({"100000002", "Magnetic drives"}, {sgt.ParId.ToString(), sgt.Name})
+        Assert.True(tree.MoveSegment(42, sgt.Id, 100000003, "Magnetic drives 2", "", ""))
+        Dim moved As SipServerSegment = tree.GetSingleSegment(42, sgt.Id, False)
+        Assert.Equal({"100000003", "Magnetic drives 2"}, {moved.ParId.ToString(), moved.Name})
+        ' Refused: a top-level segment, a read-only parent, a segment below itself.
+        Assert.False(tree.AddSegment(42, 0, "top level", "", "", Nothing))
+        Assert.False(tree.AddSegment(42, 100000005, "read only", "", "", Nothing))
+        Assert.False(tree.MoveSegment(42, 100000001, sgt.Id, "Pumps", "", ""))
+        Assert.True(tree.DeleteServerSegemnt(42, sgt.Id))
+        Assert.False(tree.GetSegmentList(42).ContainsKey(sgt.Id))
+    End Sub
+
+    <Fact>
+    Public Sub AssignAndRemoveFamilies()
+        Dim asg As New SipServerTreeAssign(meSvr)
+        Assert.True(asg.AssignMemIds(42, New Long(,) {{100000002, 1201}, {100000002, 1202}}))
+        Assert.Equal({1011L, 1181L, 1201L, 1202L}, asg.GetSegmentPatents(42, 100000002).Keys)
+        Assert.True(asg.DeAssignMemIds(42, 100000002, {20}))
+        Assert.Equal({1011L, 1181L}, asg.GetSegmentPatents(42, 100000002).Keys)
+        ' No assign right on 100000005, no read right on 100000004.
+        Assert.False(asg.AssignMemIds(42, New Long(,) {{100000005, 1201}}))
+        Assert.Empty(asg.GetSegmentPatents(42, 100000004))
+    End Sub
+
+    <Fact>
+    Public Sub SegmentUsersFiltersAndNotification()
+        Dim detail As New ServerSegmentDetail(meSvr)
+        Dim tree As New SipServerTreeSegment(meSvr)
+        Dim filters As Hashtable = Nothing
+        Dim flt As Long = 0
+        Dim users As User() = detail.GetAllUsrAndFilter(42, "secret42", 100000003, filters, flt)
+        Assert.Equal({42L, 43L, 44L, 45L}, users.Select(Function(u) u.Id))
+        Assert.Equal({False, True, True}, {users(0).FamObsActive, users(1).FamObsActive, users(1).FamObsMailActive})
+        Assert.Equal({"Granted only", "Europe", "none"}, {filters(1), filters(2), filters(-1)})
+        Assert.Equal(1L, flt)
+        ' The standard filter (write right), then back.
+        Assert.True(tree.SetSegmentDetails(100000003, 42, False, False, True, False, False, False, "", "", "", 2, 0, 42))
+        detail.GetAllUsrAndFilter(42, "", 100000003, Nothing, flt)
+        Assert.Equal(2L, flt)
+        Assert.True(tree.SetSegmentDetails(100000003, 42, False, False, True, False, False, False, "", "", "", 1, 0, 42))
+        ' Observing a read-only segment with mail, and stopping; its title can't be changed.
+        Assert.True(tree.SetSegmentDetails(100000005, 42, False, False, False, False, True, True, "Batteries", "", "Cells, housings, management", 0, 0, 42))
+        Assert.True(detail.GetAllUsrAndFilter(42, "", 100000005, Nothing, flt).First(Function(u) u.Id = 42).FamObsMailActive)
+        Dim err As String = ""
+        Assert.False(tree.SetSegmentDetails(100000005, 42, False, True, False, False, False, False, "Cells", "", "", 0, 0, 42, err))
+        Assert.Equal("No permission to change segment 100000005.", err)
+        Assert.True(tree.SetSegmentDetails(100000005, 42, True, False, False, False, False, False, "", "", "", 0, 0, 42))
+        Assert.False(detail.GetAllUsrAndFilter(42, "", 100000005, Nothing, flt).First(Function(u) u.Id = 42).FamObsActive)
+        ' E-mail notification
+        Dim enabled As Boolean = False
+        tree.SetSegmentNotify(43, 100000003, True, NotifyInterval.Month)
+        Assert.Equal(NotifyInterval.Month, tree.GetSegmentNotify(43, 100000003, enabled))
+        Assert.True(enabled)
+        Assert.Equal(NotifyInterval.NotSet, tree.GetSegmentNotify(44, 100000003, enabled))
+        Assert.False(enabled)
+    End Sub
+
+    <Fact>
+    Public Sub NetworkGroupsAndLogo()
+        Dim groups As NetworkGroupList = New SipNetworkGroup(meSvr).GetGroupList(42)
+        Assert.Equal({"Engineering", "Patent department"}, groups.Values.Select(Function(g) g.Name))
+        Assert.Equal({44L, 45L}, groups(2).UserList.Keys)
+        Assert.Equal({3L}, New SipNetworkGroup(meSvr).GetGroupList(50).Keys)
+        ' The logo of the user's network is stored beside the program; network 2 has none.
+        Dim file As String = IO.Path.Combine(Application.StartupPath, "logo.png")
+        Try
+            SipNetworkLogo.Logo.Init(New User(42, "asmith") With {.TreeId = 1})
+            Using img As Image = Image.FromFile(file)
+                Assert.Equal(8, img.Width)
+            End Using
+            SipNetworkLogo.Logo.Init(New User(50, "enovak") With {.TreeId = 2})
+            Assert.False(IO.File.Exists(file))
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DocumentLinks_CreateReadUpdateDelete()
+        Dim ed As New DocumentLinkEditor(meSvr, 43)
+        Dim lnk As DocumentLink = ed.CreateDocumentLink(10211, "Datasheet", "https://example.org/d.pdf")
+        Assert.Equal({"Datasheet"}, ed.GetDocumentLinks(10211).Select(Function(l) l.Title))
+        Assert.Equal("DE 102012108462 A1", lnk.GetCCDocnoKD())
+        Assert.Equal("bjones", lnk.GetCreatorUser().UserName)
+        lnk.Title = "Datasheet v2"
+        lnk.Link = "https://example.org/d2.pdf"
+        lnk.Update()
+        Assert.Contains(ed.GetDocumentLinks(), Function(l) l.LinkId = lnk.LinkId AndAlso l.Title = "Datasheet v2" AndAlso l.Link = "https://example.org/d2.pdf")
+        lnk.Delete()
+        Assert.True(lnk.IsDeleted)
+        Assert.Empty(ed.GetDocumentLinks(10211))
+        ' The server refuses a link on an unknown document.
+        Assert.Throws(Of Exception)(Function() ed.CreateDocumentLink(99, "x", "https://example.org"))
+    End Sub
+
+    <Fact>
+    Public Sub Options_ReadAndWritten()
+        Dim opts As New ServerUserOptions(42, meSvr)
+        Assert.Equal(1525, opts.ValNum("OverallViewShowSetting"))
+        Assert.True(opts("DownAreaMarkSrchWords"))
         Dim lst As New ServerOptionList(opts, "ColumnWidthList")
         lst.AddOption(3, 120)
         lst.AddOption(5, 80)
         lst.AddOption(3, 90)
         opts.Upload()
-        Assert.Same(opts, ServerUserOptions.UserOptions)
-        Dim read() As ServerOptionList.SvrOpt = New ServerOptionList(New ServerUserOptions(42, New SimpleInterface()), "ColumnWidthList").GetOptionList()
-        Assert.Equal({"5:80", "3:90"}, Array.ConvertAll(read, Function(o) o.Val1 & ":" & o.Val2))
-        ' Network options live in their own store.
-        Assert.Equal("", New ServerNetworkOptions(42, New SimpleInterface()).ValStr("ColumnWidthList"))
-        Assert.Equal("", opts.InternServerOption)
+        Dim read As New ServerUserOptions(42, meSvr)
+        read.InitOptions({"ColumnWidthList", "NoSuchOption"})
+        Assert.Equal({"5:80", "3:90"}, New ServerOptionList(read, "ColumnWidthList").GetOptionList().Select(Function(o) o.Val1 & ":" & o.Val2))
+        Assert.Equal(0, read.ValNum("NoSuchOption"))
+        read.InitAllOptions()
+        Assert.Equal("https://register.example/{LG}/{memid}", read.ValStr("g_lnk_legstatinfo"))
+        ' Other users and the network keep their own options.
+        Assert.Equal("", New ServerUserOptions(43, meSvr).ValStr("ColumnWidthList"))
+        Assert.Equal("", New ServerNetworkOptions(42, meSvr).ValStr("ColumnWidthList"))
+    End Sub
+
+    <Fact>
+    Public Sub ApplicantGroups_CreateFillRenameDelete()
+        Dim ua As New UserAss(meSvr, 43)
+        Assert.Contains(ua.GetAll(), Function(g) g.ID = 1 AndAlso g.IsPublic AndAlso g.Name = "Competitors")
+        Dim agid As Long = ua.CreateNew("Rivals", 0, New List(Of Long) From {3})
+        ua.AddAtToGrp(agid, {8L})
+        Dim grp As UserAss.UserAssGroup = ua.GetAll().Single(Function(g) g.ID = agid)
+        Assert.Equal({"Rivals", "False"}, {grp.Name, grp.IsPublic.ToString()})
+        Assert.Equal({"Kestrel Energy AG", "HANAMI SEIKI KK"}, grp.GetAss().Select(Function(a) a.a))
+        ua.RemoveAtFromGrp(agid, {8L})
+        Assert.Equal({3L}, ua.GetDetails(agid).Select(Function(a) a.AuId))
+        ua.RenameGroup(agid, "Main rivals", 1)
+        Dim other As New UserAss(meSvr, 42)
+        Assert.Contains(other.GetAll(), Function(g) g.ID = agid AndAlso g.IsPublic AndAlso g.Name = "Main rivals")
+        Assert.Throws(Of SipInvalidDataException)(Sub() other.DeleteAssGroup(agid))
+        ua.DeleteAssGroup(agid)
+        Assert.DoesNotContain(ua.GetAll(), Function(g) g.ID = agid)
+    End Sub
+
+    <Fact>
+    Public Sub AdditionalFields_ListSetGetSearch()
+        Dim af As New InAdditionalField(meSvr)
+        Dim msg As String = ""
+        Assert.Equal({"Internal reference", "Product line"}, af.GetFieldList(42).ToStringArray())
+        Assert.True(af.SetFieldValue(42, 10311, 1, "REF-0042", msg))
+        Dim flds As AdditionalFieldList = Nothing
+        Dim vals As AdditionalFieldDataList = af.GetFieldData(42, {1031L}, True, flds)
+        Assert.Equal(2, flds.Count)
+        Assert.Equal({"1|REF-0042|10311|1031|asmith"}, vals.Select(Function(v) String.Join("|", v.FldId, v.Value, v.DocId, v.MemId, v.LModUser.Name)))
+        Assert.Contains("REF-0042", af.GetFldDistinctVal(42)(1))
+        Assert.Equal("1031", Manager.GetValueFromTab(af.ExecuteAddFldSearch("<col val=""addfldpub""><val val=""ref-0042"" /></col>", 42), "memids", "mid"))
+        Assert.Equal("Internal reference;Product line§||||§10311;x;""REF-0042"";""""" & vbLf, af.AppendAddFldToCSV("10311;x" & vbLf, ";", 42))
+        Assert.True(af.SetFieldValue(42, 10311, 1, "", msg))
+        Assert.Empty(af.GetFieldData(42, {10311L}, False))
+        ' A field of another network is refused with the server's message.
+        Assert.False(af.SetFieldValue(42, 10311, 3, "x", msg))
+        Assert.Equal("Unknown field 3.", msg)
+    End Sub
+
+    ''' <summary>
+    ''' InEval2 takes its server and user from the caller's side (protected members of ServerCommClass).
+    ''' </summary>
+    Private Class Evaluations
+        Inherits InEval2
+        Public Sub New(ByVal svr As SimpleInterface, ByVal usrId As Long)
+            m_svr = svr
+            m_userId = usrId
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub Evaluations_CreateEditAssignDelete()
+        Dim ev As New Evaluations(meSvr, 43)
+        Dim tech As InEval2.EvalGroup = ev.GetEvalGroupsComplete().First(Function(g) g.Id = 1)
+        Assert.Equal({"Relevance", "Infringement risk"}, tech.GetEvals().Select(Function(e) e.Name))
+        Assert.Equal({"high", "medium", "low"}, tech.GetEvals()(0).GetValues().Select(Function(v) v.Name))
+        Assert.Equal(1L, tech.Pms)
+        Dim grp As InEval2.EvalGroup = ev.CreateEvalGroup("Valves", "")
+        Dim eval As InEval2.Eval = ev.CreateEval("Quality", "", True)
+        ev.CreateEvalvalue(eval.ID, "good", "")
+        grp.AssignEval(eval)
+        grp.Name = "Valves 2"
+        grp.Update()
+        eval.Name = "Quality 2"
+        eval.Update()
+        Dim mine As InEval2.EvalGroup = ev.GetEvalGroupsComplete().Single(Function(g) g.Id = grp.Id)
+        Assert.Equal({"Valves 2", "15"}, {mine.Name, mine.Pms.ToString()})
+        Assert.Equal({"Quality 2"}, mine.GetEvals().Select(Function(e) e.Name))
+        Assert.Equal({"good"}, mine.GetEvals()(0).GetValues().Select(Function(v) v.Name))
+        ' Only the creator may change a group.
+        Assert.Throws(Of SipInvalidDataException)(Sub() tech.Delete())
+        eval.Delete()
+        grp.Delete()
+        Assert.DoesNotContain(ev.GetEvalGroups(), Function(g) g.Name = "Valves 2")
+        Assert.DoesNotContain(ev.GetEvals(), Function(e) e.Name = "Quality 2")
     End Sub
 
     <Fact>
     Public Sub ReadStatusIsUploadedAndDownloaded()
-        Dim svr As New SimpleInterface()
-        Dim stat As New ServerMemStat(42, svr)
-        stat(11) += 8
-        stat.Add(12, 16, True)
-        stat.Subtract(11, 4)
+        Dim stat As New ServerMemStat(43, meSvr)
+        stat(1021) = 8
+        stat.Add(1011, 16, True)
         stat.Upload()
-        stat.Upload()
-        Assert.Equal(1, Sent(ServerObject.Type.SBOMemStat))
-        Dim other As New ServerMemStat(42, svr)
-        other.Download(New Long() {11, 12})
-        Assert.Equal(8L, other(11))
-        Assert.False(other.ContainsKey(12))
-        other.Subtract(11, 8)
-        Assert.Equal(0L, other(11))
+        Dim other As New ServerMemStat(43, meSvr)
+        other.Download({1021, 1011})
+        Assert.Equal(8L, other(1021))
+        Assert.False(other.ContainsKey(1011))
     End Sub
 
     <Fact>
     Public Sub FamilyCommentIsUploadedAndReadBackAsHistory()
-        Dim svr As New SimpleInterface()
-        Dim cmt As New ServerFamCmtList(42, svr)
-        cmt(11) = "check claims"
-        cmt.SetFamMemId(11, 7)
+        Dim cmt As New ServerFamCmtList(43, meSvr)
+        cmt(1012) = "Check claim 3."
         cmt.Upload()
-        Assert.Equal("", cmt(11))
-        Dim hist As FamCommentList = New ExtendedInterface(42, svr).GetCommentHistory(11, 7, 42)
-        Assert.Equal(1, hist.Count)
-        Assert.Equal("check claims", hist(0).Comment)
-        Assert.Equal(7L, hist(0).FamId)
-        Assert.Equal(42L, hist(0).LastModUser.Id)
-        Assert.Equal(New Date(2024, 3, 15, 12, 0, 0), hist(0).LastModified)
+        Assert.Equal("", cmt(1012))
+        Dim hist As FamCommentList = New ExtendedInterface(43, meSvr).GetCommentHistory(1011, 1, 43)
+        Assert.Equal({"Check claim 3.", "Close to our MC100 series."}, hist.Select(Function(c) c.Comment).Take(2))
+        Assert.Equal({"bjones", "ckaya", "ckaya"}, {hist(0).LastModUser.Name, hist(0).CreationUser.Name, hist(1).LastModUser.Name})
+        Assert.Equal(New Date(2023, 4, 12, 14, 20, 0), hist(1).LastModified)
+        Assert.Empty(New ExtendedInterface(50, meSvr).GetCommentHistory(1011, 1, 50))
     End Sub
 
     <Fact>
-    Public Sub DocumentCommentStatusesComeFromTheServer()
-        Dim cmt As New ServerDocComment(New SimpleInterface())
-        Dim x As New Manager(cmt.GetCmtStatForResultList(New Long() {5, 6}, 42))
-        Dim lst As DocCmtStatusList = ServerDocComment.CreateCmtStatusListFromXML(x)
+    Public Sub DocumentCommentStatusesAreReadFromTheAnswer()
+        Dim x As New Manager()
+        x.AddTable("DocCmtStatList") : x.AddField("id") : x.AddField("name") : x.AddField("val") : x.AddField("color")
+        For Each st As String In {"1|open|10|#FF0000", "2|done|20|#00FF00", "1|again|30|#0000FF"}
+            Dim v() As String = st.Split("|"c)
+            x.AddNew() : x.ValStr("id") = v(0) : x.ValStr("name") = v(1) : x.ValStr("val") = v(2) : x.ValStr("color") = v(3)
+        Next
+        Dim lst As DocCmtStatusList = ServerDocComment.CreateCmtStatusListFromXML(New Manager(x.Source))
         ' A repeated status id keeps the first row.
         Assert.Equal({1L, 2L}, lst.Keys.ToArray())
         Assert.Equal(10L, lst(1).Value)
         Assert.True(lst(2).IconOK)
         Assert.Equal(Color.FromArgb(0, 255, 0).ToArgb, CType(lst(2).Icon, Bitmap).GetPixel(8, 8).ToArgb)
         Assert.False(New DocCmtStatus(-99, "", Long.MinValue, Color.Black).IconOK)
-        x.SetTable("DocCommentList")
-        Assert.Equal(1005L, x.ValNum("memId"))
-        Assert.Equal(2L, x.ValNum("statId"))
     End Sub
 
     <Fact>
     Public Sub FullTextLoaderReadsTheTextsOfADocument()
         Dim ft As New FullTextLoader()
+        ft.LoadFulltext(10111)
+        Assert.Equal({"Centrifugal pump with magnetic coupling", "en"}, {ft.Title, ft.TitleLng})
+        Assert.StartsWith("1. A centrifugal pump", ft.Claim)
+        Assert.StartsWith("Shaft seals", ft.Description)
+        ft.LoadFulltext(99)
         Assert.Equal("", ft.Title)
-        ft.LoadFulltext(5)
-        Assert.Equal({"title of 5", "en", "abst of 5", "clm of 5", "de", "dsc of 5"}, {ft.Title, ft.TitleLng, ft.Abstract, ft.Claim, ft.ClaimLng, ft.Description})
     End Sub
 
 End Class

@@ -5,20 +5,22 @@ Imports Xunit
 
 ''' <summary>
 ''' Opens a service on 127.0.0.1 at a free port and writes that address into config.ini in the
-''' program folder, where WcfClient reads it.
+''' program folder, where WcfClient reads it; the client's shared proxy is made anew for it and, at
+''' the end, for the server config.ini named before (the SipServer stand-in).
 ''' </summary>
 Public Class WcfHostFixture
     Implements IDisposable
 
     Public ReadOnly Host As ServiceHost
+    Private ReadOnly meCfg As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "config.ini")
+    Private ReadOnly meOldCfg As String = If(File.Exists(meCfg), File.ReadAllText(meCfg), Nothing)
 
     Public Sub New()
         Dim l As New Sockets.TcpListener(IPAddress.Loopback, 0)
         l.Start()
         Dim port As Integer = CType(l.LocalEndpoint, IPEndPoint).Port
         l.Stop()
-        File.WriteAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "config.ini"),
-                          "[Client]" & vbLf & "Hostname=127.0.0.1" & vbLf & "WcfPort=" & port & vbLf)
+        File.WriteAllText(meCfg, "[Client]" & vbLf & "Hostname=127.0.0.1" & vbLf & "WcfPort=" & port & vbLf)
         ' The binding WcfManager.CreateProxyObject uses.
         Dim b As New WSHttpBinding
         b.TransactionFlow = False
@@ -40,6 +42,7 @@ Public Class WcfHostFixture
                 Threading.Thread.Sleep(100)
             End Try
         Loop
+        Call New WcfClient.WcfManager().GetProxyObj(True)
     End Sub
 
     Private Shared Sub OnOtherThread(ByVal a As Threading.ThreadStart)
@@ -50,6 +53,8 @@ Public Class WcfHostFixture
 
     Public Sub Dispose() Implements IDisposable.Dispose
         OnOtherThread(AddressOf Host.Close)
+        If meOldCfg IsNot Nothing Then File.WriteAllText(meCfg, meOldCfg)
+        Call New WcfClient.WcfManager().GetProxyObj(True)
     End Sub
 End Class
 

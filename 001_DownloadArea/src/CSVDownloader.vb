@@ -106,7 +106,7 @@ Public Class CSVDownloader
     End Function
 
     Private Function GetHeadLine(ByVal addFldHeader As String) As String
-        Return """" & MeGlob.Glob.GetTxt(1022) & """" & Separator & """" & MeGlob.Glob.GetTxt(73) & """" & Separator & """" & MeGlob.Glob.GetTxt(71) & """" & Separator & """" & MeGlob.Glob.GetTxt(120) & """" & Separator & """" & MeGlob.Glob.GetTxt(828) & """" & Separator & addFldHeader & """Link"""
+        Return """" & MeGlob.Glob.LanguageManager.GetTxt(1022) & """" & Separator & """" & MeGlob.Glob.LanguageManager.GetTxt(73) & """" & Separator & """" & MeGlob.Glob.LanguageManager.GetTxt(71) & """" & Separator & """" & MeGlob.Glob.LanguageManager.GetTxt(120) & """" & Separator & """" & MeGlob.Glob.LanguageManager.GetTxt(828) & """" & Separator & addFldHeader & """Link"""
     End Function
 
     ''' <summary>

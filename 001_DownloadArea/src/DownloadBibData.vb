@@ -208,7 +208,7 @@ hell:
             While lstRst.ReadNext()
 
                 ' Quotes in the entity name are doubled to keep the SQL literal intact.
-                If GetRecordset(db, "Select * from Attribute where entity='" & lstRst.ValStr("Entity").Replace("'", "''") & "'", rst) Then
+                If Methods.GetRecordset(db, "Select * from Attribute where entity='" & lstRst.ValStr("Entity").Replace("'", "''") & "'", rst) Then
                     ' Each entity gets its own table of attribute names, named after the
                     ' entity.
                     x.AddTable(lstRst.ValStr("Entity"))
@@ -270,7 +270,7 @@ hell:
         Dim sVal As String = ""
         Dim lVal As Long = 0
 
-        sVal = InitPar("maxBibDwnldCnt", True)
+        sVal = Methods.InitPar("maxBibDwnldCnt", True)
         If IsNumeric(sVal) Then
             lVal = CLng(sVal)
         Else

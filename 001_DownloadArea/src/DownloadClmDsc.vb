@@ -57,7 +57,7 @@ Public Class DownloadClmDsc
                 If nextDoc > docLst.Length Then nextDoc = docLst.Length
 
                 stepStr = "Loading fulltext " & actPos.ToString & "/" & maxSteps.ToString
-                RaiseEvent Progress(stepStr, CInt(actPos), CInt(maxSteps), DownloadProgressDialog.ActionType.ND)
+                RaiseEvent Progress(stepStr, CInt(actPos), CInt(maxSteps), DownloadProgressDialog.ActionType.IN_PROGRESS)
                 ' The result of a batch is not checked, so the loop goes on to the next batch
                 ' either way; an exception ends the whole download instead.
                 DwnldClmDsc(docLst, firstDoc, nextDoc, stepStr, ldAbst, ldClm, ldDsc, True, ccFltStr)

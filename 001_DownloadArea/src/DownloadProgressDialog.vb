@@ -13,6 +13,7 @@ Public Class DownloadProgressDialog
     ''' 0 means an ordinary progress step.
     ''' </summary>
     Public Enum ActionType
+        IN_PROGRESS = 0
         SUCCESS = &H1
         SHOW_BALANCE = &H2
         FILE_LOADED = &H4

@@ -12,7 +12,7 @@ Partial Public Class FormAnalyse
     Private Sub imgAppYear_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles imgAppYear.Click
         ' Each form creates its own instance once and reuses it for later clicks.
         If grpclAnalyse Is Nothing Then
-            grpclAnalyse = New Itf(Me)
+            grpclAnalyse = New SIPGraphicalAnalyse.Itf(Me)
         End If
 
         ' The shared slot is filled only if empty. If another form already set it, the chart
@@ -53,7 +53,7 @@ Partial Public Class FormAnalyse
 #Region "TopEvAnalyse"
     Private Sub imgTopEv_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles imgTopEv.Click
         If grpclAnalyse Is Nothing Then
-            grpclAnalyse = New Itf(Me)
+            grpclAnalyse = New SIPGraphicalAnalyse.Itf(Me)
         End If
 
         If Glob.grphcAnalyse Is Nothing Then
@@ -86,7 +86,7 @@ Partial Public Class FormAnalyse
 
     Private Sub imgTopEvPerYear_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles imgTopEvPerYear.Click
         If grpclAnalyse Is Nothing Then
-            grpclAnalyse = New Itf(Me)
+            grpclAnalyse = New SIPGraphicalAnalyse.Itf(Me)
         End If
 
         If Glob.grphcAnalyse Is Nothing Then
@@ -122,7 +122,7 @@ Partial Public Class FormAnalyse
 
     Private Sub imgTopRs_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles imgTopRs.Click
         If grpclAnalyse Is Nothing Then
-            grpclAnalyse = New Itf(Me)
+            grpclAnalyse = New SIPGraphicalAnalyse.Itf(Me)
         End If
 
         If Glob.grphcAnalyse Is Nothing Then

@@ -77,14 +77,14 @@ Partial Public Class FormMainOverView
         ShowMainView(False)
     End Sub
 
-    Public Overloads Function ShowDialog(ByVal showType As OverViewShowType) As Boolean
+    Public Overloads Function ShowDialog(ByVal showType As GlobalDeclarations.OverViewShowType) As Boolean
         ' The show type takes effect only when memberToUpload was set first; otherwise this is a
         ' plain ShowDialog.
         If Not Me.memberToUpload Is Nothing Then
-            If showType = OverViewShowType.uploadMember Then
+            If showType = GlobalDeclarations.OverViewShowType.uploadMember Then
                 Me.doUpload = True
                 Me.noSHEntrySelect = True
-            ElseIf showType = OverViewShowType.citationSearch Then
+            ElseIf showType = GlobalDeclarations.OverViewShowType.citationSearch Then
                 Me.doUpload = True
                 Me.showCitationForm = True
                 Me.noSHEntrySelect = True
@@ -585,6 +585,14 @@ Partial Public Class FormMainOverView
 
     Private Sub DoDownload()
         InitDownloadPage()
+    End Sub
+
+    ''' <summary>
+    ''' Opens the download page over the result list: the first choice is the checked rows of the
+    ''' list, the second the patent list.
+    ''' </summary>
+    Private Sub InitDownloadPage()
+        MeGlob.Glob.DownloadProgress.DownloadPatents(GetResultListCheckedMember(), GetSelectionMember())
     End Sub
 
     Private Sub DeselectPatents(ByVal act As Integer)

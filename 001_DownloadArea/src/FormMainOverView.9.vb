@@ -4,7 +4,7 @@ Imports SipSimpleSearch
 Imports System.Runtime.InteropServices
 Imports System.IO
 
-Imports MeGlob = DownloadArea.CGlobal
+Imports MeGlob = DownloadArea.MeGlob
 Imports SipResultList.ResultListViewOptions
 
 Imports IxsaLix

@@ -9,7 +9,6 @@ Imports System.Xml
 Imports System.Drawing.Drawing2D
 Imports System.Drawing.Imaging
 Imports IxsaLix.Handlers
-Imports Interop.DAO
 Imports System.Threading
 Imports SyntaxHighlighting
 Imports SipServerTree
@@ -471,6 +470,66 @@ Partial Public Class FormMainOverView
 
         Me.SetLicenseSettings()
 
+    End Sub
+
+    ''' <summary>
+    ''' The first Load builds the window: result list, menus, licence settings, texts, start page,
+    ''' view checks and columns; only then do the filters work (initDone). Every Load then carries
+    ''' out what ShowDialog was asked for: the host's members are loaded without a history entry
+    ''' and, for a citation search, the citation dialog opens on them. Otherwise the start page
+    ''' shows unless the user switched it off.
+    ''' </summary>
+    Private Sub Me_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        isOk = False
+        If Not guiInitDone Then
+            ctrlDwnldLst.Init()
+            InitForm()
+            Glob.LanguageManager.SetLanguage(Me)
+            Glob.StartPage = New DownloadAreaStartPage(mainBigImageList)
+            AddHandler Glob.StartPage.HideDone, AddressOf StartPage_HideDone
+            SetViewChecks()
+            InitColumnOptions()
+            AddKeyCombination(New IxsaLix.Forms.SipFormKeyInput.KeyCombination(Keys.Alt, Keys.E))
+            AddKeyCombination(New IxsaLix.Forms.SipFormKeyInput.KeyCombination(Keys.Alt, Keys.Q))
+            guiInitDone = True
+            initDone = True
+        End If
+
+        If doUpload Then
+            doUpload = False
+            Glob.Search.UploadMember(memberToUpload, noSHEntrySelect)
+            If showCitationForm Then Glob.Search.OpenCitationDialog(Nothing, True, lclSearchActive, citationWithFam)
+        ElseIf Not Glob.Options.DontShowStartPageOnStart Then
+            ShowMainView(True)
+        End If
+        showCitationForm = False
+        noSHEntrySelect = False
+    End Sub
+
+    ''' <summary>
+    ''' Closing is refused while the window is disabled (SetCloseEnabled). Otherwise the child
+    ''' windows are hidden and the dialog ends with isOk True.
+    ''' </summary>
+    Private Sub Me_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+        If Not meMayClose Then
+            e.Cancel = True
+            Return
+        End If
+        HideChildForms()
+        isOk = True
+    End Sub
+
+    ''' <summary>
+    ''' Alt+Q and Alt+E step to the previous and the next patent, here and in the windows that
+    ''' forward their keys (search history, segment trees).
+    ''' </summary>
+    Private Sub Me_KeyCombinataionPressed(ByVal k As IxsaLix.Forms.SipFormKeyInput.KeyCombination) Handles Me.KeyCombinataionPressed
+        If k.Modifier <> Keys.Alt Then Return
+        If k.Key = Keys.Q Then
+            Glob.Search.SelectPrevPatent()
+        ElseIf k.Key = Keys.E Then
+            Glob.Search.SelectNextPatent()
+        End If
     End Sub
 
     Private Sub InitOther()

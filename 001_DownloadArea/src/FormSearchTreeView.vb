@@ -22,7 +22,7 @@ Public Class FormSearchTreeView
     ''' </summary>
     Public Event ResultSelected(searchResult As String, treeSearchReady As Boolean, srchWords As String)
     Public LastSObj As IxsaLix.Types.Search.Object = Nothing
-    Private searchThread As Threading.Thread
+    Private searchThread As System.Threading.Thread
     ''' <summary>
     ''' Cleared when the user clicks a node, so a finishing run does not override the user's choice.
     ''' Reset by each RunSearch.
@@ -152,7 +152,7 @@ Public Class FormSearchTreeView
     ''' <summary>
     ''' ByRef so that the caller's field receives the new thread.
     ''' </summary>
-    Private Sub SetThread(ByRef inThread As Threading.Thread, methodToRun As Threading.ParameterizedThreadStart)
+    Private Sub SetThread(ByRef inThread As System.Threading.Thread, methodToRun As System.Threading.ParameterizedThreadStart)
         If inThread IsNot Nothing Then
             If inThread.IsAlive Then
                 inThread.Abort()
@@ -160,7 +160,7 @@ Public Class FormSearchTreeView
             inThread = Nothing
         End If
 
-        inThread = New Threading.Thread(methodToRun)
+        inThread = New System.Threading.Thread(methodToRun)
     End Sub
 
     ''' <summary>

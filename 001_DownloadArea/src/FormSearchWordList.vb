@@ -83,7 +83,7 @@ Public Class FormSearchWordList
     End Sub
     Private Sub optLimit_ValueChanged(ByVal sender As Object, ByVal newVal As Long) Handles optLimit.ValueChanged
         If initDone Then
-            Glob.Options.OptionVal("SearchWordListLimit") = newVal
+            Glob.Options.OptionInt("SearchWordListLimit") = newVal
         End If
     End Sub
     Private Sub SetLimitEnabled(ByVal val As Boolean)

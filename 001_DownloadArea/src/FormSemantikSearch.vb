@@ -155,7 +155,7 @@ Public Class FormSemantikSearch
                 ' The selection runs from errLine to errPos, so 4 and 9 select five characters.
                 ctrlPhrase.Selection.Length = errPos - errLine
                 ctrlPhrase.Focus()
-                MsgBox(MeGlob.Glob.Translator(2396) & " (" & """ ... " & opString & " ... "")")
+                MsgBox(MeGlob.Glob(2396) & " (" & """ ... " & opString & " ... "")")
             End If
         Else
             ctrlPhrase.Selection.Start = retVar

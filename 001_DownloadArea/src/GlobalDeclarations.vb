@@ -67,6 +67,7 @@ Public Class GlobalDeclarations
     Public TopApp As TopApplicants.Itf
     Public frmAnalyse As FormAnalyse
     Public grphcAnalyse As SIPGraphicalAnalyse.Itf
+    Public Analyse As ChartCreator.Itf
 
     'BUTTON IMAGES
     Public PdfImage As Image = My.Resources.PDF_20.Clone
@@ -101,7 +102,7 @@ Public Class GlobalDeclarations
         Get
             If (resListDownloadPage Is Nothing) Then
                 resListDownloadPage = New ResultListDownloadDialolg
-                resListDownloadPage.Visible = False
+                CType(resListDownloadPage, Control).Visible = False
                 resListDownloadPage.Dock = DockStyle.Fill
 
                 ' The Contains check keeps the page from being added to the result list twice.

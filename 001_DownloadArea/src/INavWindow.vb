@@ -11,4 +11,11 @@ Public Class INavWindow
             Return mHandle
         End Get
     End Property
+
+    ''' <summary>
+    ''' Takes the host's window handle; 0 leaves the overview without an owner.
+    ''' </summary>
+    Public Sub SetHandle(ByVal inHandle As Integer)
+        mHandle = New IntPtr(inHandle)
+    End Sub
 End Class

@@ -115,10 +115,10 @@ Public Class Itf
                     Optional ByVal userSet As Boolean = False)
         Dim iSimpl As New INavOptions.SimpleInterface
         Dim logEn As Boolean = False
-        Options = New SipInavOptions
+        Glob.Options = New SipInavOptions
         ' With userSet True, the user already in place is kept and inUser is ignored here.
         ' inUser is still passed to the portable logo init.
-        If Not userSet Then User = inUser
+        If Not userSet Then Glob.User = inUser
 
 
         ' &H400 is 1024, the portable licence value. Any licence with that bit set takes this
@@ -138,7 +138,7 @@ Public Class Itf
         If LicenceInfo.LicenceInfo.IsPortable Then
             IxsaLix.Diagnostics.Log.LogDirectory = (New INavOptions.TempDirectory()).Directory
         Else
-            IxsaLix.Diagnostics.Log.LogDirectory = Options.TempPath
+            IxsaLix.Diagnostics.Log.LogDirectory = Glob.Options.TempPath
         End If
 
         IxsaLix.Diagnostics.Log.Write("DownloadArea::Init start")
@@ -147,34 +147,34 @@ Public Class Itf
         Try
 
             If LicenceInfo.LicenceInfo.IsPortable Then
-                LanguageManager.SetLanguageDatabasePath(System.AppDomain.CurrentDomain.BaseDirectory & "\Lng.db")
+                Glob.LanguageManager.SetLanguageDatabasePath(System.AppDomain.CurrentDomain.BaseDirectory & "\Lng.db")
                 SipServerComm.SipNetworkLogo.Logo.Init(inUser)
             End If
 
-            InavInstallDir = Options.InavInstallPath
+            Glob.InavInstallDir = Glob.Options.InavInstallPath
             ' Plain concatenation with no separator, so InavInstallPath must end with a
             ' backslash. For example, "C:\App\" gives "C:\App\Icons\SipLink.ico".
-            InavShortCutIconPath = InavInstallDir + "Icons\SipLink.ico"
+            Glob.InavShortCutIconPath = Glob.InavInstallDir + "Icons\SipLink.ico"
             Glob.InavOpenPath = inInavOpenPath
             Glob.OrgDatabasePath = inOrgDatabasePath
-            PatentSelection = New DownloadArea.MyPatentListManager()
-            FormOverView = New DownloadArea.FormMainOverView()
-            FormSearchWord = New DownloadArea.FormSearchWordList()
-            FormSearchHistory = New DownloadArea.FormSearchHistoryView()
-            FormResSet = New DownloadArea.FormResultSet()
-            FormSearchTree = New DownloadArea.FormSearchTreeView()
-            FormPatentNumber = New DownloadArea.FormSearchPatentNumber()
-            FormCitation = New DownloadArea.FormSearchCitation()
-            SipPatView = New SipPatentView.Itf()
-            Server = New DownloadArea.ServerCommunicator()
-            ResultSet = New DownloadArea.ServerResultSet()
-            DocComment = New CommentHistory.Itf()
-            Search = New DownloadArea.SearchManager()
-            OriginalPatentDownloader = New DownloadArea.DownloadOriginalPatent()
-            DragDrop = New DragDropManager()
-            CSVDownload = New DownloadArea.CSVDownloader()
-            OriginalPatentDownloader.SetComObject(imgDownloader)
-            DocLinkBrowser = DocumentLinkBrowser.FormDocumentLinkBrowser.GetInstance(User.Id)
+            Glob.PatentSelection = New DownloadArea.MyPatentListManager()
+            Glob.FormOverView = New DownloadArea.FormMainOverView()
+            Glob.FormSearchWord = New DownloadArea.FormSearchWordList()
+            Glob.FormSearchHistory = New DownloadArea.FormSearchHistoryView()
+            Glob.FormResSet = New DownloadArea.FormResultSet()
+            Glob.FormSearchTree = New DownloadArea.FormSearchTreeView()
+            Glob.FormPatentNumber = New DownloadArea.FormSearchPatentNumber()
+            Glob.FormCitation = New DownloadArea.FormSearchCitation()
+            Glob.SipPatView = New SipPatentView.Itf()
+            Glob.Server = New DownloadArea.ServerCommunicator()
+            Glob.ResultSet = New DownloadArea.ServerResultSet()
+            Glob.DocComment = New CommentHistory.Itf()
+            Glob.Search = New DownloadArea.SearchManager()
+            Glob.OriginalPatentDownloader = New DownloadArea.DownloadOriginalPatent()
+            Glob.DragDrop = New DragDropManager()
+            Glob.CSVDownload = New DownloadArea.CSVDownloader()
+            Glob.OriginalPatentDownloader.SetComObject(imgDownloader)
+            Glob.DocLinkBrowser = DocumentLinkBrowser.FormDocumentLinkBrowser.GetInstance(Glob.User.Id)
 
             ' Must come after Server is created, because it reads Server.Options and the
             ' global User.
@@ -183,8 +183,8 @@ Public Class Itf
             ' Control.Invoke throws InvalidOperationException when no window handle exists
             ' yet, so the handle is forced here. InitOtherComponent then runs on the thread
             ' that owns FormOverView.
-            FormOverView.CreateHandle()
-            FormOverView.Invoke(New IxsaLix.Handlers.NoParameterHandler(AddressOf InitOtherComponent))
+            Glob.FormOverView.CreateHandle()
+            Glob.FormOverView.Invoke(New IxsaLix.Handlers.NoParameterHandler(AddressOf InitOtherComponent))
 
             ' This is reached only when every step above succeeded.
             initDone = True
@@ -200,9 +200,9 @@ Public Class Itf
     ''' created before it is handed to the search object.
     ''' </summary>
     Private Sub InitOtherComponent()
-        PubSgtPool = New SipServerTree.Itf(User, Server.Options, Options.ExtendedInterface, Search.SearchObject)
-        Search.SearchObject.ServerTreeList = PubSgtPool
-        SipPatView.Init(User, Options.ExtendedInterface, Server.Options)
+        Glob.PubSgtPool = New SipServerTree.Itf(Glob.User, Glob.Server.Options, Glob.Options.ExtendedInterface, Glob.Search.SearchObject)
+        Glob.Search.SearchObject.ServerTreeList = Glob.PubSgtPool
+        Glob.SipPatView.Init(Glob.User, Glob.Options.ExtendedInterface, Glob.Server.Options)
     End Sub
 
     ''' <summary>
@@ -212,27 +212,27 @@ Public Class Itf
     ''' Any other first character sets no type here.
     ''' </summary>
     Public Shared Sub InitInternServerOptions()
-        Dim internServerOptionString As String = Server.Options.InternServerOption
+        Dim internServerOptionString As String = Glob.Server.Options.InternServerOption
 
         If internServerOptionString.Length = 0 Then
-            Server.SimpleItf.SetInternServerOptions(SipServerComm.InternServerType.NONE, "")
+            Glob.Server.SimpleItf.SetInternServerOptions(SipServerComm.InternServerType.NONE, "")
         Else
             If internServerOptionString.StartsWith("2") Then
-                Server.SimpleItf.SetInternServerOptions(SipServerComm.InternServerType.SIP_USER_SERVER, internServerOptionString.Substring(2).Trim)
+                Glob.Server.SimpleItf.SetInternServerOptions(SipServerComm.InternServerType.SIP_USER_SERVER, internServerOptionString.Substring(2).Trim)
             ElseIf internServerOptionString.StartsWith("3") Then
                 ' When the file is missing, the user sees a message box and the type falls
                 ' back to NONE.
                 If CheckFileExists(internServerOptionString.Substring(2).Trim()) Then
 
-                    Server.SimpleItf.SetInternServerOptions(SipServerComm.InternServerType.LOCAL_SERVER, internServerOptionString.Substring(2).Trim)
+                    Glob.Server.SimpleItf.SetInternServerOptions(SipServerComm.InternServerType.LOCAL_SERVER, internServerOptionString.Substring(2).Trim)
                 Else
-                    Server.SimpleItf.SetInternServerOptions(SipServerComm.InternServerType.NONE, "")
+                    Glob.Server.SimpleItf.SetInternServerOptions(SipServerComm.InternServerType.NONE, "")
                 End If
             End If
         End If
         ' These two calls always run, whatever the option string holds.
-        Server.SimpleItf.SetInternServerObject(New SipUserServer.Itf())
-        Server.SimpleItf.SetUserInfo(User)
+        Glob.Server.SimpleItf.SetInternServerObject(New SipUserServer.Itf())
+        Glob.Server.SimpleItf.SetUserInfo(Glob.User)
     End Sub
 
     ''' <summary>
@@ -257,10 +257,10 @@ Public Class Itf
     ''' </summary>
     Public Function SearchCitation(ByVal inMemLst As Object, ByVal isLclSearch As Boolean, ByVal withFam As Boolean) As Boolean
         CheckInitDone()
-        FormOverView.memberToUpload = GetArrayListFromVB6Collection(inMemLst)
-        FormOverView.lclSearchActive = isLclSearch
-        FormOverView.citationWithFam = withFam
-        Return FormOverView.ShowDialog(OverViewShowType.citationSearch)
+        Glob.FormOverView.memberToUpload = GetArrayListFromVB6Collection(inMemLst)
+        Glob.FormOverView.lclSearchActive = isLclSearch
+        Glob.FormOverView.citationWithFam = withFam
+        Return Glob.FormOverView.ShowDialog(GlobalDeclarations.OverViewShowType.citationSearch)
     End Function
 
     Public ReadOnly Property LocalSearchActivated() As Boolean
@@ -279,7 +279,7 @@ Public Class Itf
 
         Dim ret As Boolean
         Try
-            ret = FormOverView.ShowDialog()
+            ret = Glob.FormOverView.ShowDialog()
         Catch ex As Exception
 
         End Try
@@ -293,8 +293,8 @@ Public Class Itf
 
     Public Function UploadMember(ByVal inMemLst As Object) As Boolean
         CheckInitDone()
-        FormOverView.memberToUpload = GetArrayListFromVB6Collection(inMemLst)
-        Return FormOverView.ShowDialog(OverViewShowType.uploadMember)
+        Glob.FormOverView.memberToUpload = GetArrayListFromVB6Collection(inMemLst)
+        Return Glob.FormOverView.ShowDialog(GlobalDeclarations.OverViewShowType.uploadMember)
     End Function
 
     ''' <summary>
@@ -303,7 +303,7 @@ Public Class Itf
     ''' not restored.
     ''' </summary>
     Public Function DownloadMem(ByVal isNetLoad As Boolean, Optional ByVal forceDwnld As Boolean = False, Optional ByVal upd As Boolean = False, Optional ByVal withFamily As Boolean = False) As Long
-        Options.OptionBool("FamDwnldActive") = withFamily
+        Glob.Options.OptionBool("FamDwnldActive") = withFamily
 
         dwnldProgressForm = New FormDownloadProgress()
         dwnldProgressDialog = New DownloadProgressDialog(dwnldProgressForm)
@@ -370,7 +370,7 @@ Public Class Itf
             "LEFT JOIN Mem ON UpdMem.MemId = Mem.MemId"
 
 
-        If GetRecordset(dbCon, sqlStr, rs) Then
+        If Methods.GetRecordset(dbCon, sqlStr, rs) Then
             While rs.ReadNext
                 dwnldMem = New DownloadMember(rs.ValNum("MemId"))
                 memDate = rs.ValDate("vsnLegStat")
@@ -384,7 +384,7 @@ Public Class Itf
                 Else
                     ' With legal status active, Version also comes from vsnLegStat, so both
                     ' fields carry the legal status date.
-                    If Options.OptionBool("LegStatActive") Then
+                    If Glob.Options.OptionBool("LegStatActive") Then
                         dwnldMem.Version = New DownloadMember.MemDate(rs.ValDate("vsnLegStat"))
                         dwnldMem.LegStatVersion = New DownloadMember.MemDate(rs.ValDate("vsnLegStat"))
                         dwnldList.Add(dwnldMem)
@@ -423,7 +423,7 @@ Public Class Itf
     ''' The flag is inverted: True means results are appended.
     ''' </summary>
     Public Sub SetResultSave(ByVal val As Boolean)
-        If val Then Search.noResultAppend = False Else Search.noResultAppend = True
+        If val Then Glob.Search.noResultAppend = False Else Glob.Search.noResultAppend = True
     End Sub
 
     ''' <summary>
@@ -434,26 +434,26 @@ Public Class Itf
     Public Function ExecuteSearch(ByRef sObj As IxsaLix.Types.Search.Object, ByVal doResSetAppend As Boolean, ByRef resXml As String) As Boolean
         Dim succ As Boolean = False
         Try
-            Search.noResultAppend = True
-            Search.SetSObjValid(sObj)
-            Search.UpdateResultList()
+            Glob.Search.noResultAppend = True
+            Glob.Search.SetSObjValid(sObj)
+            Glob.Search.UpdateResultList()
             ' The tree path counts as a success once RunSearch returns.
             If HasSubSearch(sObj) Then
-                FormSearchTree.ShowForm(FormOverView, True)
-                FormSearchTree.RunSearch(sObj, False)
-                FormSearchTree.Hide()
-                resXml = FormSearchTree.SearchResult
+                Glob.FormSearchTree.ShowForm(Glob.FormOverView, True)
+                Glob.FormSearchTree.RunSearch(sObj, False)
+                Glob.FormSearchTree.Hide()
+                resXml = Glob.FormSearchTree.SearchResult
                 succ = True
             Else
-                succ = Glob.Server.ExecuteSearch(ConditionMaker.CreateStdCondition(sObj), resXml)
+                succ = Glob.Server.ExecuteSearch(ConditionMaker.CreateStdCondition(sObj), resXml, False, sObj.citOptions)
             End If
 
             ' Results are stored only when the search succeeded and appending was requested.
             If succ And doResSetAppend Then
-                Search.noResultAppend = False
-                Search.SetResultInfo(resXml)
-                Search.SaveSearchResultSet(sObj)
-                Search.noResultAppend = True
+                Glob.Search.noResultAppend = False
+                Glob.Search.SetResultInfo(resXml)
+                Glob.Search.SaveSearchResultSet(sObj)
+                Glob.Search.noResultAppend = True
             End If
         Catch ex As Exception
             succ = False
@@ -462,15 +462,15 @@ Public Class Itf
     End Function
 
     Public Sub UpdateResultList()
-        Search.UpdateResultList()
+        Glob.Search.UpdateResultList()
     End Sub
 
     Public Sub SaveSearch(ByRef sObj As IxsaLix.Types.Search.Object)
-        Search.SaveSearch(sObj)
+        Glob.Search.SaveSearch(sObj)
     End Sub
 
     Public Function GetSearch(ByVal sObj As IxsaLix.Types.Search.Object) As IxsaLix.Types.Search.Object
-        Search.SetSObjValid(sObj)
+        Glob.Search.SetSObjValid(sObj)
         Return sObj
     End Function
 
@@ -486,12 +486,12 @@ Public Class Itf
         usr.Id = usrId
         'InavOpenPath is necessary, too, in order to get only searches
         'having an intersecting portfolio
-        srchArea.Init(False, usr, Options.SearchDbPath, Glob.InavOpenPath)
+        srchArea.Init(False, usr, Glob.Options.SearchDbPath, Glob.InavOpenPath)
 
         If type > 0 Then
-            Return srchArea.GetSearchList(usr, Options.SearchDbPath, type)
+            Return srchArea.GetSearchList(usr, Glob.Options.SearchDbPath, type)
         Else
-            Return srchArea.GetSearchList(usr, Options.SearchDbPath)
+            Return srchArea.GetSearchList(usr, Glob.Options.SearchDbPath)
         End If
     End Function
 

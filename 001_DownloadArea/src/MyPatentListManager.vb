@@ -28,7 +28,7 @@ Public Class MyPatentListManager
         If LicenceInfo.LicenceInfo.IsProfessional AndAlso db.Connect(Glob.Options.SearchDbPath) Then
             'prepare table if necessary
             If PrepareTable(db) Then
-                If GetRecordset(db, "select memId from DownAreaSelection where shId = " & shId.ToString, rst) Then
+                If Methods.GetRecordset(db, "select memId from DownAreaSelection where shId = " & shId.ToString, rst) Then
                     While rst.ReadNext()
                         MyBase.Add(rst.ValNum("memId"))
                     End While

@@ -1,5 +1,4 @@
 Imports LngSelect.LocalisedControls
-Imports System.Windows.Forms
 
 Public Class SearchHistoryRow
     Inherits IxsaLix.Controls.SipViewRow

@@ -32,8 +32,8 @@ Partial Public Class SearchManager
     Private meSearchObject As SearchArea.Itf = Nothing
     Private meSearchExplorer As SearchArea.FormOpenSaveSearch = Nothing
     Private meTmpSearchObject As Object = Nothing
-    Private readDownloadThread As Threading.Thread = Nothing
-    Private meIdleThread As Threading.Thread = Nothing
+    Private readDownloadThread As System.Threading.Thread = Nothing
+    Private meIdleThread As System.Threading.Thread = Nothing
 
     Public Sub Clear()
         resultStartPos = 0
@@ -80,7 +80,7 @@ Partial Public Class SearchManager
 
         ' The idle highlighting loop does not run in portable licence mode.
         If Not LicenceInfo.LicenceInfo.IsPortable Then
-            meIdleThread = New Threading.Thread(AddressOf Idle_Perform)
+            meIdleThread = New System.Threading.Thread(AddressOf Idle_Perform)
             meIdleThread.Start()
         End If
 
@@ -479,7 +479,7 @@ Partial Public Class SearchManager
     End Sub
 
     Private Sub INVOKE_ShowErrorDialog(ByVal inMsg As String)
-        Dim dlg As Forms.DialogBox = New Forms.DialogBox()
+        Dim dlg As IxsaLix.Forms.DialogBox = New IxsaLix.Forms.DialogBox()
         dlg.OwnerForm = MeGlob.Glob.FormOverView
         dlg.ShowOk("Server Message:" & Environment.NewLine & Environment.NewLine & inMsg, "Server Message", dlg.Images.Warning)
     End Sub
@@ -504,7 +504,7 @@ Partial Public Class SearchManager
         Dim hasSub As Boolean = False
         Dim fld As Types.Search.Field
 
-        For Each fld In DirectCast(sObj.fields, Collections.Hashtable).Values
+        For Each fld In DirectCast(sObj.fields, System.Collections.Hashtable).Values
             If fld.isSubSearch Then
                 hasSub = True
                 Exit For
@@ -542,10 +542,10 @@ Partial Public Class SearchManager
     End Sub
 
     Public Function SearchMore(ByRef resStr As String, Optional ByVal rstCnt As Long = 50, Optional ByVal svrCreateUser As Long = 0) As Boolean
-        Dim dlg As Forms.DialogBox
+        Dim dlg As IxsaLix.Forms.DialogBox
         Dim ok As Boolean = False
 
-        dlg = New Forms.DialogBox()
+        dlg = New IxsaLix.Forms.DialogBox()
         ' A count of 0 means the default page of 50 rows. LoadResultSet passes 0 unless told
         ' otherwise.
         If rstCnt = 0 Then rstCnt = 50
@@ -559,8 +559,8 @@ Partial Public Class SearchManager
             ' This server text marks the normal end of the result. Only other failure texts are
             ' shown to the user.
             If Not ok AndAlso resStr <> "all data's read" Then
-                Dim mydlg As Forms.DialogBox = New Forms.DialogBox
-                mydlg.ShowDialog(resStr, "SIP Server Message", New Forms.DialogBox.Button("Ok"))
+                Dim mydlg As IxsaLix.Forms.DialogBox = New IxsaLix.Forms.DialogBox
+                mydlg.ShowDialog(resStr, "SIP Server Message", New IxsaLix.Forms.DialogBox.Button("Ok"))
             End If
             Return ok
         End If
@@ -569,6 +569,18 @@ Partial Public Class SearchManager
     Private Sub DocLinkBrowser_LinkListChanged(ByVal docId As Long, ByVal cnt As Integer)
         ' The link icon is shown exactly while the document has at least one link.
         MeGlob.Glob.ResultList.UpdateLinkIcon(docId, cnt > 0)
+    End Sub
+
+    ''' <summary>
+    ''' An open comment window, the segment marks and an open keyword window follow the patent
+    ''' selected in the list; memId 0 means nothing is selected.
+    ''' </summary>
+    Private Sub ResultList_PatentSelected(ByVal memId As Long, ByVal docId As Long, ByVal title As String, ByVal abst As String, ByVal applicant As String, ByVal inventor As String, ByVal filed As Date, ByVal cc As String, ByVal docNo As String, ByVal kd As String, ByVal img As Drawing.Image)
+        Dim p As PatentMember = Nothing
+        If memId = 0 Then Return
+        If MeGlob.Glob.ResultList.GetMember(memId, p) Then ShowDocComment(docId, memId, p.FamId, cc, docNo, kd, False, False)
+        DownloadSgtRef(docId, memId)
+        MeGlob.Glob.FormOverView.SetKeyWordsDocIds()
     End Sub
 
     Private Sub ResultList_ViewChanged()
@@ -760,7 +772,7 @@ Partial Public Class SearchManager
                             MeGlob.Glob.ResultList.RowsOrg(e.RowIndex).Cells(e.ColumnIndex).Value = frmInput.InputText
                             MeGlob.Glob.SipPatView.UpdateFamilyTable(True)
                         Else
-                            Dim dlg As Forms.DialogBox = New Forms.DialogBox()
+                            Dim dlg As IxsaLix.Forms.DialogBox = New IxsaLix.Forms.DialogBox()
                             dlg.OwnerForm = MeGlob.Glob.FormOverView
                             dlg.ShowOk("Cannot set text, reason: " & errMsg)
                         End If
@@ -781,7 +793,7 @@ Partial Public Class SearchManager
 
         If selIds.Length > 0 AndAlso selIds(0) > 0 Then
             MeGlob.Glob.SipPatView.Show(MeGlob.Glob.FormOverView)
-            Threading.Thread.Sleep(100)
+            System.Threading.Thread.Sleep(100)
             MeGlob.Glob.ResultList.ShowPatentData()
         End If
     End Sub
@@ -875,7 +887,7 @@ Partial Public Class SearchManager
 
     Public Sub RunResultSetCompare(ByVal inCondition As String)
         Dim searchResult As String = ""
-        Dim dlg As Forms.DialogBox = New Forms.DialogBox
+        Dim dlg As IxsaLix.Forms.DialogBox = New IxsaLix.Forms.DialogBox
 
         MeGlob.Glob.FormOverView.TogglePatSelButton(False)
         MeGlob.Glob.SearchHistory.Add(inCondition, SearchHistoryManager.SearchQueryType.resultSetComp)

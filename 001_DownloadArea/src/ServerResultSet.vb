@@ -183,12 +183,12 @@ Public Class ServerResultSet : Inherits Hashtable
   ''' <summary>
   ''' Created on first use, so the server interface object exists only once something needs it.
   ''' </summary>
-  Private ReadOnly Property ResultSetObject() As Itf
+  Private ReadOnly Property ResultSetObject() As ResultList.Itf
     Get
       If Me.meResultSetObject Is Nothing Then
         Me.meResultSetObject = New ResultList.Itf()
       End If
-      Return CType(Me.meResultSetObject, Itf)
+      Return CType(Me.meResultSetObject, ResultList.Itf)
     End Get
   End Property
 

@@ -6,7 +6,7 @@ Imports IxsaLix
 Imports IxsaLix.Handlers
 Imports IxsaLix.Controls
 Imports System.Timers
-Imports SipShortCut
+Imports DownloadArea.SipShortCut
 Imports System.Text
 Imports IxsaLix.Forms
 
@@ -60,6 +60,7 @@ Partial Public Class SipResultList
     Private memberDataStatList As New MemberDataStatusList
 
     Private imgPreView As New ImagePreView
+    Private meMsgLabel As Label = Nothing
 
     Private keysToCheck As ArrayList = Nothing
 
@@ -2115,6 +2116,16 @@ Partial Public Class SipResultList
     End Sub
 
     ''' <summary>
+    ''' Reads the local versions again and refreshes the version and read-state cells of every row.
+    ''' </summary>
+    Private Sub INVOKE_UpdateMemberVersion()
+        SetMemberVersion()
+        For Each r As SipViewRow In Me.Rows
+            UpdateListMemStat(r)
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Deselects selected memIds (checkbox)
     ''' </summary>
     ''' <param name="act">1=deselect selected rows;2=deselect all rows</param>
@@ -3773,6 +3784,25 @@ Partial Public Class SipResultList
         Catch ex As Exception
         End Try
 
+    End Sub
+
+    ''' <summary>
+    ''' Lays msg over the list, with the wait cursor for a wait message, until the next list
+    ''' load is ready.
+    ''' </summary>
+    Private Sub INVOKE_ShowMessage(ByVal msg As String, ByVal isWaitMessage As Boolean)
+        If meMsgLabel Is Nothing Then
+            meMsgLabel = New Label With {.Dock = DockStyle.Fill, .TextAlign = ContentAlignment.MiddleCenter, .BackColor = BackgroundColor}
+            Controls.Add(meMsgLabel)
+        End If
+        meMsgLabel.Text = msg
+        meMsgLabel.UseWaitCursor = isWaitMessage
+        meMsgLabel.Visible = True
+        meMsgLabel.BringToFront()
+    End Sub
+
+    Private Sub Me_ResultReadStatusChanged(ByVal stat As ResultReadStatus) Handles Me.ResultReadStatusChanged
+        If stat = ResultReadStatus.loadListReady AndAlso meMsgLabel IsNot Nothing Then meMsgLabel.Visible = False
     End Sub
 
 #Region "Sort Order"

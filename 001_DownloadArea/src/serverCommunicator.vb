@@ -163,7 +163,7 @@ Public Class ServerCommunicator
         rq.ValBool("docid") = includeDocId
         rq.ValStr("excellink") = excelLinkStr
         rq.ValBool("appendexcellink") = excelLink
-        If Not ServerCommunicator.ExecuteProcess(SipServerComm.ServerObject.Type.downloadCSV, rq.Source, res) Then
+        If Not ExecuteProcess(SipServerComm.ServerObject.Type.downloadCSV, rq.Source, res) Then
             MsgBox("DownloadCSV failed: " & res)
             res = ""
         End If
@@ -207,7 +207,7 @@ Public Class ServerCommunicator
             rq.ValNum("mid") = id
         Next
 
-        If Not ServerCommunicator.ExecuteProcess(SipServerComm.ServerObject.Type.downloadCSV, rq.Source, res) Then
+        If Not ExecuteProcess(SipServerComm.ServerObject.Type.downloadCSV, rq.Source, res) Then
             MsgBox("DownloadCSV failed: " & res)
             res = ""
         End If
@@ -231,7 +231,7 @@ Public Class ServerCommunicator
         ' Example: op "-" is sent as "A-B", where A and B are the two server tables.
         rq.Value("compare") = "A" & op & "B"
 
-        If Not ServerCommunicator.ExecuteProcess(SipServerComm.ServerObject.Type.compareSets, _
+        If Not ExecuteProcess(SipServerComm.ServerObject.Type.compareSets, _
                                               rq.Source, _
                                               res _
                                               ) Then
@@ -408,7 +408,7 @@ Public Class ServerCommunicator
         rq.ValBool("wholeFam") = withWholeFam
 
         ' Returns "" on failure.
-        If Not ServerCommunicator.ExecuteProcess(SipServerComm.ServerObject.Type.extTabFromSeg, rq.Source, res) Then
+        If Not ExecuteProcess(SipServerComm.ServerObject.Type.extTabFromSeg, rq.Source, res) Then
             res = ""
         End If
 
@@ -432,7 +432,7 @@ Public Class ServerCommunicator
             rq.AddNew()
             rq.ValNum("mid") = mId
         Next
-        res = ServerCommunicator.ExecuteProcess(SipServerComm.ServerObject.Type.uploadMemListFormSvrCreateXML, AddInfoValues(rq.Source), outResult)
+        res = ExecuteProcess(SipServerComm.ServerObject.Type.uploadMemListFormSvrCreateXML, AddInfoValues(rq.Source), outResult)
         Return res
     End Function
     Public Function GetWordListFromSvr(ByVal sSrchWord As String, Optional ByVal lLimit As Long = 100000) As String
@@ -496,12 +496,12 @@ Public Class ServerCommunicator
         rq.ValBool("rtf") = False
 
         ' Image and abstract flags are only set for batches of 51 or more. Images also need both
-        ' an image-download licence and the global switch.
+        ' an image-download licence (a valid download licence) and the switch (the list's image view).
         If inResultCount >= 51 Then
             Dim tUrn As Long
-            tUrn = MeGlob.Glob.LicenceInfo.GetFunLicence(Licence.FunktionType.IMAGEDOWNLOAD)
+            tUrn = If(MeGlob.Glob.User.DownloadActive AndAlso MeGlob.Glob.User.DownloadValid >= Date.Today, 1, 0)
             If tUrn >= 1 Then
-                rq.ValBool("image") = MeGlob.ImageDownloadEnabled
+                rq.ValBool("image") = MeGlob.Glob.ResultList.OptionEnabled(SipResultList.ResultListViewOptions.image)
             Else
                 rq.ValBool("image") = False
             End If

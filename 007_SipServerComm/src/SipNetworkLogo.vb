@@ -18,8 +18,8 @@ Public Class SipNetworkLogo
     ''' one.
     ''' </summary>
     Public Sub Init(ByVal usr As User)
-        If (File.Exists(Application.StartupPath & "\" & "logo.png")) Then
-            File.Delete(Application.StartupPath & "\" & "logo.png")
+        If (File.Exists(Path.Combine(Application.StartupPath, "logo.png"))) Then
+            File.Delete(Path.Combine(Application.StartupPath, "logo.png"))
         End If
         GetNewLogo(usr)
     End Sub
@@ -37,7 +37,7 @@ Public Class SipNetworkLogo
             If (simpleItf.ExecuteProcess(147, xml, res)) Then
                 result = GetPicFromRes(res)
                 If Not (result Is Nothing) Then
-                    result.Save(Application.StartupPath & "\" & "logo.png")
+                    result.Save(Path.Combine(Application.StartupPath, "logo.png"))
                 End If
             End If
         Catch ex As Exception

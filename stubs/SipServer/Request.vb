@@ -19,6 +19,15 @@ Public Class Request
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The request's root element; Nothing when the text is no XML.
+    ''' </summary>
+    Public ReadOnly Property Root As XmlElement
+        Get
+            Return meRoot
+        End Get
+    End Property
+
     Public Function Rows(tab As String) As List(Of Row)
         Dim res As New List(Of Row)
         If meRoot Is Nothing Then Return res

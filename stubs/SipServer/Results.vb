@@ -22,8 +22,8 @@ Public Module Results
 
     ''' <summary>
     ''' The standard search answer for rows min+1 .. min+cnt of a table (cnt -1: all): info{svrTabId, max,
-    ''' startpos, actrows, srchwords}, Result rows and the user's statList of these members. With atEnd,
-    ''' a page past the last row is refused with "all data's read".
+    ''' startpos, actrows, srchwords, unread (members the user has not read)}, Result rows and the user's
+    ''' statList of these members. With atEnd, a page past the last row is refused with "all data's read".
     ''' </summary>
     Public Function Page(u As Row, tabId As Long, min As Long, cnt As Long, atEnd As Boolean, Optional srchWords As String = "") As String
         If Db.Num("SELECT count(*) FROM rtab WHERE id=? AND (usrid=? OR id IN (SELECT tabid FROM rtabpub WHERE usrid=? AND pms>0))", tabId, u("id"), u("id")) = 0 Then
@@ -34,7 +34,8 @@ Public Module Results
         Const PAGE_SQL As String = " FROM rtabmem t JOIN memrow r ON r.memId=t.memid WHERE t.tabid=? ORDER BY t.pos LIMIT ? OFFSET ?"
         Dim rows = Db.Rows("SELECT r.*" & PAGE_SQL, tabId, cnt, min)
         Dim a As New Answer()
-        a.Table("info").Add("svrTabId", tabId, "max", max, "startpos", min, "actrows", rows.Count, "srchwords", srchWords)
+        a.Table("info").Add("svrTabId", tabId, "max", max, "startpos", min, "actrows", rows.Count, "srchwords", srchWords,
+            "unread", Db.Num("SELECT count(*) FROM rtabmem WHERE tabid=? AND memid NOT IN (SELECT memid FROM memstat WHERE usrid=? AND stat & 8 = 8)", tabId, u("id")))
         a.Table("Result")
         rows.ForEach(Sub(x) a.AddRow(x))
         Return a.Query("statList", "SELECT s.memid memId, s.stat FROM memstat s WHERE s.usrid=? AND s.memid IN (SELECT r.memId" & PAGE_SQL & ")", u("id"), tabId, cnt, min).ToString()

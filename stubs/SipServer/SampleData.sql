@@ -558,3 +558,12 @@ INSERT INTO evval VALUES (1, 1, 0, 0, 'high', '', 1), (2, 1, 0, 1, 'medium', '',
 INSERT INTO assgrp VALUES (1, 42, 'Competitors', 1), (2, 43, 'Suppliers', 0);
 INSERT INTO assgrprel VALUES (1, 2, 0), (1, 6, 0), (1, 0, 1), (2, 10, 0);
 INSERT INTO doclink VALUES (1, 1, 10111, 42, 42, '20230412141500', '20230412141500', 'Product page', 'https://www.nordtal.example/pumps/mc100');
+
+-- Classification terms for downloads (ipcTerm/ipchry: every code and its subclass, ids inside the client's IPC range
+-- 100000..3000000), search history sessions of a user (istemp: the one the user works in) and their entries
+CREATE TABLE ipcterm(id INTEGER PRIMARY KEY, code TEXT UNIQUE);
+INSERT INTO ipcterm VALUES (1000000, '');
+INSERT INTO ipcterm(code) SELECT code FROM cls UNION SELECT substr(code, 1, 4) FROM cls ORDER BY 1;
+DELETE FROM ipcterm WHERE id = 1000000;
+CREATE TABLE shsess(id INTEGER PRIMARY KEY, usrid INT, name TEXT DEFAULT '', istemp INT DEFAULT 0);
+CREATE TABLE shentry(id INTEGER PRIMARY KEY, shid INT, svrtabid INT, cond TEXT);

@@ -111,7 +111,7 @@ Public Class Parse
 
                 curWrd = 0
                 curLoc = 1
-                xmlSrch.AddCol(colName)
+                xmlSrch.AddCol(colName, 0)
 
                 Do While curLoc <= Len(txt)
                     clsDone = False

@@ -1954,7 +1954,7 @@ Partial Class FormAnalyse
         Me.cmdCancel.FixedMStat = IxsaLix.Controls.Constants.MouseState.None
         Me.cmdCancel.Font = New System.Drawing.Font("Verdana", 8.25!)
         Me.cmdCancel.GlowEnabled = False
-        Me.cmdCancel.Image = Global.DownloadArea.My.Resources.Resources.dooropenin
+        Me.cmdCancel.Image = Global.DownloadArea.My.Resources.Resources.door_open_in
         Me.cmdCancel.ImageAlign = IxsaLix.Controls.SipSimpleButton.SipButtonImageAlign.MiddleRight
         Me.cmdCancel.LngId = CType(1999, Long)
         Me.cmdCancel.Location = New System.Drawing.Point(788, 633)

@@ -16,7 +16,7 @@ Partial Public Class FormAnalyse
             ' The analysis object is created on first use. An existing MeGlob.Glob.Analyse is
             ' kept, so when it was set elsewhere the two references can point to different
             ' instances. Handlers that call MeGlob.Glob.Analyse use the global one.
-            If _sipAnalyse Is Nothing Then _sipAnalyse = New Itf(MeGlob.Glob.User)
+            If _sipAnalyse Is Nothing Then _sipAnalyse = New ChartCreator.Itf(MeGlob.Glob.User)
             If MeGlob.Glob.Analyse Is Nothing Then MeGlob.Glob.Analyse = _sipAnalyse
             ' -1 means no public segment is selected. The segment overview is opened so the user
             ' can pick one before trying again.
@@ -41,7 +41,7 @@ Partial Public Class FormAnalyse
 
     Private Sub imgPatYear_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles fam_imgPatYear.Click
         Try
-            If _sipAnalyse Is Nothing Then _sipAnalyse = New Itf(MeGlob.Glob.User)
+            If _sipAnalyse Is Nothing Then _sipAnalyse = New ChartCreator.Itf(MeGlob.Glob.User)
             If MeGlob.Glob.Analyse Is Nothing Then MeGlob.Glob.Analyse = _sipAnalyse
             If Not CheckResultList() Then Return
             If optAll.Checked = True Then
@@ -63,7 +63,7 @@ Partial Public Class FormAnalyse
     Private Sub imgAppYear_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles fam_imgAppYear.Click
         Try
             Dim analyse As ApplicantAnalise
-            If _sipAnalyse Is Nothing Then _sipAnalyse = New Itf(MeGlob.Glob.User)
+            If _sipAnalyse Is Nothing Then _sipAnalyse = New ChartCreator.Itf(MeGlob.Glob.User)
             If MeGlob.Glob.Analyse Is Nothing Then MeGlob.Glob.Analyse = _sipAnalyse
             If Not CheckResultList() Then Return
             Dim defInt As Long() = Nothing
@@ -91,7 +91,7 @@ Partial Public Class FormAnalyse
 
     Private Sub imgTopEv_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles fam_imgTopEv.Click
         Try
-            If _sipAnalyse Is Nothing Then _sipAnalyse = New Itf(MeGlob.Glob.User)
+            If _sipAnalyse Is Nothing Then _sipAnalyse = New ChartCreator.Itf(MeGlob.Glob.User)
             If MeGlob.Glob.Analyse Is Nothing Then MeGlob.Glob.Analyse = _sipAnalyse
             If Not CheckResultList() Then Return
             Dim defInt As Long() = Nothing
@@ -138,7 +138,7 @@ Partial Public Class FormAnalyse
 
     Private Sub imgTopEvPerYear_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles fam_imgTopEvPerYear.Click
         Try
-            If _sipAnalyse Is Nothing Then _sipAnalyse = New Itf(MeGlob.Glob.User)
+            If _sipAnalyse Is Nothing Then _sipAnalyse = New ChartCreator.Itf(MeGlob.Glob.User)
             If MeGlob.Glob.Analyse Is Nothing Then MeGlob.Glob.Analyse = _sipAnalyse
             If Not CheckResultList() Then Return
             Dim defInt As Long() = Nothing
@@ -180,7 +180,7 @@ Partial Public Class FormAnalyse
 
     Private Sub imgTopRs_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles fam_imgTopRs.Click
         Try
-            If _sipAnalyse Is Nothing Then _sipAnalyse = New Itf(MeGlob.Glob.User)
+            If _sipAnalyse Is Nothing Then _sipAnalyse = New ChartCreator.Itf(MeGlob.Glob.User)
             If MeGlob.Glob.Analyse Is Nothing Then MeGlob.Glob.Analyse = _sipAnalyse
             If Not CheckResultList() Then Return
             If optAll.Checked = True Then
@@ -204,7 +204,7 @@ Partial Public Class FormAnalyse
     Private Sub mem_imgCntrYear_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mem_imgCntrYear.Click
         Try
             Dim analyse As CountryAnalise
-            If _sipAnalyse Is Nothing Then _sipAnalyse = New Itf(MeGlob.Glob.User)
+            If _sipAnalyse Is Nothing Then _sipAnalyse = New ChartCreator.Itf(MeGlob.Glob.User)
             If MeGlob.Glob.Analyse Is Nothing Then MeGlob.Glob.Analyse = _sipAnalyse
             If Not CheckResultList() Then Return
             Dim defInt As Long() = Nothing
@@ -228,7 +228,7 @@ Partial Public Class FormAnalyse
     Private Sub mem_imgCntrCake_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mem_imgCntrCake.Click
         Try
             Dim analyse As CountryAnalise
-            If _sipAnalyse Is Nothing Then _sipAnalyse = New Itf(MeGlob.Glob.User)
+            If _sipAnalyse Is Nothing Then _sipAnalyse = New ChartCreator.Itf(MeGlob.Glob.User)
             If MeGlob.Glob.Analyse Is Nothing Then MeGlob.Glob.Analyse = _sipAnalyse
             If Not CheckResultList() Then Return
             If mem_comboCountrys.SelectedIndex = 0 Then
@@ -249,7 +249,7 @@ Partial Public Class FormAnalyse
 
     Private Sub mem_imgPatYear_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mem_imgPatYear.Click
         Try
-            If _sipAnalyse Is Nothing Then _sipAnalyse = New Itf(MeGlob.Glob.User)
+            If _sipAnalyse Is Nothing Then _sipAnalyse = New ChartCreator.Itf(MeGlob.Glob.User)
             If MeGlob.Glob.Analyse Is Nothing Then MeGlob.Glob.Analyse = _sipAnalyse
             If Not CheckResultList() Then Return
             If optAll.Checked = True Then
@@ -269,7 +269,7 @@ Partial Public Class FormAnalyse
     Private Sub mem_imgAppYear_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mem_imgAppYear.Click
         Try
             Dim analyse As ApplicantAnalise
-            If _sipAnalyse Is Nothing Then _sipAnalyse = New Itf(MeGlob.Glob.User)
+            If _sipAnalyse Is Nothing Then _sipAnalyse = New ChartCreator.Itf(MeGlob.Glob.User)
             If MeGlob.Glob.Analyse Is Nothing Then MeGlob.Glob.Analyse = _sipAnalyse
             If Not CheckResultList() Then Return
             Dim defInt As Long() = Nothing
@@ -293,7 +293,7 @@ Partial Public Class FormAnalyse
 
     Private Sub mem_imgTopRs_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mem_imgTopRs.Click
         Try
-            If _sipAnalyse Is Nothing Then _sipAnalyse = New Itf(MeGlob.Glob.User)
+            If _sipAnalyse Is Nothing Then _sipAnalyse = New ChartCreator.Itf(MeGlob.Glob.User)
             If MeGlob.Glob.Analyse Is Nothing Then MeGlob.Glob.Analyse = _sipAnalyse
             If Not CheckResultList() Then Return
             Dim defInt As Long() = Nothing
@@ -313,7 +313,7 @@ Partial Public Class FormAnalyse
 
     Private Sub fam_imgTopClassYear_Click(ByVal sender As Object, ByVal e As EventArgs) Handles fam_imgTopClassYear.Click
         Try
-            If _sipAnalyse Is Nothing Then _sipAnalyse = New Itf(MeGlob.Glob.User)
+            If _sipAnalyse Is Nothing Then _sipAnalyse = New ChartCreator.Itf(MeGlob.Glob.User)
             If MeGlob.Glob.Analyse Is Nothing Then MeGlob.Glob.Analyse = _sipAnalyse
             If Not CheckResultList() Then Return
             Dim defInt As Long() = Nothing
@@ -337,7 +337,7 @@ Partial Public Class FormAnalyse
 
     Private Sub fam_imgTopClass_Click(ByVal sender As Object, ByVal e As EventArgs) Handles fam_imgTopClass.Click
         Try
-            If _sipAnalyse Is Nothing Then _sipAnalyse = New Itf(MeGlob.Glob.User)
+            If _sipAnalyse Is Nothing Then _sipAnalyse = New ChartCreator.Itf(MeGlob.Glob.User)
             If MeGlob.Glob.Analyse Is Nothing Then MeGlob.Glob.Analyse = _sipAnalyse
             If Not CheckResultList() Then Return
             Dim defInt As Long() = Nothing
@@ -360,7 +360,7 @@ Partial Public Class FormAnalyse
 
     Private Sub Mem_imgTopClassPerYear_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mem_imgTopClassYear.Click
         Try
-            If _sipAnalyse Is Nothing Then _sipAnalyse = New Itf(MeGlob.Glob.User)
+            If _sipAnalyse Is Nothing Then _sipAnalyse = New ChartCreator.Itf(MeGlob.Glob.User)
             If MeGlob.Glob.Analyse Is Nothing Then MeGlob.Glob.Analyse = _sipAnalyse
             If Not CheckResultList() Then Return
             Dim defInt As Long() = Nothing
@@ -383,7 +383,7 @@ Partial Public Class FormAnalyse
 
     Private Sub Mem_imgTopClass_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mem_imgTopClass.Click
         Try
-            If _sipAnalyse Is Nothing Then _sipAnalyse = New Itf(MeGlob.Glob.User)
+            If _sipAnalyse Is Nothing Then _sipAnalyse = New ChartCreator.Itf(MeGlob.Glob.User)
             If MeGlob.Glob.Analyse Is Nothing Then MeGlob.Glob.Analyse = _sipAnalyse
             If Not CheckResultList() Then Return
             Dim defInt As Long() = Nothing
@@ -491,7 +491,7 @@ Partial Public Class FormAnalyse
             If name <> "" And name.Contains(".SiPDiag") Then
                 ' Opening a saved diagram needs only this form's instance, and MeGlob.Glob.Analyse
                 ' is not set here.
-                If _sipAnalyse Is Nothing Then _sipAnalyse = New Itf(MeGlob.Glob.User)
+                If _sipAnalyse Is Nothing Then _sipAnalyse = New ChartCreator.Itf(MeGlob.Glob.User)
                 _sipAnalyse.Open(name)
             End If
         Catch ex As Exception

@@ -4,9 +4,9 @@ Imports SipServerComm
 Namespace DocDataDownload
 ''' <summary>
 ''' Fills the values of documents. Texts and segments come in one request (SBODocData: info{usrid,
-''' lg} + doclist[did]*; answer docdata[did, memid, famid, cc, docno, kd, title, titlelg, abst, abstlg,
-''' clm, clmlg, dsc, dsclg, sgts]*), the family comment from the family's comment history, the
-''' figure from the document's front page.
+''' lg} + doclist[did]*; answer docdata[did, memid, famid, cc, docno, kd, pubdat, title, titlelg, abst,
+''' abstlg, clm, clmlg, dsc, dsclg, ass, inv, ipc, sgts]*), the family comment from the family's
+''' comment history, the figure from the document's front page.
 ''' </summary>
 Public Class DataDownloader
 
@@ -22,27 +22,7 @@ Public Class DataDownloader
 
     Friend Shared Sub Download(ByVal docs As Document(), ByVal usrId As Long, ByVal language As String, ByVal svr As SimpleInterface)
         If docs.Length = 0 Then Return
-        Dim x As New Manager()
-        x.AddTable("info") : x.AddField("usrid") : x.AddField("lg") : x.AddNew()
-        x.ValNum("usrid") = usrId : x.ValStr("lg") = language
-        x.AddTable("doclist") : x.AddField("did")
-        For Each id As Long In docs.Select(Function(d) d.DocId).Distinct()
-            x.AddNew() : x.ValNum("did") = id
-        Next
-        Dim res As String = ""
-        If Not svr.ExecuteProcess(ServerObject.Type.SBODocData, x.Source, res) Then Return
-        Dim r As New Manager(res)
-        Dim rows As New Dictionary(Of Long, Dictionary(Of String, String))
-        If r.SetTable("docdata") Then
-            While Not r.EOF
-                Dim row As New Dictionary(Of String, String)
-                For Each f As String In {"memid", "famid", "cc", "docno", "kd", "title", "titlelg", "abst", "abstlg", "clm", "clmlg", "dsc", "dsclg", "sgts"}
-                    row(f) = r.ValStr(f)
-                Next
-                rows(r.ValNum("did")) = row
-                r.MoveNext()
-            End While
-        End If
+        Dim rows As Dictionary(Of Long, Dictionary(Of String, String)) = ReadData(docs.Select(Function(d) d.DocId), usrId, language, svr)
         For Each d As Document In docs
             Dim row As Dictionary(Of String, String) = Nothing
             If Not rows.TryGetValue(d.DocId, row) Then Continue For
@@ -66,6 +46,34 @@ Public Class DataDownloader
             End If
         Next
     End Sub
+
+    ''' <summary>
+    ''' The fields of docdata by document id; empty when the server refuses.
+    ''' </summary>
+    Friend Shared Function ReadData(ByVal docIds As IEnumerable(Of Long), ByVal usrId As Long, ByVal language As String, ByVal svr As SimpleInterface) As Dictionary(Of Long, Dictionary(Of String, String))
+        Dim rows As New Dictionary(Of Long, Dictionary(Of String, String))
+        Dim x As New Manager()
+        x.AddTable("info") : x.AddField("usrid") : x.AddField("lg") : x.AddNew()
+        x.ValNum("usrid") = usrId : x.ValStr("lg") = language
+        x.AddTable("doclist") : x.AddField("did")
+        For Each id As Long In docIds.Distinct()
+            x.AddNew() : x.ValNum("did") = id
+        Next
+        Dim res As String = ""
+        If Not svr.ExecuteProcess(ServerObject.Type.SBODocData, x.Source, res) Then Return rows
+        Dim r As New Manager(res)
+        If r.SetTable("docdata") Then
+            While Not r.EOF
+                Dim row As New Dictionary(Of String, String)
+                For Each f As String In {"memid", "famid", "cc", "docno", "kd", "pubdat", "title", "titlelg", "abst", "abstlg", "clm", "clmlg", "dsc", "dsclg", "ass", "inv", "ipc", "sgts"}
+                    row(f) = r.ValStr(f)
+                Next
+                rows(r.ValNum("did")) = row
+                r.MoveNext()
+            End While
+        End If
+        Return rows
+    End Function
 
 End Class
 End Namespace

@@ -50,10 +50,20 @@ Public Class xmlSearch
     End Function
 
     ''' <summary>
-    ''' Splits a list typed by the user at ";" and "," into trimmed, non-empty terms.
+    ''' Splits a list at the given separators (names at ";" only, as they may hold commas) into
+    ''' trimmed, non-empty terms.
     ''' </summary>
-    Friend Shared Function SplitList(ByVal text As String) As String()
-        Return text.Split(";"c, ","c).Select(Function(t) t.Trim).Where(Function(t) t.Length > 0).ToArray
+    Friend Shared Function SplitList(ByVal text As String, Optional ByVal separators As String = ";") As String()
+        Return text.Split(separators.ToCharArray).Select(Function(t) t.Trim).Where(Function(t) t.Length > 0).ToArray
+    End Function
+
+    ''' <summary>
+    ''' A criterion of one col, wrapped.
+    ''' </summary>
+    Friend Shared Function Field(ByVal type As String, ByVal pos As Long, ByVal col As XElement) As String
+        Dim brk As XElement = Node("brk", type, pos, compareType.xsDefault)
+        brk.Add(col)
+        Return Wrap(brk)
     End Function
 
     ''' <summary>

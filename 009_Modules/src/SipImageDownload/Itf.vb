@@ -53,7 +53,7 @@ Public Class Itf
         Next
         Dim pdf As New IO.MemoryStream, offs As New List(Of Long)
         Dim put = Sub(s As String)
-                      Dim b() As Byte = Text.Encoding.ASCII.GetBytes(s)
+                      Dim b() As Byte = System.Text.Encoding.ASCII.GetBytes(s)
                       pdf.Write(b, 0, b.Length)
                   End Sub
         put("%PDF-1.4" & vbLf)
