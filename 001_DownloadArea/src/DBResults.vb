@@ -115,7 +115,7 @@ Public Class PatentMember
     Public SgtLmod As Date
     Public SgtLmodUsr As IxsaLix.Types.User
     Public DocStatus As SipServerComm.DocCmtStatus
-    Public AddFldData As SipServerComm.AdditionalFieldDataList
+    Public AddFldData As New SipServerComm.AdditionalFieldDataList
     Public HasDocLinks As Boolean
 
     Private meStat As MemberStatus

@@ -11,11 +11,23 @@ Public Class SipResultListRow
     Private meSections() As SIP.TextFormatting.FormatSection = {}
 
     ''' <summary>
-    ''' The thumbnail goes beside the text control, which fills the rest.
+    ''' The thumbnail goes beside the text control, which fills the rest. Creating the text window
+    ''' or a new font resets the format of the whole text, so the sections are formatted again
+    ''' (after the creation has finished).
     ''' </summary>
     Protected Overrides Sub OnCreateSubTextControl()
         MyBase.OnCreateSubTextControl()
         meSubTextPanel.Controls.Add(mePicture)
+        AddHandler meSubTextControl.HandleCreated, AddressOf SubText_HandleCreated
+        AddHandler meSubTextControl.FontChanged, AddressOf SubText_FontChanged
+        ApplyFormat()
+    End Sub
+
+    Private Sub SubText_HandleCreated(ByVal sender As Object, ByVal e As EventArgs)
+        meSubTextControl.BeginInvoke(New MethodInvoker(AddressOf ApplyFormat))
+    End Sub
+
+    Private Sub SubText_FontChanged(ByVal sender As Object, ByVal e As EventArgs)
         ApplyFormat()
     End Sub
 

@@ -64,6 +64,7 @@ Public Class ServerObject
         SBODocPages = 71
         SBOAnalyse = 72
         SBOApplicantTerms = 73
+        SBOResultSet = 80
     End Enum
 
 End Class

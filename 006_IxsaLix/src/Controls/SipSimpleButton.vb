@@ -8,6 +8,7 @@ Namespace Controls
     ''' </summary>
     Public Class SipSimpleButton
         Inherits Control
+        Implements System.ComponentModel.ISupportInitialize
 
         ''' <summary>
         ''' Flags: the low bits modify the look, the others pick a shape or kind of button.
@@ -617,6 +618,14 @@ Namespace Controls
             Return path
         End Function
 #End Region
+
+        Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
+            SuspendLayout()
+        End Sub
+
+        Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
+            ResumeLayout()
+        End Sub
 
     End Class
 End Namespace

@@ -98,7 +98,7 @@ Friend Class FormCommentHistory
         txtFamCmt.Text = If(lst.Count > 0, lst.OrderBy(Function(x) x.LastModified).Last.Comment, "")
     End Sub
 
-    Private Sub SaveFamComment()
+    Friend Sub SaveFamComment()
         Dim lst As New ServerFamCmtList(meItf.User.Id, Svr)
         lst.SetFamMemId(meMemId, meFamId)
         lst(meMemId) = txtFamCmt.Text
@@ -151,7 +151,7 @@ Friend Class FormCommentHistory
             .CrDate = x.ValDate("crtme"), .CrUsr = New User(x.ValNum("crusrid"), x.ValStr("crusrnme")), .LMod = x.ValDate("lmod"), .LModUsr = New User(x.ValNum("lmodusrid"), x.ValStr("lmodusrnme"))}
     End Function
 
-    Private Sub AddDocComment()
+    Friend Sub AddDocComment()
         If cboStatus.SelectedItem Is Nothing OrElse txtDocCmt.Text.Trim = "" Then Return
         Dim statId As Long = CType(cboStatus.SelectedItem, KeyValuePair(Of Long, String)).Key
         Dim x As Manager = DocCmtRequest(2, "docid", meDocId, "statid", statId, "cmt", txtDocCmt.Text.Trim)
@@ -162,7 +162,7 @@ Friend Class FormCommentHistory
         meItf.OnDocComment(meFamId, meMemId, meDocId, c.CmtId, If(Statuses.ContainsKey(c.StatId), Statuses(c.StatId), Nothing), False)
     End Sub
 
-    Private Sub DeleteDocComment()
+    Friend Sub DeleteDocComment()
         If grdDocCmt.SelectedRows.Count = 0 Then Return
         Dim c As DocumentComment = CType(grdDocCmt.SelectedRows(0).Tag, DocumentComment)
         DocCmtRequest(3, "cmtid", c.CmtId)
@@ -185,7 +185,7 @@ Friend Class FormCommentHistory
     ''' <summary>
     ''' Stores the values changed since they were read; those the server took are reported.
     ''' </summary>
-    Private Sub SaveFields()
+    Friend Sub SaveFields()
         Dim done As New AdditionalFieldDataList
         Dim old As AdditionalFieldDataList = New InAdditionalField(Svr).GetFieldData(meItf.User.Id, {meDocId}, 0)
         For Each r As DataGridViewRow In grdFields.Rows

@@ -1,0 +1,64 @@
+' Stand-in for the patent server: document comments with a status (inDocComment, 009 CommentHistory and 007 ServerDocComment).
+
+''' <summary>
+''' The comments of a network on its documents, each with one of the network's statuses (cmtstat: name,
+''' rank val, colour). Every network starts with the statuses Open, Relevant and Important.
+''' </summary>
+Public Module DocComments
+
+    Sub New()
+        Db.Exec("CREATE TABLE IF NOT EXISTS cmtstat(id INTEGER PRIMARY KEY, treeid INT, name TEXT, val INT, color TEXT)")
+        Db.Exec("CREATE TABLE IF NOT EXISTS doccmt(id INTEGER PRIMARY KEY, treeid INT, docid INT, statid INT, cmt TEXT, crusr INT, crtme TEXT, lmodusr INT, lmod TEXT)")
+        If Db.Num("SELECT count(*) FROM cmtstat") = 0 Then
+            Db.Exec("INSERT INTO cmtstat(treeid, name, val, color) SELECT id, 'Open', 1, '#808080' FROM tree UNION ALL SELECT id, 'Relevant', 2, '#FFA500' FROM tree UNION ALL SELECT id, 'Important', 3, '#D00000' FROM tree")
+        End If
+    End Sub
+
+    Private Function Comments(where As String, ParamArray args() As Object) As List(Of Row)
+        Return Db.Rows("SELECT c.id cmtid, c.docid, m.famid, c.statid, c.cmt, c.crtme, c.crusr crusrid, k.nme crusrnme, c.lmod, c.lmodusr lmodusrid, l.nme lmodusrnme " &
+                       "FROM doccmt c JOIN doc d ON d.id=c.docid JOIN mem m ON m.id=d.memid LEFT JOIN usr k ON k.id=c.crusr LEFT JOIN usr l ON l.id=c.lmodusr WHERE " & where & " ORDER BY c.id", args)
+    End Function
+
+    ''' <summary>
+    ''' inDocComment: info{usrid, action}. Without action, for doclst[docid]: the network's statuses
+    ''' DocCmtStatList[id, name, val, color] and per document with comments the status of its newest one,
+    ''' DocCommentList[memId, famId, statId, val]. Action 1: the statuses and the comments of info.docid,
+    ''' doccmt[cmtid, docid, famid, statid, cmt, crtme, crusrid, crusrnme, lmod, lmodusrid, lmodusrnme]; 2
+    ''' adds info.cmt with info.statid (a status of the network) to info.docid, answering its doccmt row;
+    ''' 3 deletes comment info.cmtid (its writer or an administrator only).
+    ''' </summary>
+    <Proc(ServerObject.Type.inDocComment)>
+    Public Function DocComment(r As Request) As String
+        Dim u = r.User(), i = r.Item("info"), tree = u("treeid"), now As String = Db.Now14()
+        Dim a As Answer = New Answer().Query("DocCmtStatList", "SELECT id, name, val, color FROM cmtstat WHERE treeid=? ORDER BY val", tree)
+        Select Case i.Num("action")
+            Case 0
+                a.Table("DocCommentList")
+                For Each d In r.Rows("doclst")
+                    Dim x = Db.First("SELECT d.memid memId, m.famid famId, c.statid statId, s.val FROM doccmt c JOIN cmtstat s ON s.id=c.statid JOIN doc d ON d.id=c.docid " &
+                                     "JOIN mem m ON m.id=d.memid WHERE c.docid=? AND c.treeid=? ORDER BY c.id DESC LIMIT 1", d.Num("docid"), tree)
+                    If x IsNot Nothing Then a.AddRow(x)
+                Next
+            Case 1
+                a.Table("doccmt")
+                Comments("c.docid=? AND c.treeid=?", i.Num("docid"), tree).ForEach(Sub(x) a.AddRow(x))
+            Case 2
+                If Db.Num("SELECT count(*) FROM cmtstat WHERE id=? AND treeid=?", i.Num("statid"), tree) = 0 Then Throw New Refusal("Unknown comment status " & i.Num("statid") & ".")
+                If Db.Num("SELECT count(*) FROM doc WHERE id=?", i.Num("docid")) = 0 Then Throw New Refusal("Unknown document " & i.Num("docid") & ".")
+                If i.Str("cmt").Trim() = "" Then Throw New Refusal("The comment is empty.")
+                Dim id As Long = Db.Insert("INSERT INTO doccmt(treeid, docid, statid, cmt, crusr, crtme, lmodusr, lmod) VALUES (?, ?, ?, ?, ?, ?, ?, ?)",
+                                           tree, i.Num("docid"), i.Num("statid"), i.Str("cmt").Trim(), u("id"), now, u("id"), now)
+                a.Table("doccmt")
+                Comments("c.id=?", id).ForEach(Sub(x) a.AddRow(x))
+            Case 3
+                Dim c = Db.First("SELECT crusr FROM doccmt WHERE id=? AND treeid=?", i.Num("cmtid"), tree)
+                If c Is Nothing Then Throw New Refusal("Unknown comment " & i.Num("cmtid") & ".")
+                If c.Num("crusr") <> u.Num("id") AndAlso u.Num("superadmin") <> 1 Then Throw New Refusal("Only the writer may delete this comment.")
+                Db.Exec("DELETE FROM doccmt WHERE id=?", i.Num("cmtid"))
+            Case Else
+                Throw New Refusal("Unknown action " & i.Num("action") & ".")
+        End Select
+        Return a.ToString()
+    End Function
+
+End Module

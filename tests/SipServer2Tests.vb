@@ -1,0 +1,453 @@
+Imports System.IO
+Imports IxsaLix.Data.Database
+Imports IxsaLix.Data.XML
+Imports Xunit
+Imports T = SipServerComm.ServerObject.Type
+
+''' <summary>
+''' The processes 001_DownloadArea sends, against the SipServer stand-in through SipServerComm.SimpleInterface,
+''' with requests built as 001's ServerCommunicator, ConditionMaker, DownloadBibData, DownloadClmDsc,
+''' FormPublishResultSet and SearchHistoryManager build them (users see SipServerFixture).
+''' </summary>
+<Collection("SipServer")>
+Public Class SipServer2Tests
+
+#Region "helpers"
+    Private Function Ask(procNo As T, xml As String, ByRef retId As Long) As String
+        Dim res As String = ""
+        Dim svr As New SipServerComm.SimpleInterface() With {.ShowErrorWindow = False}
+        svr.ExecuteProcess(procNo, xml, res, retId)
+        Return res
+    End Function
+
+    Private Function Ok(procNo As T, xml As String) As Manager
+        Dim retId As Long = -1
+        Dim res As String = Ask(procNo, xml, retId)
+        Assert.True(retId = 0, res)
+        Dim x As New Manager(res)
+        Assert.True(x.IsValid, res)
+        Return x
+    End Function
+
+    Private Function Refused(procNo As T, xml As String) As String
+        Dim retId As Long = 0
+        Dim res As String = Ask(procNo, xml, retId)
+        Assert.NotEqual(0L, retId)
+        Return res
+    End Function
+
+    Private Shared Function Col(x As Manager, tab As String, fld As String, Optional raw As Boolean = False) As List(Of String)
+        Dim l As New List(Of String)
+        If x.SetTable(tab) Then
+            While Not x.EOF
+                l.Add(If(raw, x.Value(fld), x.ValStr(fld)))
+                x.MoveNext()
+            End While
+        End If
+        Return l
+    End Function
+
+    ''' <summary>
+    ''' A request of one table and one row, as 001 writes it: Req("info", "usrId", 42, ...).
+    ''' </summary>
+    Private Shared Function Req(tab As String, ParamArray nameVal() As Object) As String
+        Dim x As New Manager()
+        x.AddTable(tab)
+        For n As Integer = 0 To nameVal.Length - 2 Step 2
+            x.AddField(CStr(nameVal(n)))
+        Next
+        x.AddNew()
+        For n As Integer = 0 To nameVal.Length - 2 Step 2
+            x.Value(CStr(nameVal(n))) = If(TypeOf nameVal(n + 1) Is Boolean, CStr(nameVal(n + 1)).ToLower(), CStr(nameVal(n + 1)))
+        Next
+        Return x.Source
+    End Function
+
+    ''' <summary>
+    ''' Adds a table of one field with a row per value, as 001 writes its id lists.
+    ''' </summary>
+    Private Shared Function AddList(xml As String, tab As String, fld As String, vals As IEnumerable(Of Object)) As String
+        Dim x As New Manager(xml)
+        x.AddTable(tab)
+        x.AddField(fld)
+        For Each v In vals
+            x.AddNew()
+            x.Value(fld) = CStr(v)
+        Next
+        Return x.Source
+    End Function
+
+    ''' <summary>
+    ''' ServerCommunicator.AddInfoValues of user 42: info, select and par{cnt=50} appended.
+    ''' </summary>
+    Private Shared Function SB(inStr As String, Optional usr As Long = 42, Optional pw As String = Nothing) As String
+        Dim q As New Manager()
+        q.Source = inStr
+        If q.IsValid = False Then q = New Manager()
+        q.AddTable("info")
+        For Each f In {"nsts", "usrid", "pw", "lic", "content", "extrst", "image", "abst", "rtf", "staticresult", "language", "isSubSearch", "citoptions"}
+            q.AddField(f)
+        Next
+        q.AddNew()
+        q.ValNum("usrid") = usr : q.ValStr("pw") = If(pw, "secret" & usr) : q.ValNum("lic") = 16
+        q.ValBool("nsts") = False : q.ValBool("extrst") = True : q.ValBool("content") = True : q.ValBool("image") = False : q.ValBool("abst") = False
+        q.ValBool("rtf") = False : q.ValBool("staticresult") = True : q.ValBool("isSubSearch") = False : q.ValStr("citoptions") = "" : q.Value("language") = "de"
+        q.AddTable("select")
+        q.AddField("val")
+        For Each v In {"famid", "memid", "cc", "docno", "mufiled", "muvsn", "mutitle", "muass", "muinv"}
+            q.AddNew() : q.Value("val") = v
+        Next
+        q.AddTable("par")
+        q.AddField("cnt")
+        q.AddNew()
+        q.Value("cnt") = "50"
+        Return q.Source
+    End Function
+
+    ''' <summary>
+    ''' ConditionMaker.CreateStdCondition of the fields (SearchArea fragments), joined by and.
+    ''' </summary>
+    Private Shared Function Cond(ParamArray fields() As String) As String
+        Return "<Search><cnd>" & String.Join("<op val='and' idx='0' pos='0' cmp='0' />", fields) & "</cnd></Search>"
+    End Function
+
+    ''' <summary>
+    ''' SBFullText: one col per text column with the query as typed in d1 (cmp 11).
+    ''' </summary>
+    Private Shared Function Ft(query As String, ParamArray cols() As String) As String
+        Return "<brk val=""ft"" idx=""1"" pos=""0"" cmp=""0"">" & String.Join("<op val=""or"" idx=""0"" pos=""0"" cmp=""0"" />", cols.Select(Function(c) "<col val=""" & c & """ idx=""2"" pos=""0"" cmp=""11"" d1=""" & Security.SecurityElement.Escape(query) & """ />")) & "</brk>"
+    End Function
+
+    Private Function Search(cond As String) As Manager
+        Return Ok(T.execSearch, SB(cond))
+    End Function
+
+    Private Shared Function Fams(x As Manager) As String
+        Return String.Join(",", Col(x, "Result", "famId").Distinct())
+    End Function
+
+    ''' <summary>
+    ''' ServerCommunicator.SearchMore: par{min, cnt, svrtabid, ...} + the search block.
+    ''' </summary>
+    Private Shared Function More(tab As String, min As Long, cnt As Long, Optional usr As Long = 42) As String
+        Dim rq As New Manager()
+        rq.AddTable("par")
+        For Each f In {"min", "cnt", "svrtabid", "content", "image", "rtf", "abst", "language", "usrid", "svrCreateUser"}
+            rq.AddField(f)
+        Next
+        rq.AddNew()
+        rq.Value("min") = CStr(min) : rq.Value("cnt") = CStr(cnt) : rq.Value("svrtabid") = tab : rq.Value("usrid") = CStr(usr) : rq.Value("svrCreateUser") = "0" : rq.Value("language") = "de"
+        rq.ValBool("content") = True : rq.ValBool("rtf") = False
+        Return SB(rq.Source, usr)
+    End Function
+
+    ''' <summary>
+    ''' ConditionMaker.CreatePatNoCondition + the search block.
+    ''' </summary>
+    Private Shared Function PatNos(opt As Integer, ParamArray nos()() As String) As String
+        Dim x As New Manager()
+        x.AddTable("patSearchinfo") : x.AddField("searchOptions") : x.AddNew() : x.ValNum("searchOptions") = opt
+        x.AddTable("patlist") : x.AddField("cc") : x.AddField("dn") : x.AddField("kd")
+        For Each n In nos
+            x.AddNew() : x.Value("cc") = n(0) : x.Value("dn") = n(1) : x.Value("kd") = n(2)
+        Next
+        Return SB(x.Source)
+    End Function
+
+    Private Shared Function NewDb(script As String) As String
+        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".db")
+        Dim db As New Connector
+        File.WriteAllBytes(path, {})
+        Assert.True(db.Connect(path))
+        Assert.True(db.Execute(File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, script))))
+        db.Close()
+        Return path
+    End Function
+
+    Private Shared Function DbRows(path As String, sql As String) As String()
+        Dim db As New Connector, l As New List(Of String)
+        db.Connect(path)
+        Dim rs As RecordSet = db.GetRecordSet(sql)
+        While rs.ReadNext()
+            l.Add(String.Join("|", rs.Columns.Cast(Of DataColumn).Select(Function(c) rs.ValStr(c.ColumnName))))
+        End While
+        db.Close()
+        Return l.ToArray()
+    End Function
+#End Region
+
+    <Fact>
+    Public Sub Search_FirstPageThenMoreToTheEnd()
+        Dim all = Search(Cond("<brk val=""pubdat"" idx=""1"" pos=""0"" cmp=""0""><col val=""pubdat"" idx=""2"" pos=""0"" cmp=""6"" d1=""20000101"" d2=""0"" /></brk>"))
+        Dim tab = Col(all, "info", "svrTabId")(0)
+        Assert.Equal({"87", "50"}, {Col(all, "info", "max")(0), Col(all, "info", "actrows")(0)})
+        Assert.Equal("1011", Col(all, "Result", "memId")(0))
+        Dim p2 = Ok(T.searchMore, More(tab, 50, 50))
+        Assert.Equal({"50", "37"}, {Col(p2, "info", "startpos")(0), Col(p2, "info", "actrows")(0)})
+        Assert.Equal("1304", Col(p2, "Result", "memId").Last())
+        Assert.Equal("all data's read", Refused(T.searchMore, More(tab, 87, 50)))
+        ' the full-text terms come back for highlighting
+        Assert.Equal("pump*", Col(Search(Cond(Ft("pump*", "ntitle"))), "info", "srchwords")(0))
+    End Sub
+
+    <Theory>
+    <InlineData("<brk val='ft'><col val='ntitle' cmp='11' d1='pump* not vacuum' /></brk>", "1,8,20,25,26")>
+    <InlineData("<brk val='ft'><col val='nabst' cmp='11' d1='""magnetic coupling"" or (viscous and gea?)' /></brk>", "1,8")>
+    <InlineData("<brk val='ass'><col val='ass' cmp='7'><val val='nordtal' cmp='7' /><op val='or' /><val val='contoso automation' cmp='7' /></col></brk>", "1,6,8,13,15,16,20,23,26,30")>
+    <InlineData("<brk val='inv'><col val='inv' cmp='7'><val val='keller' cmp='7' /></col></brk>", "1,16,24")>
+    <InlineData("<brk val='cc'><col val='cc' cmp='8' cclst='EP' /></brk><op val='and' /><brk val='ipc'><col val='ipc' cmp='7'><val val='F04*' cmp='7' /></col></brk>", "20")>
+    <InlineData("<brk val='filed'><col val='filed' cmp='6' d1='20150101' d2='20151231' /></brk>", "11,12,13,14,15,16")>
+    <InlineData("<brk val='ls'><col val='ls' cmp='7'><val val='granted' cmp='7' /></col></brk><op val='and' /><brk val='cc'><col val='cc' cmp='8' cclst='DE' /></brk>", "5,7,14,16,19,26,27,28")>
+    <InlineData("<brk val='sgt'><col val='insgt' cmp='8' sgtlst='100000003' sgtnamelist='100000003#Positive displacement pumps##' /></brk>", "8,20,26,30")>
+    <InlineData("<brk val='memlst'><col val='memlst' cmp='8' memlst='1011,1021' wholefam='1' /></brk>", "1,2")>
+    <InlineData("<brk val='addfldpub'><col val='addfldpub' cmp='7'><val val='aqua' cmp='7' /></col></brk>", "1")>
+    <InlineData("<brk val='ft'><col val='nclm' cmp='7'><fct val='near'><brk><val val='impeller' /><op val=',' /><val val='coupling' /></brk></fct></col></brk>", "1")>
+    Public Sub Search_FieldsOperatorsAndTerms(field As String, fams As String)
+        Assert.Equal(fams, SipServer2Tests.Fams(Search(Cond(field))))
+    End Sub
+
+    <Fact>
+    Public Sub PatentNumberSearch_NotFoundComeBackApart()
+        Dim x = Ok(T.execPatNoSearch, PatNos(0, {"EP", "3103517", "A1"}, {"", "DE102011104231", ""}, {"US", "99999", ""}))
+        Assert.Equal({"1022", "1011"}, Col(x, "Result", "memId"))
+        Assert.Equal({"US:99999"}, Col(x, "Miss", "CC").Zip(Col(x, "Miss", "dno"), Function(a, b) a & ":" & b))
+        Assert.Equal({"1021", "1022"}, Col(Ok(T.execPatNoSearchOptExt, PatNos(1, {"EP", "3103517", ""})), "Result", "memId"))
+    End Sub
+
+    <Fact>
+    Public Sub CombineTwoResults_AndOrNot()
+        Dim tabA = Col(Search(Cond(Ft("pump* not vacuum", "ntitle"))), "info", "svrTabId")(0)
+        Dim tabB = Col(Search(Cond("<brk val='ass'><col val='ass' cmp='7'><val val='nordtal' cmp='7' /></col></brk>")), "info", "svrTabId")(0)
+        Dim comp = Function(op As String) Fams(Ok(T.compResLst, Req("info", "usrId", 42, "svrtab1", tabA, "svrtab2", tabB, "svrCreateUser1", 0, "svrCreateUser2", 0, "compare", "A" & op & "B")))
+        Assert.Equal("1,8,20,26", comp("and"))
+        Assert.Equal("1,8,20,25,26,30", comp("or"))
+        Assert.Equal("25", comp("not"))
+        Assert.Equal("30", Fams(Ok(T.compareSets, Req("info", "svrtab1", tabB, "svrtab2", tabA, "compare", "AnotB"))))
+        Assert.Equal("1011,1012,1081,1082", String.Join(",", Col(Ok(T.getMemIdsFromResSets, Req("par", "svrtabid", tabB, "usrid", 42)), "result", "midlst")(0).Split(","c).Take(4)))
+        Refused(T.compResLst, Req("info", "usrId", 50, "svrtab1", tabA, "svrtab2", tabB, "compare", "AandB"))
+    End Sub
+
+    <Fact>
+    Public Sub CitationSearch_CitedAndCitingBySource()
+        Dim cit = Function(svrTab As String, cited As Boolean, citing As Boolean, fam As Boolean, mask As Long, sel As Long())
+                      Dim rq As New Manager()
+                      rq.AddTable("par")
+                      For Each f In {"citcnt", "svrtabid", "extrst", "cition", "cited", "ordrCitation", "ordrCited", "fam", "sel", "selmask", "staticresult", "usrid"}
+                          rq.AddField(f)
+                      Next
+                      rq.AddNew()
+                      rq.ValNum("usrid") = 42 : rq.ValNum("citcnt") = 1 : rq.ValStr("svrtabid") = svrTab : rq.ValBool("extrst") = True : rq.ValNum("ordrCitation") = 1 : rq.ValNum("ordrCited") = 1
+                      rq.ValNum("selmask") = mask : rq.ValBool("staticresult") = True : rq.ValBool("cition") = cited : rq.ValBool("cited") = citing : rq.ValBool("fam") = fam : rq.ValBool("sel") = sel.Length > 0
+                      Return Ok(T.supCitResults, SB(AddList(rq.Source, "selMemId", "m", sel.Cast(Of Object))))
+                  End Function
+        Dim tab = Col(Ok(T.execPatNoSearch, PatNos(0, {"DE", "102012112693", "U1"})), "info", "svrTabId")(0)
+        Assert.Equal({"1011", "1021"}, Col(cit(tab, True, False, False, 0, {}), "Result", "memId"))
+        Assert.Equal("0", Col(cit(tab, True, False, False, 1, {}), "info", "max")(0))
+        Assert.Equal({"1034", "1073", "1283"}, Col(cit("", False, True, False, 2, {1011}), "Result", "memId"))
+        Assert.Equal("3,7,28", Fams(cit("", False, True, True, 2, {1011})))
+    End Sub
+
+    <Fact>
+    Public Sub WordListAndQueryInSelectedMembers()
+        Dim w = Ok(T.getWordListFromSearchField, AddList(SB(""), "WordListParams", "srchWord", {"pump*"}))
+        Assert.Equal("3###04pump06pumped05pumps", Col(w, "WordList", "wordResult")(0))
+        Assert.Equal("1###08impeller", Col(Ok(T.getWordListFromSearchField, SB(Req("WordListParams", "srchWord", "imp?ller", "limit", 250000))), "WordList", "wordResult")(0))
+        ' FormSemantikSearch.serverFunct: par{svrtabid, usrid, searchStr} + memLstCnt + memIds
+        Dim q = Req("par", "svrtabid", "", "usrid", "42", "searchStr", """magnetic coupling"" or viscous")
+        q = AddList(AddList(q, "memLstCnt", "memCnt", {3}), "memIds", "id", {1011, 1081, 1021})
+        Assert.Equal({"1011", "1081"}, Col(Ok(T.SearchString, q), "Result", "memId"))
+    End Sub
+
+    <Fact>
+    Public Sub CsvExport_TableAndSelection()
+        Dim tab = Col(Ok(T.execPatNoSearch, PatNos(0, {"DE", "102011104231", "A1"}, {"EP", "3103517", "A1"})), "info", "svrTabId")(0)
+        Dim all = Ask(T.downloadCSV, Req("info", "usrId", 42, "complRes", True, "svrTabId", tab, "separator", ";", "addfld", True, "docid", False, "excellink", "HYPERLINK", "appendexcellink", False), 0)
+        Dim lines = all.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        Assert.Equal("""Internal reference"";""Product line""§||||§""DE 102011104231 B4"";""2014-12-27"";""Centrifugal pump with magnetic coupling"";""Nordtal Pumpen GmbH"";""Anna Berger; Jonas Keller"";""REF-0001"";""Aqua"";""http://www.docviewer.example/13_Data/PatentViewer.aspx?typ=1&ff=&m=1011""", lines(0))
+        Assert.Equal(2, lines.Length)
+        Dim sel = Ask(T.downloadCSV, AddList(Req("info", "complRes", False, "separator", ",", "usrId", 42, "addfld", False, "docid", True, "excellink", "HYPERLINK", "appendexcellink", True), "memlist", "mid", {1022}), 0)
+        Assert.Equal("10222,""EP 3103517 B1"",""2014-04-22"",""Check valve for low-pressure water lines"",""Rotmann Hydraulik GmbH"",""Peter Vogt"",""=HYPERLINK(""""http://www.docviewer.example/13_Data/PatentViewer.aspx?typ=1&ff=&m=1022"""")""" & vbLf, sel)
+    End Sub
+
+    ''' <summary>
+    ''' DownloadBibData.CreateDownldXml: memlist + info + SelectList and an attribute table per entity of DownLd.db.
+    ''' </summary>
+    Private Shared Function BibRequest(legStat As Boolean, mems As Long(), Optional lmod As String = "") As String
+        Dim map = NewDb("DownLd.sql")
+        Dim x As New Manager()
+        x.AddTable("memlist") : x.AddField("mId") : x.AddField("lmod") : x.AddField("freelsupd") : x.AddField("lsdte")
+        For Each m In mems
+            x.AddNew() : x.ValNum("mId") = m
+            If lmod <> "" Then x.Value("lmod") = lmod
+        Next
+        x.AddTable("info")
+        For Each f In {"usrid", "pw", "legstat", "memtab", "appversion", "memmiss", "withccflt", "ccflt", "isNetLoad", "withabst", "update", "uminfo"}
+            x.AddField(f)
+        Next
+        x.AddNew()
+        x.Value("usrid") = "42" : x.Value("pw") = "secret42" : x.ValBool("legstat") = legStat : x.Value("memtab") = "" : x.Value("appversion") = "60000" : x.Value("memmiss") = "true"
+        x.ValBool("withccflt") = False : x.Value("ccflt") = "" : x.ValBool("withabst") = True : x.ValBool("isNetLoad") = False : x.ValBool("update") = False : x.Value("uminfo") = ""
+        x.AddTable("SelectList") : x.AddField("tab") : x.AddField("dst")
+        Dim etys = DbRows(map, "select Entity, [Distinct] from Entity" & If(legStat, "", " where isRs = 0"))
+        For Each e In etys
+            x.AddNew() : x.Value("tab") = e.Split("|"c)(0) : x.Value("dst") = e.Split("|"c)(1)
+        Next
+        For Each e In etys
+            x.AddTable(e.Split("|"c)(0)) : x.AddField("val")
+            For Each a In DbRows(map, "Select Attribute from Attribute where entity='" & e.Split("|"c)(0) & "'")
+                x.AddNew() : x.Value("val") = a
+            Next
+        Next
+        File.Delete(map)
+        Return x.Source
+    End Function
+
+    <Fact>
+    Public Sub DownloadBibliographicData_ImportedIntoStaging()
+        ' orderfampre: members to load, families, balance
+        Dim order = Ok(T.orderfampre, AddList(Req("info", "famcnt", "0", "usrid", 42, "pw", "secret42", "legstat", True, "withccflt", False, "ccflt", "", "isfamily", False, "isnetload", False, "withabst", True, "update", False), "memlist", "mId", {1011, 1012, 1031}))
+        Assert.Equal({"1:1011", "1:1012", "3:1031"}, Col(order, "memlst", "fid").Zip(Col(order, "memlst", "mid"), Function(a, b) a & ":" & b))
+        Assert.Equal({"20161215"}, Col(order, "memlst", "lmod").Take(1))
+        Dim balance = CLng(Col(order, "result", "balance")(0))
+        ' documentdetail of three members, imported by QuickXml as DownloadBibData hands it over
+        Dim res = Ask(T.documentdetail, BibRequest(True, {1011, 1012, 1031}), 0)
+        Assert.DoesNotContain("<?xml", res)
+        Dim staging = NewDb("QuickXmlEmpty.sql"), xmlFile = Path.Combine(Path.GetTempPath(), "DownloadResult1_" & Guid.NewGuid().ToString("N") & ".xml")
+        File.WriteAllText(xmlFile, res)
+        Assert.True(New QuickXml.Itf().SetSource(xmlFile, , staging, True))
+        Assert.Equal({"1|1011", "1|1012", "3|1031"}, DbRows(staging, "select frfid, frmid from frel order by frmid"))
+        Assert.Equal({"10111|1011|DE|102011104231|A1", "10112|1011|DE|102011104231|B4"}, DbRows(staging, "select * from docrel where drmid = 1011 order by drdid"))
+        Assert.Equal({"Battery cell housing with cooling channels"}, DbRows(staging, "select distinct tt from title where tdid in (10311)"))
+        Assert.Equal({"Nordtal Pumpen GmbH"}, DbRows(staging, "select auname from assuni where auaid in (select asaid from ass where asdid = 10111)"))
+        Assert.Equal({"F04D13/02|1", "F04D29/42|0"}, DbRows(staging, "select t.ittxt, i.ict from ipc i join ipcTerm t on t.itid = i.ici where i.icd = 10111 order by 1"))
+        Assert.Equal(4, DbRows(staging, "select * from fmRelAll where frafid = 3").Length)
+        Assert.Equal({"1011|5"}, DbRows(staging, "select rsmid, rsorg from rs where rsmid = 1011"))
+        Assert.Equal({"1"}, DbRows(staging, "select icmfid from incmt"))
+        File.Delete(xmlFile) : File.Delete(staging)
+        ' up to date: nothing but memmiss, and no credit spent; without legal status no rs
+        Dim again As New Manager(Ask(T.documentdetail, BibRequest(False, {1011, 1012}, "20990101120000"), 0))
+        Assert.Equal({"1011", "1012"}, Col(again, "memmiss", "mid"))
+        Assert.Empty(Col(again, "frel", "frfid"))
+        Assert.False(again.SetTable("rs"))
+        Assert.Equal(CStr(balance - 3), Col(Ok(T.orderfampre, AddList(Req("info", "usrid", 42, "pw", "secret42", "isfamily", True), "memlist", "mId", {1011})), "result", "balance")(0))
+    End Sub
+
+    <Fact>
+    Public Sub DownloadFullText_ClaimsDescriptionAbstract()
+        ' DownloadClmDsc.CreateDownldXml: the first attribute (the document id) is not asked for
+        Dim x As New Manager(AddList(Req("info", "usrid", 42, "pw", "secret42"), "doclist", "dId", {10111, 10311}))
+        x.AddTable("SelectList") : x.AddField("tab") : x.AddField("dst")
+        For Each ety In {"clm", "dsc", "abst2"}
+            x.AddNew() : x.Value("tab") = ety : x.Value("dst") = "false"
+        Next
+        For Each ety In {"clm", "dsc", "abst2"}
+            x.AddTable(ety) : x.AddField("val")
+            x.AddNew() : x.Value("val") = "lg"
+            x.AddNew() : x.Value("val") = If(ety = "abst2", "abst", ety)
+        Next
+        Dim res = Ok(T.pattextClmDsc, "<SipRoot SipVersion=""1"">" & x.Source.Substring(x.Source.IndexOf(">") + 1))
+        Assert.Equal({"10111", "10311"}, Col(res, "clm", "cdid"))
+        Assert.StartsWith("1. A centrifugal pump", Col(res, "clm", "clm")(0))
+        Assert.Equal({"en", "en"}, Col(res, "dsc", "lg"))
+        Assert.StartsWith("A housing for prismatic", Col(res, "abst2", "abst")(1))
+    End Sub
+
+    <Fact>
+    Public Sub PublishResultSet_ToAnotherUser()
+        Dim tab = Col(Search(Cond(Ft("valve*", "ntitle"))), "info", "svrTabId")(0)
+        Dim found = Ok(T.getUsrIdsFromNames, AddList(New Manager().Source, "rstusrnme", "usrnme", {"BJones", "nobody"}))
+        Assert.Equal({"43|Ben|Jones|Fabrikam"}, {String.Join("|", {"usrid", "prenme", "nme", "cmpnme"}.Select(Function(f) Col(found, "result", f)(0)))})
+        Dim pub = Function(usr As Long) Ok(T.getUsrThatHasPublication, Req("info", "rstId", tab, "usrId", usr))
+        Assert.Equal({"42:0"}, Col(pub(42), "assUsr", "usrid").Zip(Col(pub(42), "assUsr", "pms"), Function(a, b) a & ":" & b))
+        Ok(T.ADD_RST_USER, Req("rstpub", "srcusrid", 42, "tarusrid", 43))
+        Assert.Equal({"42", "43"}, Col(pub(42), "pubusr", "usrid"))
+        Refused(T.searchMore, More(tab, 0, 50, 43))
+        Ok(T.CHANGE_RST_PMS, Req("rstpub", "rstid", tab, "usrid", 43, "prm", 1))
+        Ok(T.searchMore, More(tab, 0, 50, 43))
+        Assert.Equal({"42:0", "43:1"}, Col(pub(43), "assUsr", "usrid").Zip(Col(pub(43), "assUsr", "pms"), Function(a, b) a & ":" & b))
+        Refused(T.ADD_RST_USER, Req("rstpub", "srcusrid", 43, "tarusrid", 44))
+        Refused(T.CHANGE_RST_PMS, Req("rstpub", "rstid", tab, "usrid", 42, "prm", 1))
+    End Sub
+
+    <Fact>
+    Public Sub PublicSegments_ListDetailsTableAndAssign()
+        Dim lst = Ok(T.readSegmentList, SB(""))
+        Assert.Equal({"100000001", "100000002", "100000003", "100000005", "100000006", "100000007"}, Col(lst, "sgt", "id"))
+        Assert.Equal("4", Col(lst, "sgt", "famcnt")(2))
+        Dim info = Function(procId As Integer) Req("info", "usrid", 42, "pw", "secret42", "sgtid", 100000003, "procid", procId)
+        Assert.Equal({"1", "2"}, Col(Ok(T.getSegmentInfo, info(1)), "fltnet", "filterid"))
+        Dim setXml As New Manager(info(2))
+        setXml.AddTable("sgt")
+        For Each f In {"dtlchg", "usrchg", "sgtid", "title", "cmt", "dsc", "stdfltchg", "stdfltid", "srchchg", "srchid"}
+            setXml.AddField(f)
+        Next
+        setXml.AddNew()
+        setXml.ValNum("dtlchg") = 1 : setXml.ValNum("usrchg") = 0 : setXml.ValNum("srchchg") = 0 : setXml.ValNum("stdfltchg") = 0 : setXml.ValStr("title") = "Displacement pumps" : setXml.ValStr("cmt") = "" : setXml.ValStr("dsc") = "" : setXml.ValNum("sgtid") = 100000003 : setXml.ValNum("srchid") = 0 : setXml.ValNum("stdfltid") = 1
+        Ok(T.setSegmentInfo, setXml.Source)
+        Assert.Contains("Displacement pumps", Col(Ok(T.readSegmentList, SB("")), "sgt", "txt"))
+        ' assign (famsgt + search block), then the segment as a result table, whole families or not
+        Dim assign As New Manager()
+        assign.AddTable("famsgt") : assign.AddField("s") : assign.AddField("m")
+        assign.AddNew() : assign.ValNum("s") = 100000006 : assign.ValNum("m") = 1022
+        Ok(T.assignMemsToSegment, SB(assign.Source))
+        Dim segTab = Function(id As Long, whole As Boolean) Ok(T.extTabFromSeg, Req("info", "sgtId", id, "usrid", 42, "pw", "secret42", "action", 1, "wholeFam", whole))
+        Dim seg = segTab(100000006, False)
+        Assert.Equal({"1131", "1022"}, Col(seg, "Result", "memId"))
+        Assert.Equal({"2", "2"}, {Col(seg, "info", "max")(0), Col(seg, "info", "unread")(0)})
+        Assert.Equal(6, Col(segTab(100000006, True), "Result", "memId").Count)
+        Dim add As New Manager(Req("info", "parid", 100000006, "usrid", 42))
+        add.AddTable("newsgt") : add.AddField("parid") : add.AddField("id") : add.AddField("txt")
+        add.AddNew() : add.ValNum("parid") = 100000006 : add.ValNum("id") = 1234 : add.ValStr("txt") = "Empty"
+        Dim sgt As String = Col(Ok(T.InAddSgtTree, add.Source), "newsgt", "newid")(0), retId As Long = -1
+        Assert.Equal("all data's read", Ask(T.extTabFromSeg, Req("info", "sgtId", sgt, "usrid", 42, "pw", "secret42", "action", 1, "wholeFam", False), retId))
+        Assert.Equal(0L, retId)
+        Ok(T.InDelSgtTree, Req("info", "usrid", 42, "pw", "", "sgtid", sgt))
+        Refused(T.extTabFromSeg, Req("info", "sgtId", 100000004, "usrid", 42, "pw", "secret42", "action", 1, "wholeFam", False))
+    End Sub
+
+    ''' <summary>
+    ''' A searchHistory request of user 44 as SearchHistoryManager writes it.
+    ''' </summary>
+    Private Function Sh(act As Integer, ParamArray more() As Object) As Manager
+        Return Ok(T.searchHistory, Req("info", New Object() {"usrId", 44, "action", act}.Concat(more).ToArray()))
+    End Function
+
+    <Fact>
+    Public Sub SearchHistory_SessionsAndEntries()
+        Dim entry = Function(name As String) Req("shEntry", "key", 7, "searchQuery", "<Search><cnd /></Search>", "displayName", name, "type", 2, "svrTabId", 5)
+        Dim id = Col(sh(6, "shCond", entry("Search"), "svrTabid", 5, "serverId", 0), "Info", "id")(0)
+        Assert.Equal(id, Col(sh(8, "shCond", entry("Search 2"), "svrTabid", 6, "serverId", id), "Info", "id")(0))
+        Dim lst = sh(1, "INAVVSN", 600003)
+        Assert.Equal({"true"}, Col(lst, "SHIndex", "isTemp"))
+        Dim cond As New Manager(Col(lst, "SHEntries", "cond", True)(0))
+        Assert.Equal({"Search 2|"}, {String.Join("|", Col(cond, "shEntry", "displayName")(0), Col(cond, "shEntry", "searchQuery")(0))})
+        Assert.Equal({"6"}, Col(lst, "SHEntriesC", "svrtabid"))
+        Assert.Equal("<Search><cnd /></Search>", Col(New Manager(Col(Sh(9, "serverId", id), "shEntries", "cond", True)(0)), "shEntry", "searchQuery")(0))
+        ' save, close, open again; a new unnamed session is dropped on close
+        sh(3, "shName", "Pumps")
+        sh(2)
+        Dim shid = Col(sh(1, "INAVVSN", 0), "SHIndex", "shid")(0)
+        Assert.Equal({"false"}, Col(sh(1, "INAVVSN", 0), "SHIndex", "isTemp"))
+        sh(6, "shCond", entry("Other"), "svrTabid", 9, "serverId", 0)
+        Assert.Equal(2, Col(sh(1, "INAVVSN", 0), "SHIndex", "shid").Count)
+        Assert.Equal({id}, Col(sh(5, "shId", shid), "SHEntries", "id"))
+        Assert.Equal({shid}, Col(sh(1, "INAVVSN", 0), "SHIndex", "shid"))
+        sh(7, "shId", shid, "shName", "Pump search")
+        Ok(T.searchHistory, AddList(Req("info", "usrId", 44, "action", 10, "serverId", 0), "shServerIds", "id", {id}))
+        Assert.Empty(Col(sh(1, "INAVVSN", 0), "SHEntries", "id"))
+        sh(4, "shId", shid)
+        Assert.Empty(Col(sh(1, "INAVVSN", 0), "SHIndex", "shid"))
+        Refused(T.searchHistory, Req("info", "usrId", 42, "action", 9, "serverId", id))
+    End Sub
+
+    <Fact>
+    Public Sub ErrorPaths_EmptyFieldRefusedRequestUnknownTable()
+        Assert.Contains("empty", Refused(T.execSearch, SB(Cond(Ft("", "ntitle")))))
+        Assert.Contains("empty", Refused(T.execSearch, SB("")))
+        Assert.Contains("password", Refused(T.execSearch, SB(Cond(Ft("pump", "ntitle")), 42, "wrong")))
+        Assert.Contains("Unknown result table", Refused(T.searchMore, More("999999", 0, 50)))
+        Assert.Contains("brackets", Refused(T.execSearch, SB(Cond(Ft("(pump", "ntitle")))))
+        Assert.Equal({"0"}, Col(Search(Cond(Ft("nosuchword", "ntitle"))), "info", "max"))
+    End Sub
+
+End Class
