@@ -192,6 +192,7 @@ Public Class DownloadAreaStartPage
         guiReady = False
         imgTipp = My.Resources.TippImage_Question
         Me.BackColor = Color.White
+        Me.Dock = DockStyle.Fill
 
         InitMainPanel()
 

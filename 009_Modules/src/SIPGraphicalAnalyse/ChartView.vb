@@ -107,14 +107,14 @@ Public Class ChartView
     Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
         MyBase.OnPaint(e)
         Dim g As Graphics = e.Graphics, names As List(Of String) = Series()
-        Dim perYr As Boolean = PerYear
+        Dim perYr As Boolean = PerYear, years As New HashSet(Of Integer)
         For Each r In Regions()
             Dim b As RectangleF = r.Value.GetBounds(), c As Color = meColors(If(mePie, meItems.IndexOf(r.Key), If(perYr, names.IndexOf(r.Key.Name), 0)) Mod meColors.Length)
             Using br As New SolidBrush(c)
                 g.FillPath(br, r.Value)
             End Using
             If perYr Then
-                g.DrawString(r.Key.Year.ToString, Font, Brushes.Black, b.X, Height - 45)
+                If years.Add(r.Key.Year) Then g.DrawString(r.Key.Year.ToString, Font, Brushes.Black, b.X, Height - 45)
             ElseIf Not mePie Then
                 g.DrawString(r.Key.Name, Font, Brushes.Black, New RectangleF(10, b.Y, Width * 0.4F - 14, b.Height + 4))
                 g.DrawString(r.Key.Count.ToString, Font, Brushes.Black, b.Right + 4, b.Y)

@@ -54,8 +54,8 @@ Friend Class FormSearch
         tabs.TabPages.AddRange(New TabPage() {pgStd, pgAdvanced})
         Dim bar As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .AutoSize = True}
         Dim actions() As EventHandler = {AddressOf Search_Click, AddressOf Save_Click, AddressOf Remove_Click, Sub() meItf.ShowForm(meItf.FormSearchWord),
-                                         Sub() meItf.ShowForm(meItf.FormSearchHistory), Sub() Finish(False)}
-        Dim texts() As Long = {305, 1509, 106, 2292, 2255, 24}
+                                         Sub() meItf.ShowForm(meItf.FormSearchHistory), Sub() meItf.ShowForm(meItf.FormResultSet), Sub() Finish(False)}
+        Dim texts() As Long = {305, 1509, 106, 2292, 2255, 2478, 24}
         For i As Integer = 0 To actions.Length - 1
             Dim btn As New L.Button With {.LngId = texts(i), .AutoSize = True}
             AddHandler btn.Click, actions(i)

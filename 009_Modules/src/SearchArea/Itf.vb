@@ -98,8 +98,10 @@ Public Class Itf
         For Each f As Search.Field In s.fields.Values
             If f.isSubSearch Then
                 res.AddRange(FullTextWords(f.subSearchObj))
-            ElseIf f.xmlCond.Contains("""ft""") Then
-                For Each m As Match In Regex.Matches(XElement.Parse(f.xmlCond).Element("col").@d1, """[^""]+""|[^\s(),""]+")
+            ElseIf XElement.Parse(f.xmlCond).@val = "ft" Then
+                Dim brk As XElement = XElement.Parse(f.xmlCond)
+                Dim text As String = String.Join(" ", brk.Elements("col").Select(Function(c) c.@d1).Concat(brk.Descendants("val").Select(Function(v) v.@val)))
+                For Each m As Match In Regex.Matches(text, """[^""]+""|[^\s(),""]+")
                     Dim w As String = m.Value.Trim(""""c).Replace("*", "").Replace("?", "").Trim.ToLower
                     If w <> "" AndAlso Not {"and", "or", "not", "near"}.Contains(w) Then res.Add(w)
                 Next
@@ -259,6 +261,9 @@ Public Class Itf
         Try
             Dim brk As XElement = XElement.Parse(xml)
             Dim txt As String = FieldName(brk.@val) & ": " & Describe(brk).Trim
+            If brk.@val = "ft" AndAlso brk.Elements("col").Any(Function(c) c.@d1 IsNot Nothing) Then
+                txt = FieldName("ft") & " (" & String.Join(", ", brk.Elements("col").Select(Function(c) FieldName(c.@val))) & "): " & brk.Element("col").@d1
+            End If
             If makeShort AndAlso txt.Length > 50 Then txt = txt.Substring(0, 45) & " ..."
             Return txt
         Catch ex As Exception
@@ -289,8 +294,8 @@ Public Class Itf
                 Case "col"
                     Dim names As XAttribute = n.Attributes.FirstOrDefault(Function(a) a.Name.LocalName.EndsWith("namelist") OrElse a.Name.LocalName = "rstname")
                     Dim list As XAttribute = n.Attributes.FirstOrDefault(Function(a) a.Name.LocalName.EndsWith("lst") OrElse a.Name.LocalName = "rstset")
-                    If x.@val = "ft" Then
-                        sb.Append(FieldName(n.@val) & " '" & n.@d1 & "'")
+                    If n.@d1 IsNot Nothing AndAlso n.@d2 Is Nothing Then
+                        sb.Append(n.@d1)
                     ElseIf n.@d1 IsNot Nothing Then
                         sb.Append(DateText(n.@d1) & " - " & DateText(n.@d2))
                     ElseIf names IsNot Nothing AndAlso names.Value <> "" Then

@@ -21,7 +21,10 @@ Public Class SipQueryParser
         For Each m As Match In Regex.Matches(If(text, ""), """[^""]*""?|[(),]|[^\s(),""]+")
             Dim t As String = m.Value.ToLower
             retVar = m.Index
-            If t.StartsWith("""") AndAlso (t.Length = 1 OrElse Not t.EndsWith("""")) Then
+            If prev = "near" AndAlso t <> "(" Then
+                errMsg = "near needs its terms in parentheses: near(a, b)."
+                Return False
+            ElseIf t.StartsWith("""") AndAlso (t.Length = 1 OrElse Not t.EndsWith("""")) Then
                 errMsg = "The quote is not closed."
                 Return False
             ElseIf t = "(" Then
@@ -43,10 +46,7 @@ Public Class SipQueryParser
                     errMsg = "The operator '" & t & "' is not allowed here."
                     Return False
                 End If
-            ElseIf prev = "near" Then
-                errMsg = "near needs its terms in parentheses: near(a, b)."
-                Return False
-            Else
+            ElseIf t <> "near" Then
                 words += 1
             End If
             prev = t
@@ -55,7 +55,7 @@ Public Class SipQueryParser
             retVar = open.Peek
             errMsg = "The parenthesis is not closed."
             Return False
-        ElseIf IsOp(prev) Then
+        ElseIf IsOp(prev) OrElse prev = "near" Then
             errMsg = "The query must not end with an operator."
             Return False
         ElseIf words = 0 Then
@@ -69,7 +69,7 @@ Public Class SipQueryParser
     End Function
 
     Private Shared Function IsOp(ByVal t As String) As Boolean
-        Return t = "and" OrElse t = "or" OrElse t = "not" OrElse t = "near" OrElse t = ","
+        Return t = "and" OrElse t = "or" OrElse t = "not" OrElse t = ","
     End Function
 
 End Class

@@ -98,9 +98,11 @@ Public Class FormServerTreeView
             BeginInvoke(New MethodInvoker(AddressOf ShowMarks))
             Return
         End If
-        For Each kv As KeyValuePair(Of Long, TreeNode) In meNodes
-            kv.Value.NodeFont = If(mePool.Marked.Contains(kv.Key), New Font(tvSegments.Font, FontStyle.Bold), Nothing)
-        Next
+        SyncLock mePool.Marked
+            For Each kv As KeyValuePair(Of Long, TreeNode) In meNodes
+                kv.Value.NodeFont = If(mePool.Marked.Contains(kv.Key), New Font(tvSegments.Font, FontStyle.Bold), Nothing)
+            Next
+        End SyncLock
     End Sub
 
     Private Sub Node_Click(ByVal sender As Object, ByVal e As TreeNodeMouseClickEventArgs)

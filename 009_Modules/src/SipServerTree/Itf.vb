@@ -114,12 +114,16 @@ Public Class Itf
     End Function
 
     Public Sub AddSegmentSelection(ByVal sgtIds As Long())
-        Marked.UnionWith(sgtIds)
+        SyncLock Marked
+            Marked.UnionWith(sgtIds)
+        End SyncLock
         ShowMarks()
     End Sub
 
     Public Sub RemSegmentSelection(ByVal sgtIds As Long())
-        Marked.ExceptWith(sgtIds)
+        SyncLock Marked
+            Marked.ExceptWith(sgtIds)
+        End SyncLock
         ShowMarks()
     End Sub
 
@@ -127,7 +131,9 @@ Public Class Itf
     ''' Marks exactly these segments (those of the patent shown); may be called from any thread.
     ''' </summary>
     Public Sub SetSegmentSelection(ByVal sgtIds As Long())
-        Marked.Clear()
+        SyncLock Marked
+            Marked.Clear()
+        End SyncLock
         AddSegmentSelection(sgtIds)
     End Sub
 
