@@ -5,12 +5,64 @@ Imports Xunit
 Imports T = SipServerComm.ServerObject.Type
 
 ''' <summary>
-''' The processes 001_DownloadArea sends, against the SipServer stand-in through SipServerComm.SimpleInterface,
-''' with requests built as 001's ServerCommunicator, ConditionMaker, DownloadBibData, DownloadClmDsc,
-''' FormPublishResultSet and SearchHistoryManager build them (users see SipServerFixture).
+''' The host's start of the download area, as example/Program.vb does it: a user data folder with the
+''' databases an installer leaves, then InitUser (42 asmith), InitLicense and Init. Legal status and
+''' abstracts are switched on for downloads.
+''' </summary>
+Public Class DownloadAreaHost
+    Implements IDisposable
+
+    Private ReadOnly meDir As String = NewUserDataFolder()
+    Public ReadOnly MainDb As String
+    Public ReadOnly Itf As New DownloadArea.Itf
+
+    Public Sub New()
+        Dim opt As INavOptions.ExtendedInterface = INavOptions.ExtendedInterface.Default
+        Dim appData As String = (New INavOptions.Registry).GetAppDataPath
+        MainDb = Path.Combine(appData, "Patents.db")
+        For Each db In {(MainDb, "MainDb.sql"), (opt.ConstDbPath, "ConstDb.sql"), (opt.InitDbPath, "InitDb.sql"), (opt.LanguageDbPath, "Language.sql"),
+                        (Path.Combine(opt.ConstPath, "QuickXmlEmpty.db"), "QuickXmlEmpty.sql"), (Path.Combine(opt.ConstPath, "DownLd.db"), "DownLd.sql"),
+                        (Path.Combine(appData, "Tmp.db"), "TmpDb.sql"), (opt.SearchDbPath, "SearchDb.sql")}
+            Directory.CreateDirectory(Path.GetDirectoryName(db.Item1))
+            SipServer2Tests.NewDb(db.Item2, db.Item1)
+        Next
+        Dim o As New INavOptions.SimpleInterface
+        o.OptionBool("LegStatActive") = True
+        o.OptionBool("AbstractActive") = True
+        SetUser("secret42")
+        Itf.InitLicense(True, True, True, Date.Today.AddYears(1), Date.Today.AddYears(1), Date.Today.AddYears(1))
+        Itf.Init(Itf.CreateUserObject(42, "asmith", "Alice", "Smith", "alice.smith@fabrikam.example", "secret42", 1, 0, 16), MainDb, "", New SipImageDownload.Itf, True)
+    End Sub
+
+    Public Sub SetUser(pw As String)
+        Itf.InitUser(42, "asmith", "Alice", "Smith", "alice.smith@fabrikam.example", pw, 1, 0, 16)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        DropUserDataFolder(meDir)
+    End Sub
+
+End Class
+
+''' <summary>
+''' The jobs of 001_DownloadArea that send the processes of issue 12, against the SipServer stand-in: through
+''' 001's own ServerCommunicator, ConditionMaker, PatentNumberParser, WordListParser, DownloadServerRequest,
+''' DownloadBibData and DownloadClmDsc where they run without the main window; paging, citations, the
+''' query in members, sharing a result set and the search history through SipServerComm.SimpleInterface with
+''' requests built as 001's ServerCommunicator, FormSemantikSearch, FormPublishResultSet and
+''' SearchHistoryManager build them (users see SipServerFixture).
 ''' </summary>
 <Collection("SipServer")>
 Public Class SipServer2Tests
+    Implements IClassFixture(Of DownloadAreaHost)
+
+    Private ReadOnly meHost As DownloadAreaHost
+    Private ReadOnly meSvr As DownloadArea.ServerCommunicator
+
+    Public Sub New(host As DownloadAreaHost)
+        meHost = host
+        meSvr = New DownloadArea.ServerCommunicator()
+    End Sub
 
 #Region "helpers"
     Private Function Ask(procNo As T, xml As String, ByRef retId As Long) As String
@@ -105,21 +157,34 @@ Public Class SipServer2Tests
     End Function
 
     ''' <summary>
-    ''' ConditionMaker.CreateStdCondition of the fields (SearchArea fragments), joined by and.
-    ''' </summary>
-    Private Shared Function Cond(ParamArray fields() As String) As String
-        Return "<Search><cnd>" & String.Join("<op val='and' idx='0' pos='0' cmp='0' />", fields) & "</cnd></Search>"
-    End Function
-
-    ''' <summary>
     ''' SBFullText: one col per text column with the query as typed in d1 (cmp 11).
     ''' </summary>
     Private Shared Function Ft(query As String, ParamArray cols() As String) As String
         Return "<brk val=""ft"" idx=""1"" pos=""0"" cmp=""0"">" & String.Join("<op val=""or"" idx=""0"" pos=""0"" cmp=""0"" />", cols.Select(Function(c) "<col val=""" & c & """ idx=""2"" pos=""0"" cmp=""11"" d1=""" & Security.SecurityElement.Escape(query) & """ />")) & "</brk>"
     End Function
 
-    Private Function Search(cond As String) As Manager
-        Return Ok(T.execSearch, SB(cond))
+    ''' <summary>
+    ''' A search of criteria (SearchArea fragments) joined by and, as ConditionMaker builds it and
+    ''' ServerCommunicator.ExecuteSearch sends it.
+    ''' </summary>
+    Private Function Search(ParamArray fields() As String) As Manager
+        Dim res As String = ""
+        Assert.True(meSvr.ExecuteSearch(DownloadArea.ConditionMaker.CreateStdCondition(SObj(fields)), res, False, ""), res)
+        Return New Manager(res)
+    End Function
+
+    Private Shared Function SObj(ParamArray fields() As String) As IxsaLix.Types.Search.Object
+        Dim s As New IxsaLix.Types.Search.Object
+        For n As Integer = 0 To fields.Length - 1
+            s.fields.Add(n, New IxsaLix.Types.Search.Field With {.pos = n, .op = "and", .xmlCond = fields(n)})
+        Next
+        Return s
+    End Function
+
+    Private Function PatNoTab(text As String) As String
+        Dim res As String = ""
+        Assert.True(meSvr.ExecutePatNoSearch(DownloadArea.ConditionMaker.CreatePatNoCondition(DownloadArea.PatentNumberParser.GetPatNoList(text), 0), 0, res), res)
+        Return Col(New Manager(res), "info", "svrTabId")(0)
     End Function
 
     Private Shared Function Fams(x As Manager) As String
@@ -142,20 +207,10 @@ Public Class SipServer2Tests
     End Function
 
     ''' <summary>
-    ''' ConditionMaker.CreatePatNoCondition + the search block.
+    ''' A database made from a shipped SQL script (at path, else a new temporary file).
     ''' </summary>
-    Private Shared Function PatNos(opt As Integer, ParamArray nos()() As String) As String
-        Dim x As New Manager()
-        x.AddTable("patSearchinfo") : x.AddField("searchOptions") : x.AddNew() : x.ValNum("searchOptions") = opt
-        x.AddTable("patlist") : x.AddField("cc") : x.AddField("dn") : x.AddField("kd")
-        For Each n In nos
-            x.AddNew() : x.Value("cc") = n(0) : x.Value("dn") = n(1) : x.Value("kd") = n(2)
-        Next
-        Return SB(x.Source)
-    End Function
-
-    Private Shared Function NewDb(script As String) As String
-        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".db")
+    Friend Shared Function NewDb(script As String, Optional path As String = Nothing) As String
+        If path Is Nothing Then path = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".db")
         Dim db As New Connector
         File.WriteAllBytes(path, {})
         Assert.True(db.Connect(path))
@@ -178,7 +233,7 @@ Public Class SipServer2Tests
 
     <Fact>
     Public Sub Search_FirstPageThenMoreToTheEnd()
-        Dim all = Search(Cond("<brk val=""pubdat"" idx=""1"" pos=""0"" cmp=""0""><col val=""pubdat"" idx=""2"" pos=""0"" cmp=""6"" d1=""20000101"" d2=""0"" /></brk>"))
+        Dim all = Search("<brk val=""pubdat"" idx=""1"" pos=""0"" cmp=""0""><col val=""pubdat"" idx=""2"" pos=""0"" cmp=""6"" d1=""20000101"" d2=""0"" /></brk>")
         Dim tab = Col(all, "info", "svrTabId")(0)
         Assert.Equal({"87", "50"}, {Col(all, "info", "max")(0), Col(all, "info", "actrows")(0)})
         Assert.Equal("1011", Col(all, "Result", "memId")(0))
@@ -187,7 +242,7 @@ Public Class SipServer2Tests
         Assert.Equal("1304", Col(p2, "Result", "memId").Last())
         Assert.Equal("all data's read", Refused(T.searchMore, More(tab, 87, 50)))
         ' the full-text terms come back for highlighting
-        Assert.Equal("pump*", Col(Search(Cond(Ft("pump*", "ntitle"))), "info", "srchwords")(0))
+        Assert.Equal("pump*", Col(Search(Ft("pump*", "ntitle")), "info", "srchwords")(0))
     End Sub
 
     <Theory>
@@ -203,27 +258,38 @@ Public Class SipServer2Tests
     <InlineData("<brk val='addfldpub'><col val='addfldpub' cmp='7'><val val='aqua' cmp='7' /></col></brk>", "1")>
     <InlineData("<brk val='ft'><col val='nclm' cmp='7'><fct val='near'><brk><val val='impeller' /><op val=',' /><val val='coupling' /></brk></fct></col></brk>", "1")>
     Public Sub Search_FieldsOperatorsAndTerms(field As String, fams As String)
-        Assert.Equal(fams, SipServer2Tests.Fams(Search(Cond(field))))
+        Assert.Equal(fams, SipServer2Tests.Fams(Search(field.Split({"<op val='and' />"}, StringSplitOptions.None))))
     End Sub
 
     <Fact>
     Public Sub PatentNumberSearch_NotFoundComeBackApart()
-        Dim x = Ok(T.execPatNoSearch, PatNos(0, {"EP", "3103517", "A1"}, {"", "DE102011104231", ""}, {"US", "99999", ""}))
+        ' PatentNumberParser and ConditionMaker build the list, ServerCommunicator sends it
+        Dim find = Function(text As String, opt As Integer)
+                       Dim res As String = ""
+                       Assert.True(meSvr.ExecutePatNoSearch(DownloadArea.ConditionMaker.CreatePatNoCondition(DownloadArea.PatentNumberParser.GetPatNoList(text), opt), opt, res), res)
+                       Return New Manager(res)
+                   End Function
+        Dim x = find("EP3103517A1" & vbCrLf & "102011104231" & vbCrLf & "US99999", 0)
         Assert.Equal({"1022", "1011"}, Col(x, "Result", "memId"))
         Assert.Equal({"US:99999"}, Col(x, "Miss", "CC").Zip(Col(x, "Miss", "dno"), Function(a, b) a & ":" & b))
-        Assert.Equal({"1021", "1022"}, Col(Ok(T.execPatNoSearchOptExt, PatNos(1, {"EP", "3103517", ""})), "Result", "memId"))
+        Assert.Equal({"1021", "1022"}, Col(find("EP3103517", 1), "Result", "memId"))
     End Sub
 
     <Fact>
     Public Sub CombineTwoResults_AndOrNot()
-        Dim tabA = Col(Search(Cond(Ft("pump* not vacuum", "ntitle"))), "info", "svrTabId")(0)
-        Dim tabB = Col(Search(Cond("<brk val='ass'><col val='ass' cmp='7'><val val='nordtal' cmp='7' /></col></brk>")), "info", "svrTabId")(0)
-        Dim comp = Function(op As String) Fams(Ok(T.compResLst, Req("info", "usrId", 42, "svrtab1", tabA, "svrtab2", tabB, "svrCreateUser1", 0, "svrCreateUser2", 0, "compare", "A" & op & "B")))
+        Dim tabA = Col(Search(Ft("pump* not vacuum", "ntitle")), "info", "svrTabId")(0)
+        Dim tabB = Col(Search("<brk val='ass'><col val='ass' cmp='7'><val val='nordtal' cmp='7' /></col></brk>"), "info", "svrTabId")(0)
+        ' ConditionMaker.CreateCompareRstCondition as SearchManager.CompareResultSet sends it (compResLst)
+        Dim comp = Function(op As String)
+                       Dim res As String = ""
+                       Assert.True(meSvr.ExecuteProcess(SipServerComm.ServerObject.Type.compResLst, DownloadArea.ConditionMaker.CreateCompareRstCondition(New DownloadArea.TypeResult(CLng(tabA), ""), New DownloadArea.TypeResult(CLng(tabB), ""), op), res), res)
+                       Return Fams(New Manager(res))
+                   End Function
         Assert.Equal("1,8,20,26", comp("and"))
         Assert.Equal("1,8,20,25,26,30", comp("or"))
         Assert.Equal("25", comp("not"))
-        Assert.Equal("30", Fams(Ok(T.compareSets, Req("info", "svrtab1", tabB, "svrtab2", tabA, "compare", "AnotB"))))
-        Assert.Equal("1011,1012,1081,1082", String.Join(",", Col(Ok(T.getMemIdsFromResSets, Req("par", "svrtabid", tabB, "usrid", 42)), "result", "midlst")(0).Split(","c).Take(4)))
+        Assert.Equal("30", Fams(New Manager(meSvr.CompareResultSet(tabB, tabA, "not"))))
+        Assert.Equal("1011,1012,1081,1082", String.Join(",", Col(New Manager(meSvr.GetResultSetMemIds(CLng(tabB))), "result", "midlst")(0).Split(","c).Take(4)))
         Refused(T.compResLst, Req("info", "usrId", 50, "svrtab1", tabA, "svrtab2", tabB, "compare", "AandB"))
     End Sub
 
@@ -240,7 +306,7 @@ Public Class SipServer2Tests
                       rq.ValNum("selmask") = mask : rq.ValBool("staticresult") = True : rq.ValBool("cition") = cited : rq.ValBool("cited") = citing : rq.ValBool("fam") = fam : rq.ValBool("sel") = sel.Length > 0
                       Return Ok(T.supCitResults, SB(AddList(rq.Source, "selMemId", "m", sel.Cast(Of Object))))
                   End Function
-        Dim tab = Col(Ok(T.execPatNoSearch, PatNos(0, {"DE", "102012112693", "U1"})), "info", "svrTabId")(0)
+        Dim tab = PatNoTab("DE102012112693U1")
         Assert.Equal({"1011", "1021"}, Col(cit(tab, True, False, False, 0, {}), "Result", "memId"))
         Assert.Equal("0", Col(cit(tab, True, False, False, 1, {}), "info", "max")(0))
         Assert.Equal({"1034", "1073", "1283"}, Col(cit("", False, True, False, 2, {1011}), "Result", "memId"))
@@ -249,9 +315,10 @@ Public Class SipServer2Tests
 
     <Fact>
     Public Sub WordListAndQueryInSelectedMembers()
-        Dim w = Ok(T.getWordListFromSearchField, AddList(SB(""), "WordListParams", "srchWord", {"pump*"}))
-        Assert.Equal("3###04pump06pumped05pumps", Col(w, "WordList", "wordResult")(0))
-        Assert.Equal("1###08impeller", Col(Ok(T.getWordListFromSearchField, SB(Req("WordListParams", "srchWord", "imp?ller", "limit", 250000))), "WordList", "wordResult")(0))
+        ' ServerCommunicator.GetWordListFromSvr, read as FormSearchWordList reads it
+        Dim words = Function(w As String) DownloadArea.WordListParser.GetWordlist(Col(New Manager(meSvr.GetWordListFromSvr(w, 250000)), "WordList", "wordResult")(0))
+        Assert.Equal({"pump", "pumped", "pumps"}, words("Pump*"))
+        Assert.Equal({"impeller"}, words("imp?ller"))
         ' FormSemantikSearch.serverFunct: par{svrtabid, usrid, searchStr} + memLstCnt + memIds
         Dim q = Req("par", "svrtabid", "", "usrid", "42", "searchStr", """magnetic coupling"" or viscous")
         q = AddList(AddList(q, "memLstCnt", "memCnt", {3}), "memIds", "id", {1011, 1081, 1021})
@@ -260,60 +327,29 @@ Public Class SipServer2Tests
 
     <Fact>
     Public Sub CsvExport_TableAndSelection()
-        Dim tab = Col(Ok(T.execPatNoSearch, PatNos(0, {"DE", "102011104231", "A1"}, {"EP", "3103517", "A1"})), "info", "svrTabId")(0)
-        Dim all = Ask(T.downloadCSV, Req("info", "usrId", 42, "complRes", True, "svrTabId", tab, "separator", ";", "addfld", True, "docid", False, "excellink", "HYPERLINK", "appendexcellink", False), 0)
+        Dim tab = PatNoTab("DE102011104231A1, EP3103517A1")
+        Dim all = meSvr.DownloadCSV(CLng(tab), True, False, ";", False, "HYPERLINK")
         Dim lines = all.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
         Assert.Equal("""Internal reference"";""Product line""§||||§""DE 102011104231 B4"";""2014-12-27"";""Centrifugal pump with magnetic coupling"";""Nordtal Pumpen GmbH"";""Anna Berger; Jonas Keller"";""REF-0001"";""Aqua"";""http://www.docviewer.example/13_Data/PatentViewer.aspx?typ=1&ff=&m=1011""", lines(0))
         Assert.Equal(2, lines.Length)
-        Dim sel = Ask(T.downloadCSV, AddList(Req("info", "complRes", False, "separator", ",", "usrId", 42, "addfld", False, "docid", True, "excellink", "HYPERLINK", "appendexcellink", True), "memlist", "mid", {1022}), 0)
+        Dim sel = meSvr.DownloadCSV({1022L}, False, True, ",", True, "HYPERLINK")
         Assert.Equal("10222,""EP 3103517 B1"",""2014-04-22"",""Check valve for low-pressure water lines"",""Rotmann Hydraulik GmbH"",""Peter Vogt"",""=HYPERLINK(""""http://www.docviewer.example/13_Data/PatentViewer.aspx?typ=1&ff=&m=1022"""")""" & vbLf, sel)
     End Sub
 
-    ''' <summary>
-    ''' DownloadBibData.CreateDownldXml: memlist + info + SelectList and an attribute table per entity of DownLd.db.
-    ''' </summary>
-    Private Shared Function BibRequest(legStat As Boolean, mems As Long(), Optional lmod As String = "") As String
-        Dim map = NewDb("DownLd.sql")
-        Dim x As New Manager()
-        x.AddTable("memlist") : x.AddField("mId") : x.AddField("lmod") : x.AddField("freelsupd") : x.AddField("lsdte")
-        For Each m In mems
-            x.AddNew() : x.ValNum("mId") = m
-            If lmod <> "" Then x.Value("lmod") = lmod
-        Next
-        x.AddTable("info")
-        For Each f In {"usrid", "pw", "legstat", "memtab", "appversion", "memmiss", "withccflt", "ccflt", "isNetLoad", "withabst", "update", "uminfo"}
-            x.AddField(f)
-        Next
-        x.AddNew()
-        x.Value("usrid") = "42" : x.Value("pw") = "secret42" : x.ValBool("legstat") = legStat : x.Value("memtab") = "" : x.Value("appversion") = "60000" : x.Value("memmiss") = "true"
-        x.ValBool("withccflt") = False : x.Value("ccflt") = "" : x.ValBool("withabst") = True : x.ValBool("isNetLoad") = False : x.ValBool("update") = False : x.Value("uminfo") = ""
-        x.AddTable("SelectList") : x.AddField("tab") : x.AddField("dst")
-        Dim etys = DbRows(map, "select Entity, [Distinct] from Entity" & If(legStat, "", " where isRs = 0"))
-        For Each e In etys
-            x.AddNew() : x.Value("tab") = e.Split("|"c)(0) : x.Value("dst") = e.Split("|"c)(1)
-        Next
-        For Each e In etys
-            x.AddTable(e.Split("|"c)(0)) : x.AddField("val")
-            For Each a In DbRows(map, "Select Attribute from Attribute where entity='" & e.Split("|"c)(0) & "'")
-                x.AddNew() : x.Value("val") = a
-            Next
-        Next
-        File.Delete(map)
-        Return x.Source
-    End Function
-
     <Fact>
-    Public Sub DownloadBibliographicData_ImportedIntoStaging()
-        ' orderfampre: members to load, families, balance
-        Dim order = Ok(T.orderfampre, AddList(Req("info", "famcnt", "0", "usrid", 42, "pw", "secret42", "legstat", True, "withccflt", False, "ccflt", "", "isfamily", False, "isnetload", False, "withabst", True, "update", False), "memlist", "mId", {1011, 1012, 1031}))
-        Assert.Equal({"1:1011", "1:1012", "3:1031"}, Col(order, "memlst", "fid").Zip(Col(order, "memlst", "mid"), Function(a, b) a & ":" & b))
-        Assert.Equal({"20161215"}, Col(order, "memlst", "lmod").Take(1))
-        Dim balance = CLng(Col(order, "result", "balance")(0))
-        ' documentdetail of three members, imported by QuickXml as DownloadBibData hands it over
-        Dim res = Ask(T.documentdetail, BibRequest(True, {1011, 1012, 1031}), 0)
-        Assert.DoesNotContain("<?xml", res)
-        Dim staging = NewDb("QuickXmlEmpty.sql"), xmlFile = Path.Combine(Path.GetTempPath(), "DownloadResult1_" & Guid.NewGuid().ToString("N") & ".xml")
-        File.WriteAllText(xmlFile, res)
+    Public Sub DownloadBibliographicDataAndFullTexts()
+        ' DownloadServerRequest: what a download of three members brings (orderfampre)
+        Dim mems As New DownloadArea.DownloadMemberList()
+        mems.AddRange({1011L, 1012L, 1031L}.Select(Function(m) New DownloadArea.DownloadMember(m)))
+        Dim plan As DownloadArea.DownloadServerResponse = Nothing, plan2 As DownloadArea.DownloadServerResponse = Nothing
+        Call New DownloadArea.DownloadServerRequest().DetermineDataToDownload(mems, New DownloadArea.DownloadMemberList(), False, plan, plan2)
+        Assert.Equal({1011L, 1012L, 1031L}, plan.MemList)
+        Assert.Equal({2, 3}, {plan.FamCount, plan.MemCount})
+        ' DownloadBibData: the staging file (documentdetail), imported as QuickXml does it and read back
+        Dim files As List(Of DownloadArea.TypeDownloadEntry) = Nothing
+        Assert.True(New DownloadArea.DownloadBibData().Download(mems, files))
+        Dim staging = NewDb("QuickXmlEmpty.sql"), xmlFile As String = staging & ".xml"
+        File.Copy(files.Single().path, xmlFile)
         Assert.True(New QuickXml.Itf().SetSource(xmlFile, , staging, True))
         Assert.Equal({"1|1011", "1|1012", "3|1031"}, DbRows(staging, "select frfid, frmid from frel order by frmid"))
         Assert.Equal({"10111|1011|DE|102011104231|A1", "10112|1011|DE|102011104231|B4"}, DbRows(staging, "select * from docrel where drmid = 1011 order by drdid"))
@@ -323,38 +359,27 @@ Public Class SipServer2Tests
         Assert.Equal(4, DbRows(staging, "select * from fmRelAll where frafid = 3").Length)
         Assert.Equal({"1011|5"}, DbRows(staging, "select rsmid, rsorg from rs where rsmid = 1011"))
         Assert.Equal({"1"}, DbRows(staging, "select icmfid from incmt"))
-        File.Delete(xmlFile) : File.Delete(staging)
-        ' up to date: nothing but memmiss, and no credit spent; without legal status no rs
-        Dim again As New Manager(Ask(T.documentdetail, BibRequest(False, {1011, 1012}, "20990101120000"), 0))
+        File.Delete(staging) : File.Delete(xmlFile)
+        ' up to date: only memmiss, and no credit spent
+        Dim current As New DownloadArea.DownloadMemberList()
+        current.AddRange({1011L, 1012L}.Select(Function(m) New DownloadArea.DownloadMember(m, New DownloadArea.DownloadMember.MemDate(New Date(2099, 1, 1)))))
+        Assert.True(New DownloadArea.DownloadBibData().Download(current, files))
+        Dim again As New Manager(File.ReadAllText(files.Single().path))
         Assert.Equal({"1011", "1012"}, Col(again, "memmiss", "mid"))
         Assert.Empty(Col(again, "frel", "frfid"))
-        Assert.False(again.SetTable("rs"))
-        Assert.Equal(CStr(balance - 3), Col(Ok(T.orderfampre, AddList(Req("info", "usrid", 42, "pw", "secret42", "isfamily", True), "memlist", "mId", {1011})), "result", "balance")(0))
-    End Sub
-
-    <Fact>
-    Public Sub DownloadFullText_ClaimsDescriptionAbstract()
-        ' DownloadClmDsc.CreateDownldXml: the first attribute (the document id) is not asked for
-        Dim x As New Manager(AddList(Req("info", "usrid", 42, "pw", "secret42"), "doclist", "dId", {10111, 10311}))
-        x.AddTable("SelectList") : x.AddField("tab") : x.AddField("dst")
-        For Each ety In {"clm", "dsc", "abst2"}
-            x.AddNew() : x.Value("tab") = ety : x.Value("dst") = "false"
-        Next
-        For Each ety In {"clm", "dsc", "abst2"}
-            x.AddTable(ety) : x.AddField("val")
-            x.AddNew() : x.Value("val") = "lg"
-            x.AddNew() : x.Value("val") = If(ety = "abst2", "abst", ety)
-        Next
-        Dim res = Ok(T.pattextClmDsc, "<SipRoot SipVersion=""1"">" & x.Source.Substring(x.Source.IndexOf(">") + 1))
-        Assert.Equal({"10111", "10311"}, Col(res, "clm", "cdid"))
-        Assert.StartsWith("1. A centrifugal pump", Col(res, "clm", "clm")(0))
-        Assert.Equal({"en", "en"}, Col(res, "dsc", "lg"))
-        Assert.StartsWith("A housing for prismatic", Col(res, "abst2", "abst")(1))
+        Dim balance As Integer = plan.Balance
+        Call New DownloadArea.DownloadServerRequest().DetermineDataToDownload(current, New DownloadArea.DownloadMemberList(), False, plan, plan2)
+        Assert.Equal({0, balance - 3}, {plan.MemCount, plan.Balance})
+        ' DownloadClmDsc: claims, description and abstract of two documents into the local database
+        Assert.True(New DownloadArea.DownloadClmDsc().Download({10111L, 10311L}, True, True, True))
+        Assert.Equal({"10111|en|1. A centrifuga", "10311|en|1. A battery ho"}, DbRows(meHost.MainDb, "select DocId, Lg, substr(Clm, 1, 15) from clmsum order by DocId"))
+        Assert.Equal({"10111|Shaft seals", "10311|Battery cel"}, DbRows(meHost.MainDb, "select DocId, substr(Dsc, 1, 11) from dsc order by DocId"))
+        Assert.Equal({"10311|A housing for prismatic"}, DbRows(meHost.MainDb, "select DocId, substr(Abst, 1, 23) from abst where DocId = 10311"))
     End Sub
 
     <Fact>
     Public Sub PublishResultSet_ToAnotherUser()
-        Dim tab = Col(Search(Cond(Ft("valve*", "ntitle"))), "info", "svrTabId")(0)
+        Dim tab = Col(Search(Ft("valve*", "ntitle")), "info", "svrTabId")(0)
         Dim found = Ok(T.getUsrIdsFromNames, AddList(New Manager().Source, "rstusrnme", "usrnme", {"BJones", "nobody"}))
         Assert.Equal({"43|Ben|Jones|Fabrikam"}, {String.Join("|", {"usrid", "prenme", "nme", "cmpnme"}.Select(Function(f) Col(found, "result", f)(0)))})
         Dim pub = Function(usr As Long) Ok(T.getUsrThatHasPublication, Req("info", "rstId", tab, "usrId", usr))
@@ -371,38 +396,26 @@ Public Class SipServer2Tests
 
     <Fact>
     Public Sub PublicSegments_ListDetailsTableAndAssign()
-        Dim lst = Ok(T.readSegmentList, SB(""))
+        ' ServerCommunicator's segment calls, as PublicSegmentList and FormMainOverView make them
+        Dim lst = New Manager(meSvr.GetPublicSegmentList())
         Assert.Equal({"100000001", "100000002", "100000003", "100000005", "100000006", "100000007"}, Col(lst, "sgt", "id"))
         Assert.Equal("4", Col(lst, "sgt", "famcnt")(2))
-        Dim info = Function(procId As Integer) Req("info", "usrid", 42, "pw", "secret42", "sgtid", 100000003, "procid", procId)
-        Assert.Equal({"1", "2"}, Col(Ok(T.getSegmentInfo, info(1)), "fltnet", "filterid"))
-        Dim setXml As New Manager(info(2))
-        setXml.AddTable("sgt")
-        For Each f In {"dtlchg", "usrchg", "sgtid", "title", "cmt", "dsc", "stdfltchg", "stdfltid", "srchchg", "srchid"}
-            setXml.AddField(f)
-        Next
-        setXml.AddNew()
-        setXml.ValNum("dtlchg") = 1 : setXml.ValNum("usrchg") = 0 : setXml.ValNum("srchchg") = 0 : setXml.ValNum("stdfltchg") = 0 : setXml.ValStr("title") = "Displacement pumps" : setXml.ValStr("cmt") = "" : setXml.ValStr("dsc") = "" : setXml.ValNum("sgtid") = 100000003 : setXml.ValNum("srchid") = 0 : setXml.ValNum("stdfltid") = 1
-        Ok(T.setSegmentInfo, setXml.Source)
-        Assert.Contains("Displacement pumps", Col(Ok(T.readSegmentList, SB("")), "sgt", "txt"))
-        ' assign (famsgt + search block), then the segment as a result table, whole families or not
-        Dim assign As New Manager()
-        assign.AddTable("famsgt") : assign.AddField("s") : assign.AddField("m")
-        assign.AddNew() : assign.ValNum("s") = 100000006 : assign.ValNum("m") = 1022
-        Ok(T.assignMemsToSegment, SB(assign.Source))
-        Dim segTab = Function(id As Long, whole As Boolean) Ok(T.extTabFromSeg, Req("info", "sgtId", id, "usrid", 42, "pw", "secret42", "action", 1, "wholeFam", whole))
-        Dim seg = segTab(100000006, False)
+        Assert.Equal({"1", "2"}, Col(New Manager(meSvr.GetPublicSegmentDetails(100000003)), "fltnet", "filterid"))
+        meSvr.SetPublicSegmentDetails(100000003, False, True, False, False, "Displacement pumps", "", "", 1, 0)
+        Assert.Contains("Displacement pumps", Col(New Manager(meSvr.GetPublicSegmentList()), "sgt", "txt"))
+        ' assign, then the segment as a result table, whole families or not
+        Assert.True(meSvr.SetMemIdToPublicSegment(100000006, {1022L}))
+        Dim seg = New Manager(meSvr.GetSvrTabFromSgt(100000006, False))
         Assert.Equal({"1131", "1022"}, Col(seg, "Result", "memId"))
         Assert.Equal({"2", "2"}, {Col(seg, "info", "max")(0), Col(seg, "info", "unread")(0)})
-        Assert.Equal(6, Col(segTab(100000006, True), "Result", "memId").Count)
+        Assert.Equal(6, Col(New Manager(meSvr.GetSvrTabFromSgt(100000006, True)), "Result", "memId").Count)
         Dim add As New Manager(Req("info", "parid", 100000006, "usrid", 42))
         add.AddTable("newsgt") : add.AddField("parid") : add.AddField("id") : add.AddField("txt")
         add.AddNew() : add.ValNum("parid") = 100000006 : add.ValNum("id") = 1234 : add.ValStr("txt") = "Empty"
-        Dim sgt As String = Col(Ok(T.InAddSgtTree, add.Source), "newsgt", "newid")(0), retId As Long = -1
-        Assert.Equal("all data's read", Ask(T.extTabFromSeg, Req("info", "sgtId", sgt, "usrid", 42, "pw", "secret42", "action", 1, "wholeFam", False), retId))
-        Assert.Equal(0L, retId)
+        Dim sgt As String = Col(Ok(T.InAddSgtTree, add.Source), "newsgt", "newid")(0)
+        Assert.Equal("all data's read", meSvr.GetSvrTabFromSgt(CLng(sgt), False))
         Ok(T.InDelSgtTree, Req("info", "usrid", 42, "pw", "", "sgtid", sgt))
-        Refused(T.extTabFromSeg, Req("info", "sgtId", 100000004, "usrid", 42, "pw", "secret42", "action", 1, "wholeFam", False))
+        Assert.Equal("", meSvr.GetSvrTabFromSgt(100000004, False))
     End Sub
 
     ''' <summary>
@@ -442,12 +455,23 @@ Public Class SipServer2Tests
 
     <Fact>
     Public Sub ErrorPaths_EmptyFieldRefusedRequestUnknownTable()
-        Assert.Contains("empty", Refused(T.execSearch, SB(Cond(Ft("", "ntitle")))))
+        Dim fails = Function(field As String)
+                        Dim res As String = ""
+                        Assert.False(meSvr.ExecuteSearch(DownloadArea.ConditionMaker.CreateStdCondition(SObj(field)), res, False, ""))
+                        Return res
+                    End Function
+        Assert.Contains("empty", fails(Ft("", "ntitle")))
+        Assert.Contains("brackets", fails(Ft("(pump", "ntitle")))
         Assert.Contains("empty", Refused(T.execSearch, SB("")))
-        Assert.Contains("password", Refused(T.execSearch, SB(Cond(Ft("pump", "ntitle")), 42, "wrong")))
+        Assert.Equal({"0"}, Col(Search(Ft("nosuchword", "ntitle")), "info", "max"))
         Assert.Contains("Unknown result table", Refused(T.searchMore, More("999999", 0, 50)))
-        Assert.Contains("brackets", Refused(T.execSearch, SB(Cond(Ft("(pump", "ntitle")))))
-        Assert.Equal({"0"}, Col(Search(Cond(Ft("nosuchword", "ntitle"))), "info", "max"))
+        ' the host hands over a wrong password
+        meHost.SetUser("wrong")
+        Try
+            Assert.Contains("password", fails(Ft("pump", "ntitle")))
+        Finally
+            meHost.SetUser("secret42")
+        End Try
     End Sub
 
 End Class

@@ -52,6 +52,10 @@ Public Class ClientInterface
             outString = "No connection to the server."
             Return "-1"
         End If
+        ' Under Mono a synchronous call from a thread with a WinForms synchronization context (the UI
+        ' thread) can wait for ever; the call runs without one.
+        Dim ctx As Threading.SynchronizationContext = Threading.SynchronizationContext.Current
+        Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
         Try
             Dim retId As Long = 0
             Dim answer As String = proxy.ExecuteRequest(objName, procNo, inXml, firstReq, retId)
@@ -67,6 +71,8 @@ Public Class ClientInterface
             outRetId = CNNERR.REMOBJ_NOT_SET
             outString = ex.Message
             Return "-1"
+        Finally
+            Threading.SynchronizationContext.SetSynchronizationContext(ctx)
         End Try
     End Function
 
