@@ -17,11 +17,9 @@ Public Class Itf
     Friend ReadOnly Marked As New HashSet(Of Long)
     Friend Locked As Boolean
     Friend ReadOnly Search As SearchArea.Itf
-    Friend ReadOnly Options As ServerUserOptions
 
     Public Sub New(ByVal usr As User, ByVal options As ServerUserOptions, ByVal extOptions As INavOptions.ExtendedInterface, ByVal searchObject As SearchArea.Itf)
         meUser = usr
-        Me.Options = options
         meExtOptions = extOptions
         Search = searchObject
     End Sub
