@@ -114,7 +114,7 @@ Public Class PatentMember
     Public LegalStatus As SipServerComm.LSType
     Public SgtLmod As Date
     Public SgtLmodUsr As IxsaLix.Types.User
-    Public DocStatus As SipServerComm.DocCmtStatus
+    Public DocStatus As New SipServerComm.DocCmtStatus(-99, "", Long.MinValue, Drawing.Color.Black)
     Public AddFldData As New SipServerComm.AdditionalFieldDataList
     Public HasDocLinks As Boolean
 

@@ -87,7 +87,7 @@ Public Class DownloadBibData
                     iErrCode = 4
                     If vSendOk = True And vUpToDate = False Then
                         'write xml to result file
-                        resFileName = Glob.Options.TempPath & "\DownloadResult" & idCnt.ToString & ".xml"
+                        resFileName = IO.Path.Combine(Glob.Options.TempPath, "DownloadResult" & idCnt.ToString & ".xml")
                         System.IO.File.WriteAllText(resFileName, xmlResStr)
                         xmlResStr = ""
 

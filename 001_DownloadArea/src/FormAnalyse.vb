@@ -172,7 +172,7 @@ Partial Public Class FormAnalyse
         End If
     End Sub
 
-    Private Sub imgFamSeg_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub imgFamSeg_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles imgFamSeg.Click
         If grpclAnalyse Is Nothing Then
             grpclAnalyse = New SIPGraphicalAnalyse.Itf(Me)
 

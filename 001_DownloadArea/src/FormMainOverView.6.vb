@@ -427,7 +427,7 @@ Partial Public Class FormMainOverView
         MeGlob.Glob.Search.ShowHighlightingMenu()
     End Sub
 
-    Private Sub appaddtosearch(ByVal lst As Dictionary(Of Long, String))
+    Private Sub appaddtosearch(ByVal lst As Dictionary(Of Long, String)) Handles topApp.AddToSearch
         Dim type As SearchArea.SBApplicant.AppSearchType
 
         ' The search dialog is opened first when hidden; only the keys of lst are used and the

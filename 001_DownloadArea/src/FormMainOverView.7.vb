@@ -98,27 +98,27 @@ Partial Public Class FormMainOverView
         ' Passing Me makes this form the owner of the analysis window.
         If Not Glob.frmAnalyse.Visible Then Glob.frmAnalyse.Show(Me)
     End Sub
-    Private Sub GraphicalAnlToolStripMenuItemSelected_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub GraphicalAnlToolStripMenuItemSelected_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GraphicalAnlToolStripMenuItemSelected.Click
         If Glob.frmAnalyse Is Nothing Then Glob.frmAnalyse = New FormAnalyse
         CType(Glob.frmAnalyse.optSelected, RadioButton).Checked = True
         If Not Glob.frmAnalyse.Visible Then Glob.frmAnalyse.Show(Me)
     End Sub
-    Private Sub GraphicalAnlToolStripMenuItemVisible_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub GraphicalAnlToolStripMenuItemVisible_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GraphicalAnlToolStripMenuItemVisible.Click
         If Glob.frmAnalyse Is Nothing Then Glob.frmAnalyse = New FormAnalyse
         CType(Glob.frmAnalyse.optDisplayed, RadioButton).Checked = True
         If Not Glob.frmAnalyse.Visible Then Glob.frmAnalyse.Show(Me)
     End Sub
-    Private Sub GraphicalAnlToolStripMenuItemRead_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub GraphicalAnlToolStripMenuItemRead_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GraphicalAnlToolStripMenuItemRead.Click
         If Glob.frmAnalyse Is Nothing Then Glob.frmAnalyse = New FormAnalyse
         CType(Glob.frmAnalyse.optRead, RadioButton).Checked = True
         If Not Glob.frmAnalyse.Visible Then Glob.frmAnalyse.Show(Me)
     End Sub
-    Private Sub GraphicalAnlToolStripMenuItemNotRel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub GraphicalAnlToolStripMenuItemNotRel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GraphicalAnlToolStripMenuItemNotRel.Click
         If Glob.frmAnalyse Is Nothing Then Glob.frmAnalyse = New FormAnalyse
         CType(Glob.frmAnalyse.optNotRel, RadioButton).Checked = True
         If Not Glob.frmAnalyse.Visible Then Glob.frmAnalyse.Show(Me)
     End Sub
-    Private Sub GraphicalAnlToolStripMenuItemUnread_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub GraphicalAnlToolStripMenuItemUnread_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GraphicalAnlToolStripMenuItemUnread.Click
         If Glob.frmAnalyse Is Nothing Then Glob.frmAnalyse = New FormAnalyse
         CType(Glob.frmAnalyse.optUnread, RadioButton).Checked = True
         If Not Glob.frmAnalyse.Visible Then Glob.frmAnalyse.Show(Me)
@@ -255,7 +255,7 @@ Partial Public Class FormMainOverView
             Glob.TopIpc.createCpcLst(Glob.User, Glob.Search.serverTabId, Glob.ResultList.GetUnReadMemIds)
         End If
     End Sub
-    Private Sub TopAppToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TopAppToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TopAppToolStripMenuItem.Click
         If topApp Is Nothing Then topApp = New TopApplicants.Itf(Me)
         If Glob.TopApp Is Nothing Then Glob.TopApp = topApp
         If Glob.Search.serverTabId = 0 Then
@@ -265,7 +265,7 @@ Partial Public Class FormMainOverView
             Glob.TopApp.start(Glob.User, Glob.Search.serverTabId)
         End If
     End Sub
-    Private Sub topIpcAddToSearch(ByVal ipclst() As Long, ByVal eclaChk As Boolean, ByVal cpcChk As Boolean, ByVal icoChk As Boolean, ByVal ipcChk As Boolean, ByVal smrtChk As Boolean)
+    Private Sub topIpcAddToSearch(ByVal ipclst() As Long, ByVal eclaChk As Boolean, ByVal cpcChk As Boolean, ByVal icoChk As Boolean, ByVal ipcChk As Boolean, ByVal smrtChk As Boolean) Handles topIpc.AddToSearch
         If Not Glob.Search.Visible Then Glob.Search.OpenSearchDialog(False, Nothing, False)
         Glob.Search.SearchObject.AddIPCSearch(ipclst, eclaChk, cpcChk, icoChk, ipcChk, smrtChk)
     End Sub

@@ -150,6 +150,7 @@ Partial Public Class FormMainOverView : Inherits SipSimpleForm
         If Not (isPortable) Then
             If Not (isStandard) Then
                 CType(Me.OptionsToolStripMenuItem, SipDropDownButton).Items.Add(Me.AppClsToolStripMenuItem)
+                CType(Me.OptionsToolStripMenuItem, SipDropDownButton).Items.Add(Me.ApplClassToolStripMenuItem)
             End If
             CType(Me.OptionsToolStripMenuItem, SipDropDownButton).Items.Add(Me.PatSelEnabledToolStripMenuItem)
         End If

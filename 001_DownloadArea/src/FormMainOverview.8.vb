@@ -409,7 +409,7 @@ Partial Public Class FormMainOverView
         End Select
     End Sub
 
-    Private Sub btnKeyWordsMain_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnKeyWordsMain_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnKeyWordsMain.Click
         Dim selIds As Int32() = Glob.ResultList.GetSelDocIds
         ' Full texts are downloaded before the loader is handed over, so the keyword dialog
         ' works on loaded documents.
@@ -420,7 +420,7 @@ Partial Public Class FormMainOverView
         KeyWords.Itf.ShowDialog()
     End Sub
 
-    Private Sub btnSemantik_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnSemantik_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSemantik.Click
 
 
         ' At least one patent must be selected, otherwise the keyword lists would be built

@@ -572,11 +572,12 @@ Partial Public Class SearchManager
     End Sub
 
     ''' <summary>
-    ''' An open comment window, the segment marks and an open keyword window follow the patent
-    ''' selected in the list; memId 0 means nothing is selected.
+    ''' The patent view, an open comment window, the segment marks and an open keyword window follow
+    ''' the patent selected in the list; memId 0 means nothing is selected.
     ''' </summary>
     Private Sub ResultList_PatentSelected(ByVal memId As Long, ByVal docId As Long, ByVal title As String, ByVal abst As String, ByVal applicant As String, ByVal inventor As String, ByVal filed As Date, ByVal cc As String, ByVal docNo As String, ByVal kd As String, ByVal img As Drawing.Image)
         Dim p As PatentMember = Nothing
+        MeGlob.Glob.SipPatView.ShowPatent(memId, docId, title, abst, applicant, inventor, filed, cc, docNo, kd, img)
         If memId = 0 Then Return
         If MeGlob.Glob.ResultList.GetMember(memId, p) Then ShowDocComment(docId, memId, p.FamId, cc, docNo, kd, False, False)
         DownloadSgtRef(docId, memId)

@@ -822,9 +822,9 @@ Partial Public Class SipResultList
     End Sub
 
     Private Sub SetImages()
-        SyncLock (Me)
             Try
-                ' Each image is applied on the UI thread. setImageReady is reported even after an
+                ' Each image is applied on the UI thread, where RowsToList runs too (no lock: held
+                ' across Invoke it deadlocked with RowsToList). setImageReady is reported even after an
                 ' error.
                 For Each memLst As KeyValuePair(Of Long, Image) In imageList
                     Me.Invoke(New SetImageHandler(AddressOf SetImage), memLst.Key, memLst.Value, True)
@@ -837,7 +837,6 @@ Partial Public Class SipResultList
             End Try
 
             SetReadStatus(ResultReadStatus.setImageReady)
-        End SyncLock
     End Sub
 
     Private Sub SetImage(ByVal memId As Long, ByVal img As Image, ByVal isAvailable As Boolean)
@@ -2833,10 +2832,9 @@ Partial Public Class SipResultList
                 Next
 
                 If Me.thAbortLst.Count > 0 Then Exit While
-                SyncLock (Me)
+                ' Invoked onto the UI thread like RowsToList, without holding a lock (deadlock).
                     Me.UpdateRows(titleMemIds.ToArray, abstMemIds.ToArray, cmtMemIds.ToArray, imgMemIds.ToArray, False)
 
-                End SyncLock
 
                 If Me.thAbortLst.Count > 0 Then Exit While
 

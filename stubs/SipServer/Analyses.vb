@@ -13,7 +13,7 @@ Public Module Analyses
     ''' SBOAnalyse: info{usrid, svrtabid, kind, bymem, datetype, from, to, sgtid, norm}. Counts the members
     ''' of memlist[mid]* (none: all of result table svrtabid), the families of famlist[fid, year]* or, for
     ''' kind sgt, the families in segment sgtid and its child segments. Answers ana[key, name, year, cnt]*,
-    ''' most first: families (members with bymem) per ipc/cpc subclass, per app applicant (key: its first name
+    ''' most first: families (members with bymem) per ipc/cpc subclass (key: its ipcterm id), per app applicant (key: its first name
     ''' variant, named by it with norm), per cc member country, prio priority country, named country of
     ''' any family member, rs legal status (key: the status bit), sgt segment, ev evaluation value, per
     ''' year only in pat; fam lists the families (key) with their year. With from > 0 each count is per
@@ -48,7 +48,7 @@ Public Module Analyses
         Dim sql As String
         Select Case kind
             Case "ipc", "cpc"
-                sql = "SELECT 0 key, substr(x.code, 1, 4) name, " & y & " year, count(DISTINCT " & c & ") cnt FROM anaset s JOIN cls x ON x.famid=s.famid AND x.typ='" & kind.ToUpper() & "'"
+                sql = "SELECT (SELECT id FROM ipcterm WHERE code=substr(x.code, 1, 4)) key, substr(x.code, 1, 4) name, " & y & " year, count(DISTINCT " & c & ") cnt FROM anaset s JOIN cls x ON x.famid=s.famid AND x.typ='" & kind.ToUpper() & "'"
             Case "app"
                 sql = "SELECT t.id key, " & If(i.Bool("norm"), "t.term", "a.name") & " name, " & y & " year, count(DISTINCT " & c & ") cnt FROM anaset s JOIN famass x ON x.famid=s.famid JOIN ass a ON a.id=x.assid " &
                       "JOIN assterm t ON t.id=(SELECT min(id) FROM assterm WHERE assid=a.id)"

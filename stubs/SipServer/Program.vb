@@ -20,7 +20,7 @@ Public Module Program
             Environment.Exit(1)
         End If
         Db.Load(Path.Combine(dir, "SampleData.sql"))
-        Dim host As New ServiceHost(GetType(Service), New Uri("http://127.0.0.1:" & port & "/"))
+        Dim host As New ServiceHost(New Service(), New Uri("http://127.0.0.1:" & port & "/"))
         host.AddServiceEndpoint(GetType(WcfClient.Itf), CreateBinding(), "MsgCompWCFSvc")
         ' Opened on a throwaway thread: Mono leaves an ambient transaction on the thread that opens the host.
         Dim t As New Thread(Sub() host.Open())
@@ -67,6 +67,7 @@ End Module
 ''' <summary>
 ''' The service: every call goes to the dispatcher.
 ''' </summary>
+<ServiceBehavior(InstanceContextMode:=InstanceContextMode.Single, ConcurrencyMode:=ConcurrencyMode.Multiple)>
 Public Class Service
     Implements WcfClient.Itf
 

@@ -59,13 +59,16 @@ Public Class SipViewRow
     End Sub
 
     ''' <summary>
-    ''' Creates the sub text control of the given type once. Text boxes become read-only and
-    ''' borderless; clicks on the control are passed to the grid that holds the row at that time.
+    ''' Creates the sub text control of the grid's sub text type once, in the grid's font from the
+    ''' start (Mono's text box layout fails on lines left in the default font when it changes later).
+    ''' Text boxes become read-only and borderless; clicks on the control are passed to the grid
+    ''' that holds the row at that time.
     ''' </summary>
-    Friend Sub CreateSubText(ByVal controlType As Type)
+    Friend Sub CreateSubText(ByVal grid As SipExtendedView)
         If Not meSubTextPanel Is Nothing Then Exit Sub
         meSubTextPanel = New Panel
-        meSubTextControl = CType(Activator.CreateInstance(controlType), Control)
+        meSubTextControl = CType(Activator.CreateInstance(grid.Rows.SubTextControlType), Control)
+        meSubTextControl.Font = grid.Font
         If TypeOf meSubTextControl Is TextBoxBase Then
             CType(meSubTextControl, TextBoxBase).ReadOnly = True
             CType(meSubTextControl, TextBoxBase).BorderStyle = BorderStyle.None
@@ -88,7 +91,7 @@ Public Class SipViewRow
     ''' Places the sub text panel on the grid at the given bounds, creating it first if needed.
     ''' </summary>
     Friend Sub ShowSubText(ByVal grid As SipExtendedView, ByVal bounds As Rectangle, ByVal backColor As Color, ByVal multiline As Boolean)
-        CreateSubText(grid.Rows.SubTextControlType)
+        CreateSubText(grid)
         If Not meSubTextPanel.Parent Is grid Then grid.Controls.Add(meSubTextPanel)
         meSubTextPanel.Bounds = bounds
         If meSubTextControl.BackColor <> backColor Then meSubTextControl.BackColor = backColor

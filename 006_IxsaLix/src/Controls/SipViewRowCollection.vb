@@ -88,7 +88,7 @@ Public Class SipViewRowCollection
                 If values.Length > 1 Then r.SubText = CStr(values(1))
             End If
             r.CreateCells(meView, cells)
-            If meView.ShowSubText Then r.CreateSubText(meSubTextType)
+            If meView.ShowSubText Then r.CreateSubText(meView)
         End If
         r.Key = key
         If meView.RowHeight > 0 Then r.Height = meView.RowHeight

@@ -12,6 +12,11 @@ Public Class Itf
     Private meForm As TopIpcClasses.TopListForm
     Private meUsr As User
 
+    ''' <summary>
+    ''' The applicants the user put into the search, by name variant id (atid) with their names.
+    ''' </summary>
+    Public Event AddToSearch(ByVal lst As Dictionary(Of Long, String))
+
     Public Sub New(ByVal owner As Form)
         meOwner = owner
     End Sub
@@ -37,7 +42,10 @@ Public Class Itf
             Call (New IxsaLix.Forms.DialogBox).ShowError(a.Message)
             Return
         End If
-        If meForm Is Nothing OrElse meForm.IsDisposed Then meForm = New TopIpcClasses.TopListForm("Applicant") With {.Text = "Top applicants"}
+        If meForm Is Nothing OrElse meForm.IsDisposed Then
+            meForm = New TopIpcClasses.TopListForm("Applicant") With {.Text = "Top applicants"}
+            AddHandler meForm.AddToSearch, Sub(l) RaiseEvent AddToSearch(l.ToDictionary(Function(i) i.Key, Function(i) i.Name))
+        End If
         meForm.SetItems(items)
         If Not meForm.Visible Then meForm.Show(meOwner)
     End Sub

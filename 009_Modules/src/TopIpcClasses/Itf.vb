@@ -13,6 +13,11 @@ Public Class Itf
     Private meUsr As User
     Private meKind As String
 
+    ''' <summary>
+    ''' The classes the user put into the search (ids of the class terms), in the scheme listed.
+    ''' </summary>
+    Public Event AddToSearch(ByVal ipcIds As Long(), ByVal ecla As Boolean, ByVal cpc As Boolean, ByVal ico As Boolean, ByVal ipc As Boolean, ByVal smart As Boolean)
+
     Public Sub New(ByVal owner As Form)
         meOwner = owner
     End Sub
@@ -47,7 +52,10 @@ Public Class Itf
             Call (New IxsaLix.Forms.DialogBox).ShowError(a.Message)
             Return
         End If
-        If meForm Is Nothing OrElse meForm.IsDisposed Then meForm = New TopListForm(kind.ToUpper() & " class")
+        If meForm Is Nothing OrElse meForm.IsDisposed Then
+            meForm = New TopListForm(kind.ToUpper() & " class")
+            AddHandler meForm.AddToSearch, Sub(l) RaiseEvent AddToSearch(l.Select(Function(i) i.Key).ToArray(), False, meKind = "cpc", False, meKind = "ipc", False)
+        End If
         meForm.Text = "Top " & kind.ToUpper()
         meForm.SetItems(items)
         If Not meForm.Visible Then meForm.Show(meOwner)
