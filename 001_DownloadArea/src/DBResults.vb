@@ -216,12 +216,12 @@ End Class
 #Region "TypeCheck Setting- VSN"
 
 ''' <summary>
-''' Reading an unknown memId adds a default entry with all flags false.
+''' Reading an unknown memId adds a default entry with all flags false (also through .Item).
 ''' </summary>
 Public Class MemberDataStatusList
     Inherits System.Collections.Generic.Dictionary(Of Long, MemberDataStatus)
 
-    Default Property MemberStatus(ByVal memId As Long) As MemberDataStatus
+    Default Shadows Property Item(ByVal memId As Long) As MemberDataStatus
         Get
             Dim sm As MemberDataStatus
             ' The getter locks on the list itself, so concurrent reads cannot add the same key

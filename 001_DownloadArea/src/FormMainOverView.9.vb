@@ -44,7 +44,8 @@ Partial Public Class FormMainOverView : Inherits SipSimpleForm
 
         ' Unlike Find, View, Result and Edit, the File, Segment, Options, filter and Analyse
         ' drop-downs are not cleared first. This method therefore expects to run once per form, or
-        ' entries would repeat.
+        ' entries would repeat. The portable database file is opened and closed here.
+        If isPortable Then CType(Me.FileToolStripMenuItem, SipDropDownButton).Items.AddRange(New ToolStripItem() {Me.OpenFileToolStripMenuItem, Me.CloseFileToolStripMenuItem, New ToolStripSeparator()})
         CType(Me.FileToolStripMenuItem, SipDropDownButton).Items.Add(Me.ExportToolStripMenuItem)
         CType(Me.FileToolStripMenuItem, SipDropDownButton).Items.Add(New ToolStripSeparator())
         CType(Me.FileToolStripMenuItem, SipDropDownButton).Items.Add(Me.ExitToolStripMenuItem)
@@ -134,6 +135,7 @@ Partial Public Class FormMainOverView : Inherits SipSimpleForm
 
         CType(Me.OptionsToolStripMenuItem, SipDropDownButton).Items.Add(Me.EditHLToolStripMenuItem)
         CType(Me.OptionsToolStripMenuItem, SipDropDownButton).Items.Add(Me.StartPageToolStripMenuItem)
+        CType(Me.OptionsToolStripMenuItem, SipDropDownButton).Items.AddRange(New ToolStripItem() {Me.LanguageToolStripMenuItem, Me.AutomaticLoginToolStripMenuItem})
         If Not (LicenceInfo.LicenceInfo.IsStandard) Then
 
             ' SortOrder goes into the Result menu, after ResultSet, not into Options. Both appear

@@ -628,6 +628,7 @@ Partial Class FormMainOverView
         '
         'SetNotRelToolStripMenuItem
         '
+        Me.SetNotRelToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MarkNotRelToolStripMenuItem, Me.MarkAllNotRelToolStripMenuItem})
         Me.SetNotRelToolStripMenuItem.Image = My.Resources.Resources.delete
         Me.SetNotRelToolStripMenuItem.LngId = CType(2400, Long)
         Me.SetNotRelToolStripMenuItem.Name = "SetNotRelToolStripMenuItem"

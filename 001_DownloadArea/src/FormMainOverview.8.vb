@@ -221,6 +221,13 @@ Partial Public Class FormMainOverView
 
     Private WithEvents playTimer As System.Timers.Timer
 
+    ''' <summary>
+    ''' Each tick of the play timer shows the next patent of the list (SelectNext invokes onto the
+    ''' list's thread).
+    ''' </summary>
+    Private Sub playTimer_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles playTimer.Elapsed
+        Glob.Search.SelectNextPatent()
+    End Sub
 
     Private Sub btnPlay_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPlay.Click
         ' The button style doubles as the play state: RightArrow means stopped, and Stop means

@@ -166,19 +166,21 @@ Public Class FormSearchCitation
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Me.isOk = True
-        ' Hiding ends the modal ShowDialog without disposing the form.
-        Me.Hide()
+        ' Closing ends the modal ShowDialog; a modal form is only hidden, not disposed. (Mono
+        ' enables the owner again only when the dialog closes, not when it hides.)
+        Me.Close()
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         Me.isOk = False
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub frmCitationSearch_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        ' Closing is always cancelled and the form only hidden, so the controls stay alive for the
-        ' caller to read after the dialog returns. Closing with the title bar counts as Cancel,
-        ' because isOk was reset on show.
+        ' Shown modeless, closing is cancelled and the form only hidden, so the controls stay alive
+        ' for the caller to read. Closing with the title bar counts as Cancel, because isOk was reset
+        ' on show.
+        If Modal Then Return
         e.Cancel = True
         Me.Hide()
     End Sub

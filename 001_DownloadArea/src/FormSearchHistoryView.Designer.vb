@@ -289,9 +289,7 @@ Partial Class FormSearchHistoryView
         Me.colAction.Cursor = System.Windows.Forms.Cursors.Arrow
         Me.colAction.HeaderText = ""
         Me.colAction.Name = "colAction"
-        Me.colAction.ReadOnly = True
         Me.colAction.ReadOnlyForeColor = System.Drawing.Color.Gray
-        Me.colAction.Visible = False
         '
         'imgList
         '

@@ -166,6 +166,7 @@ Public Class FormSearchHistoryView
         If inSHObject.subText.Trim.Length = 0 Then inSHObject.subText = " - "
         ctrlSHList.Rows.Add(inSHObject.key, rowVals, inSHObject.subText)
         ctrlSHList.Rows(inSHObject.key).Cells(2).ToolTipText = inSHObject.toolTip
+        SetDropDownCell(ctrlSHList.Rows(inSHObject.key), inSHObject)
 
         AddHandler CType(ctrlSHList.Rows(inSHObject.key), SearchHistoryRow).ButtonClick, AddressOf RowButtonClick
         ScrollToEnd()
@@ -461,7 +462,7 @@ Public Class FormSearchHistoryView
         Dim rnd As Long = IxsaLix.Tools.UniqueKey.CreateKey
         Dim tmpDir As New INavOptions.TempDirectory
         If rnd < 0 Then rnd = -rnd
-        Dim tmpFile As String = tmpDir.Directory & "\" & rnd.ToString & ".txt"
+        Dim tmpFile As String = IO.Path.Combine(tmpDir.Directory, rnd.ToString & ".txt")
         File.WriteAllText(tmpFile, txt)
         System.Diagnostics.Process.Start(tmpFile)
     End Sub

@@ -440,7 +440,7 @@ Public Class Itf
             ' The tree path counts as a success once RunSearch returns.
             If HasSubSearch(sObj) Then
                 Glob.FormSearchTree.ShowForm(Glob.FormOverView, True)
-                Glob.FormSearchTree.RunSearch(sObj, False)
+                Glob.FormSearchTree.RunSearch(sObj, False, "")
                 Glob.FormSearchTree.Hide()
                 resXml = Glob.FormSearchTree.SearchResult
                 succ = True

@@ -3137,7 +3137,8 @@ Partial Public Class SipResultList
                 Return True
             End If
         ElseIf opt = DownloadMemberDataOptions.visible Then
-            If row.Displayed Then
+            ' Mono marks rows displayed only while painting; before the first paint the rows in view count.
+            If row.Displayed OrElse Me.GetRowDisplayRectangle(row.Index, False).IntersectsWith(Me.ClientRectangle) Then
                 Return True
             End If
         End If

@@ -68,8 +68,9 @@ Public Class SipResultListRow
                 box.Select(f.Start, f.Lenght)
                 box.SelectionFont = New Font(box.Font.FontFamily, Math.Max(CSng(f.Style.Height), 1), If(f.Style.Bold, FontStyle.Bold, FontStyle.Regular), GraphicsUnit.Pixel)
             End If
+            ' Collapsed after each section: on Mono a selection left over makes the next font on an empty line fail.
+            box.Select(0, 0)
         Next
-        box.Select(0, 0)
     End Sub
 
     Private Sub mePicture_MouseEnter(ByVal sender As Object, ByVal e As EventArgs) Handles mePicture.MouseEnter

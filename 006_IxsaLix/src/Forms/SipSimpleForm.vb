@@ -77,6 +77,8 @@ Namespace Forms
     ''' </summary>
     Public Sub ShowForm(ByVal owner As Form, ByVal activate As Boolean)
       If owner IsNot Nothing AndAlso owner IsNot Me.Owner Then Me.Owner = owner
+      ' Mono disables every other form, hidden ones too, while a modal window runs; one shown for it takes input.
+      If owner IsNot Nothing AndAlso owner.Modal Then Enabled = True
       If WindowState = FormWindowState.Minimized Then WindowState = FormWindowState.Normal
       Show()
       If activate Then Me.Activate()
