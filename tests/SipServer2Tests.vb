@@ -403,12 +403,14 @@ Public Class SipServer2Tests
         Assert.Equal({"1", "2"}, Col(New Manager(meSvr.GetPublicSegmentDetails(100000003)), "fltnet", "filterid"))
         meSvr.SetPublicSegmentDetails(100000003, False, True, False, False, "Displacement pumps", "", "", 1, 0)
         Assert.Contains("Displacement pumps", Col(New Manager(meSvr.GetPublicSegmentList()), "sgt", "txt"))
+        meSvr.SetPublicSegmentDetails(100000003, False, True, False, False, "Positive displacement pumps", "", "Gear, diaphragm, peristaltic and vane pumps", 1, 0)
         ' assign, then the segment as a result table, whole families or not
         Assert.True(meSvr.SetMemIdToPublicSegment(100000006, {1022L}))
         Dim seg = New Manager(meSvr.GetSvrTabFromSgt(100000006, False))
         Assert.Equal({"1131", "1022"}, Col(seg, "Result", "memId"))
         Assert.Equal({"2", "2"}, {Col(seg, "info", "max")(0), Col(seg, "info", "unread")(0)})
         Assert.Equal(6, Col(New Manager(meSvr.GetSvrTabFromSgt(100000006, True)), "Result", "memId").Count)
+        Assert.True(New SipServerComm.SipServerTreeAssign(New SipServerComm.SimpleInterface()).DeAssignMemIds(42, 100000006, {2}))
         Dim add As New Manager(Req("info", "parid", 100000006, "usrid", 42))
         add.AddTable("newsgt") : add.AddField("parid") : add.AddField("id") : add.AddField("txt")
         add.AddNew() : add.ValNum("parid") = 100000006 : add.ValNum("id") = 1234 : add.ValStr("txt") = "Empty"

@@ -365,15 +365,17 @@ Public Class FormSetToTop
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         isOk = False
-        Hide()
+        Close()
     End Sub
 
     ''' <summary>
-    ''' Closing only hides the form and leaves isOk unchanged. If the same instance is shown again,
-    ''' Load does not run again, so the grids keep their last state, including edits made before
-    ''' Cancel.
+    ''' Closing leaves isOk unchanged and ends a modal ShowDialog (Mono enables the owner again only
+    ''' when the dialog closes, not when it hides). Shown modeless, it only hides the form: if the
+    ''' same instance is shown again, Load does not run again, so the grids keep their last state,
+    ''' including edits made before Cancel.
     ''' </summary>
     Private Sub frmSetToTop_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+        If Modal Then Return
         e.Cancel = True
         Hide()
     End Sub
@@ -381,7 +383,7 @@ Public Class FormSetToTop
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         isOk = True
         SetTopList()
-        Hide()
+        Close()
     End Sub
 
     ''' <summary>

@@ -62,7 +62,7 @@ Public Class ServerResultSet : Inherits Hashtable
     If inResult Is Nothing = False Then
       Try
         Dim tempDirectory As New INavOptions.TempDirectory
-        Dim localFileName As String = tempDirectory.Directory & "\" & inResult.Name
+        Dim localFileName As String = IO.Path.Combine(tempDirectory.Directory, inResult.Name)
         localFileName = Me.GetValidResultFileName(localFileName)
 
         Me.ResultToFile(localFileName, inResult)

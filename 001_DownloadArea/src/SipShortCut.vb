@@ -26,7 +26,7 @@ Public Class SipShortCut
 
       ' CreateLink takes the path ByRef and appends ".url", so the path added to the list is the
       ' real file name.
-      localFileName = tempdir.Directory & "\" & items(i).name
+      localFileName = IO.Path.Combine(tempdir.Directory, items(i).name)
 
       usrDescription = usrDescription & items(i).name & "  " & items(i).destination & Environment.NewLine
 
