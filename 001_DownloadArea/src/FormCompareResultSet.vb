@@ -70,12 +70,12 @@ Public Class FormCompareResultSet
     End Sub
 
     ''' <summary>
-    ''' Stores the choice before hiding, so it is already set when a modal show returns to the
-    ''' caller.
+    ''' Stores the choice before closing, so it is already set when a modal show returns to the
+    ''' caller. (Mono enables the owner again only when a modal dialog closes, not when it hides.)
     ''' </summary>
     Private Sub Hide(ByVal inOp As ResultOp)
         Op = inOp
-        MyBase.Hide()
+        Close()
     End Sub
 
     ''' <summary>

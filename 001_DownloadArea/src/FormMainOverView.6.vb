@@ -101,6 +101,8 @@ Partial Public Class FormMainOverView
         Else
             MyBase.ShowDialog()
         End If
+        ' Mono drops the handle when the dialog ends; the host's later calls Invoke on the window.
+        CreateHandle()
         ' The result is isOk, not the DialogResult of the base call.
         Return Me.isOk
     End Function

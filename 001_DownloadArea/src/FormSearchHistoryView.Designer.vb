@@ -251,7 +251,6 @@ Partial Class FormSearchHistoryView
         Me.colRes.DefaultCellStyle = DataGridViewCellStyle3
         Me.colRes.HeaderText = "842"
         Me.colRes.Name = "colRes"
-        Me.colRes.ReadOnly = True
         Me.colRes.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
         Me.colRes.Width = 80
         '
@@ -262,7 +261,6 @@ Partial Class FormSearchHistoryView
         Me.colName.DefaultCellStyle = DataGridViewCellStyle4
         Me.colName.HeaderText = "Name"
         Me.colName.Name = "colName"
-        Me.colName.ReadOnly = True
         Me.colName.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
         '
         'colTime

@@ -675,10 +675,12 @@ Public Class SearchHistoryManager
   End Sub
 
   ''' <summary>
-  ''' inKey must be in SHList, or the indexer throws. A numeric result string is taken as the count
-  ''' alone. Anything else is parsed as XML for svrTabId and max.
+  ''' Without an entry of inKey (no search recorded yet, as for the host's search) nothing is
+  ''' stored. A numeric result string is taken as the count alone. Anything else is parsed as XML
+  ''' for svrTabId and max.
   ''' </summary>
   Public Sub SetResult(inSearchResult As String, ftTerms As String, inKey As Integer)
+    If Not SHList.ContainsKey(inKey) Then Return
     Dim shEntry As SearchHistoryEntry = SHList(inKey)
     If IsNumeric(inSearchResult) Then
       shEntry.resultCount = Convert.ToInt32(inSearchResult)
