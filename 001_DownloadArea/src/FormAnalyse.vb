@@ -9,14 +9,16 @@ Partial Public Class FormAnalyse
     Dim WithEvents grpclAnalyse As SIPGraphicalAnalyse.Itf
 
     ''' <summary>
-    ''' Clears the shared form reference so the next open builds a new dialog, and disposes the
-    ''' shared chart object. Errors are swallowed so the dialog still closes if dispose fails.
+    ''' Clears the shared form reference so the next open builds a new dialog, and disposes and clears
+    ''' the shared chart object, whose chart windows this dialog owns, so the next dialog shares its
+    ''' own. Errors are swallowed so the dialog still closes if dispose fails.
     ''' </summary>
     Private Sub FormAnalyse_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
             Glob.frmAnalyse = Nothing
             If Not Glob.grphcAnalyse Is Nothing Then
                 Glob.grphcAnalyse.dispose()
+                Glob.grphcAnalyse = Nothing
             End If
         Catch ex As Exception
 

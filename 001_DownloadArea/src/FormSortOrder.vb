@@ -86,13 +86,14 @@ Public Class FormSortOrder
 
         Me.ApplySettings()
 
-        Me.Hide()
+        ' Close, not Hide: on Mono a modal dialog ended by Hide leaves the window below disabled.
+        Me.Close()
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         Me.mDialogResult = DialogResult.Cancel
 
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub ApplySettings()

@@ -78,9 +78,10 @@ Partial Public Class SearchManager
 
         AddHandler MeGlob.Glob.DocLinkBrowser.LinkListChanged, AddressOf DocLinkBrowser_LinkListChanged
 
-        ' The idle highlighting loop does not run in portable licence mode.
+        ' The idle highlighting loop does not run in portable licence mode. It runs in the background,
+        ' so it does not keep the host's process alive once the host is done.
         If Not LicenceInfo.LicenceInfo.IsPortable Then
-            meIdleThread = New System.Threading.Thread(AddressOf Idle_Perform)
+            meIdleThread = New System.Threading.Thread(AddressOf Idle_Perform) With {.IsBackground = True}
             meIdleThread.Start()
         End If
 
