@@ -75,13 +75,6 @@ Public Class JobsAnalyseTests
     End Function
 
     ''' <summary>
-    ''' A user's click on a control (buttons and pictures that have no PerformClick).
-    ''' </summary>
-    Private Shared Sub Click(ByVal c As Control)
-        GetType(Control).GetMethod("OnClick", ANY).Invoke(c, {EventArgs.Empty})
-    End Sub
-
-    ''' <summary>
     ''' A user's click on an item of a drop-down menu: its Click and the menu's ItemClicked.
     ''' </summary>
     Private Shared Sub ClickItem(ByVal item As ToolStripItem)

@@ -30,15 +30,6 @@ Public Class JobsDetailTests
     End Sub
 
     ''' <summary>
-    ''' The download area's GlobalDeclarations (module MeGlob is Friend).
-    ''' </summary>
-    Private Shared ReadOnly Property Glob As Object
-        Get
-            Return GetType(Itf).Assembly.GetType("DownloadArea.MeGlob").GetField("Glob").GetValue(Nothing)
-        End Get
-    End Property
-
-    ''' <summary>
     ''' Hands the host's members to the main window (Itf.UploadMember), runs job in it once the list
     ''' shows them all and closes it; dialogs left open are closed first.
     ''' </summary>
@@ -117,10 +108,6 @@ Public Class JobsDetailTests
     Private Shared Function Item(ByVal f As Form, ByVal name As String) As Object
         Return f.GetType.GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(f)
     End Function
-
-    Private Shared Sub Click(ByVal c As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, New Object() {EventArgs.Empty})
-    End Sub
 
     Private Shared Function AllCtl(ByVal c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(AllCtl(x)))

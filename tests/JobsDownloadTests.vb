@@ -59,15 +59,6 @@ Public Class JobsDownloadTests
     End Sub
 
     ''' <summary>
-    ''' The download area's GlobalDeclarations (module MeGlob is Friend).
-    ''' </summary>
-    Private Shared ReadOnly Property Glob As Object
-        Get
-            Return GetType(Itf).Assembly.GetType("DownloadArea.MeGlob").GetField("Glob").GetValue(Nothing)
-        End Get
-    End Property
-
-    ''' <summary>
     ''' Opens the main window with the host's patent list (Itf.UploadMember), runs job once the
     ''' list shows them and closes the window; dialogs a failing job left open are closed first.
     ''' </summary>
@@ -142,22 +133,6 @@ Public Class JobsDownloadTests
         t.Start()
         Return t
     End Function
-
-    ''' <summary>
-    ''' Pumps messages until cond holds or secs have passed; returns cond.
-    ''' </summary>
-    Private Shared Function WaitFor(ByVal cond As Func(Of Boolean), Optional ByVal secs As Integer = 30) As Boolean
-        Dim sw As Stopwatch = Stopwatch.StartNew
-        While Not cond() AndAlso sw.Elapsed.TotalSeconds < secs
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        End While
-        Return cond()
-    End Function
-
-    Private Shared Sub Click(ByVal c As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, New Object() {EventArgs.Empty})
-    End Sub
 
     ''' <summary>
     ''' A menu item of the main window by its name.

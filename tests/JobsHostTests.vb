@@ -21,16 +21,6 @@ Public Class JobsHostTests
         meHost = host
     End Sub
 
-    Private Shared Function WaitUntil(ByVal cond As Func(Of Boolean), Optional ByVal secs As Integer = 30) As Boolean
-        Dim sw As Stopwatch = Stopwatch.StartNew
-        While Not cond()
-            If sw.Elapsed.TotalSeconds > secs Then Return False
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        End While
-        Return True
-    End Function
-
     ''' <summary>
     ''' Opens the main window through open and, once it shows and its Load is over, runs act in it;
     ''' then closes what is still open. Gives up waiting after 30 s.
@@ -203,7 +193,7 @@ Public Class JobsHostTests
                      listed = row IsNot Nothing
                      row.Selected = True
                      All(ex).OfType(Of Button).First(Function(b) b.Text = LngSelect.LocalisationDb.GetLng(305)).PerformClick()
-                     WaitUntil(Function() Rows(f) > 0)
+                     WaitFor(Function() Rows(f) > 0)
                      shown = Rows(f)
                  End Sub)
         Assert.True(listed)
@@ -218,7 +208,7 @@ Public Class JobsHostTests
         Dim shown As Integer
         InWindow(Function() meHost.Itf.UploadMember(New Microsoft.VisualBasic.Collection From {1011L, 1021L, 1031L}),
                  Sub(f)
-                     WaitUntil(Function() Rows(f) >= 3)
+                     WaitFor(Function() Rows(f) >= 3)
                      shown = Rows(f)
                  End Sub)
         Assert.Equal(3, shown)
@@ -233,7 +223,7 @@ Public Class JobsHostTests
         Dim hidden As Boolean
         InWindow(Function() meHost.Itf.UploadMember(New Microsoft.VisualBasic.Collection From {1011L, 1021L}),
                  Sub(f)
-                     WaitUntil(Function() Rows(f) >= 2)
+                     WaitFor(Function() Rows(f) >= 2)
                      Item(f, "ResultToolStripMenuItem", "ComplLclFilterToolStripItem").PerformClick()
                      hidden = Not f.Visible
                  End Sub)

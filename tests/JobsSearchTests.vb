@@ -50,15 +50,6 @@ Public Class JobsSearchTests
     End Sub
 
     ''' <summary>
-    ''' The download area's GlobalDeclarations (module MeGlob is Friend).
-    ''' </summary>
-    Private Shared ReadOnly Property Glob As Object
-        Get
-            Return GetType(Itf).Assembly.GetType("DownloadArea.MeGlob").GetField("Glob").GetValue(Nothing)
-        End Get
-    End Property
-
-    ''' <summary>
     ''' Opens the main window through Itf.ShowDialog (or open), runs job in it once its Load is done
     ''' and closes it; a dialog left open by a failing job is closed first.
     ''' </summary>
@@ -104,18 +95,6 @@ Public Class JobsSearchTests
     End Sub
 
     ''' <summary>
-    ''' Pumps messages until cond holds or secs have passed; returns cond.
-    ''' </summary>
-    Private Shared Function WaitFor(ByVal cond As Func(Of Boolean), Optional ByVal secs As Integer = 30) As Boolean
-        Dim sw As Stopwatch = Stopwatch.StartNew
-        While Not cond() AndAlso sw.Elapsed.TotalSeconds < secs
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        End While
-        Return cond()
-    End Function
-
-    ''' <summary>
     ''' Runs act on the next visible form of type T (a modal dialog the job opens); gives up after 30 s
     ''' or when the main window closes.
     ''' </summary>
@@ -138,10 +117,6 @@ Public Class JobsSearchTests
     ''' </summary>
     Private Shared Sub Raise(ByVal c As Control, ByVal method As String, ByVal e As EventArgs)
         c.GetType.GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {e.GetType}, Nothing).Invoke(c, New Object() {e})
-    End Sub
-
-    Private Shared Sub Click(ByVal c As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, New Object() {EventArgs.Empty})
     End Sub
 
     ''' <summary>
