@@ -184,6 +184,9 @@ Public Class SearchHistoryManager
   Private meInitDone As Boolean = False
 
   Public Sub Init()
+    ' Elapsed opens entries into the windows (result list, wait dialog): it is raised on the thread of
+    ' FormOverView, which made this manager, not on a pool thread that would keep a window context.
+    selectTimer.SynchronizingObject = MeGlob.Glob.FormOverView
     CheckForActiveSession()
   End Sub
 

@@ -2730,7 +2730,8 @@ Partial Public Class SipResultList
             isDataAdded = False
 
             ' Each pass moves up to 101 ids per data kind (0 To 100 inclusive) from the queues
-            ' into one batch.
+            ' into one batch. An id whose member has left the list is dropped too, or the loop would
+            ' spin on it.
             For idx As Long = 0 To 100
 
 
@@ -2741,9 +2742,9 @@ Partial Public Class SipResultList
                         docsToDownload.Add(New DocDataDownload.Document(docId, memId, _
                                                                         DocDataDownload.DownloadParameter.TitleOnly))
                         titleMemIds.Add(memId)
-                        Me.titListToLoad.Remove(memId)
                         isDataAdded = True
                     End If
+                    Me.titListToLoad.Remove(memId)
                 End If
 
                 If Me.abstListToLoad.Count > 0 Then
@@ -2753,10 +2754,10 @@ Partial Public Class SipResultList
                         docsToDownload.Add(New DocDataDownload.Document(docId, memId, _
                                                                         DocDataDownload.DownloadParameter.AbstractOnly))
                         abstMemIds.Add(memId)
-                        Me.abstListToLoad.Remove(memId)
                         isDataAdded = True
 
                     End If
+                    Me.abstListToLoad.Remove(memId)
                 End If
 
                 If Me.imgListToLoad.Count > 0 Then
@@ -2766,9 +2767,9 @@ Partial Public Class SipResultList
                         docsToDownload.Add(New DocDataDownload.Document(docId, memId, _
                                                                         DocDataDownload.DownloadParameter.ImageOnly))
                         imgMemIds.Add(memId)
-                        Me.imgListToLoad.Remove(memId)
                         isDataAdded = True
                     End If
+                    Me.imgListToLoad.Remove(memId)
                 End If
 
                 If Me.famCmtListToLoad.Count > 0 Then
@@ -2778,9 +2779,9 @@ Partial Public Class SipResultList
                         docsToDownload.Add(New DocDataDownload.Document(docId, memId, _
                                                                         DocDataDownload.DownloadParameter.FamilyComment))
                         cmtMemIds.Add(memId)
-                        Me.famCmtListToLoad.Remove(memId)
                         isDataAdded = True
                     End If
+                    Me.famCmtListToLoad.Remove(memId)
                 End If
 
             Next
