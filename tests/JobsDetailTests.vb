@@ -114,22 +114,6 @@ Public Class JobsDetailTests
     End Function
 
     ''' <summary>
-    ''' Runs act on the next visible form of type T (a modal dialog the job opens); gives up after 30 s.
-    ''' </summary>
-    Private Shared Sub OnDialog(Of T As Form)(ByVal act As Action(Of T))
-        Dim sw As Stopwatch = Stopwatch.StartNew
-        Dim tm As New Timer With {.Interval = 100}
-        AddHandler tm.Tick, Sub()
-                                Dim d = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible)
-                                If d Is Nothing AndAlso sw.Elapsed.TotalSeconds < 30 Then Return
-                                tm.Stop()
-                                tm.Dispose()
-                                If d IsNot Nothing Then act(d)
-                            End Sub
-        tm.Start()
-    End Sub
-
-    ''' <summary>
     ''' Answers the next input dialog with text.
     ''' </summary>
     Private Shared Sub Answer(ByVal text As String)

@@ -91,26 +91,6 @@ Public Class JobsListTests
     End Sub
 
     ''' <summary>
-    ''' Runs act on the next shown form of type T (a modal dialog the job opens), at most 30 s later.
-    ''' </summary>
-    Private Shared Sub OnDialog(Of T As Form)(ByVal act As Action(Of T))
-        Dim sw As Stopwatch = Stopwatch.StartNew
-        Dim tm As New Timer With {.Interval = 100}
-        AddHandler tm.Tick, Sub()
-                                Dim d = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible)
-                                If d Is Nothing AndAlso sw.Elapsed.TotalSeconds < 30 Then Return
-                                tm.Dispose()
-                                If d Is Nothing Then Return
-                                Try
-                                    act(d)
-                                Catch ex As Exception
-                                    d.Close()
-                                End Try
-                            End Sub
-        tm.Start()
-    End Sub
-
-    ''' <summary>
     ''' Search opens the search dialog; its full-text field gets text and its Search button is
     ''' pressed. Returns the rows of the first page once they are listed.
     ''' </summary>

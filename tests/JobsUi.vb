@@ -33,4 +33,25 @@ Friend Module JobsUi
         GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, New Object() {EventArgs.Empty})
     End Sub
 
+    ''' <summary>
+    ''' Runs act on the next shown form of type T (a modal dialog the job opens), at most 30 s later;
+    ''' a failing act closes the dialog.
+    ''' </summary>
+    Sub OnDialog(Of T As Form)(ByVal act As Action(Of T))
+        Dim sw As Stopwatch = Stopwatch.StartNew
+        Dim tm As New Timer With {.Interval = 100}
+        AddHandler tm.Tick, Sub()
+                                Dim d = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible)
+                                If d Is Nothing AndAlso sw.Elapsed.TotalSeconds < 30 Then Return
+                                tm.Dispose()
+                                If d Is Nothing Then Return
+                                Try
+                                    act(d)
+                                Catch ex As Exception
+                                    d.Close()
+                                End Try
+                            End Sub
+        tm.Start()
+    End Sub
+
 End Module
