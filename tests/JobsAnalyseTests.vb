@@ -230,11 +230,11 @@ Public Class JobsAnalyseTests
     ''' Job 37: Analyse > Graphical analysis > Selected results opens the analysis with that scope; the
     ''' patents-per-year chart of all results and a click on its bar search that year in the result; a
     ''' selected segment's chart and a click on a slice search that segment; charts work again once the
-    ''' analysis window was closed and opened anew.
+    ''' analysis window was closed and opened anew, and a click on a country's year searches it.
     ''' </summary>
     <Fact>
     Public Sub GraphicalAnalysisChartsDrillDownIntoSearches()
-        Dim scope As Boolean = False, tab As Long = 0, byYear As Long() = Nothing, sgt As String = ""
+        Dim scope As Boolean = False, tab As Long = 0, byYear As Long() = Nothing, sgt As String = "", cc As String = "", byCc As Long() = Nothing
         Dim chart = Function() Application.OpenForms.OfType(Of SIPGraphicalAnalyse.ChartForm).LastOrDefault(Function(f) f.Visible)
         Dim clickFirst = Sub(c As SIPGraphicalAnalyse.ChartForm)
                              Dim r As Rectangle = c.View.ItemBounds(c.View.Items(0))
@@ -267,11 +267,19 @@ Public Class JobsAnalyseTests
                                                                                           Shown(Of DownloadArea.FormAnalyse)().Close()
                                                                                           CType(Main("GraphicalAnlToolStripMenuItemAll"), ToolStripItem).PerformClick()
                                                                                       End Sub),
-              (Function() Shown(Of DownloadArea.FormAnalyse)() IsNot Nothing, Sub() Click(M(Shown(Of DownloadArea.FormAnalyse)(), "imgPatYear"))),
-              (Function() chart() IsNot Nothing, Sub() Exit Sub))
+              (Function() Shown(Of DownloadArea.FormAnalyse)() IsNot Nothing, Sub() Click(M(Shown(Of DownloadArea.FormAnalyse)(), "imgCntrYear"))),
+              (Function() chart() IsNot Nothing, Sub()
+                                                     tab = meGlob.Search.serverTabId
+                                                     cc = chart().View.Items(0).Name & chart().View.Items(0).Year
+                                                     clickFirst(chart())
+                                                 End Sub),
+              (Function() meGlob.Search.serverTabId <> tab AndAlso Rows().Length = 1, Sub() byCc = Rows()))
         Assert.True(scope)
         Assert.InRange(byYear.Length, 1, 4)
         Assert.Equal("Positive displacement pumps", sgt)
+        ' Of the segment's 1081, 1201, 1261 and 1301, only 1081 is DE, filed 2012.
+        Assert.Equal("DE2012", cc)
+        Assert.Equal(New Long() {1081}, byCc)
     End Sub
 
     ''' <summary>
@@ -337,12 +345,13 @@ Public Class JobsAnalyseTests
 
     ''' <summary>
     ''' Job 40: a full-text search makes its words a highlighting group of the scheme, which Options > Edit
-    ''' highlighting scheme shows; View > Highlighting switches the marking off and on again.
+    ''' highlighting scheme shows; the new rows are marked as the option says; View > Highlighting switches
+    ''' the marking off and on again.
     ''' </summary>
     <Fact>
     Public Sub HighlightingTakesTheSearchWordsAndIsSwitched()
         Dim hl = Function() Main("HighlightingToolStripMenuItem")
-        Dim states As New List(Of Boolean), groups As String = ""
+        Dim states As New List(Of Boolean), groups As String = "", marked As List(Of Boolean) = Nothing
         Drive({1011},
               (Function() Rows().Length = 1, Sub() Click(Main("btnSrch"))),
               (Function() meGlob.Search.Visible, Sub()
@@ -351,6 +360,7 @@ Public Class JobsAnalyseTests
                                                      CType(f.Controls.OfType(Of FlowLayoutPanel).Single(Function(p) p.Dock = DockStyle.Bottom).Controls(0), Button).PerformClick()
                                                  End Sub),
               (Function() Rows().Length > 1, Sub()
+                                                 marked = CType(meGlob.ResultList, DataGridView).Rows.Cast(Of DataGridViewRow).Select(Function(r) M(r, "meSubTextControl")).OfType(Of DownloadArea.SubTextHLBox).Select(Function(b) b.HighlightingEnabled).ToList()
                                                  groups = String.Join(";", SIP.TextHighlighting.Schema.Default.Groups.Where(Function(g) g.FromSearch).Select(Function(g) String.Join(",", g.Words)))
                                                  CType(Main("EditHLToolStripMenuItem"), ToolStripItem).PerformClick()
                                              End Sub),
@@ -362,6 +372,9 @@ Public Class JobsAnalyseTests
                                                                                           states.Add(meGlob.Options.MarkSearchWords)
                                                                                       End Sub))
         Assert.Equal("impeller", groups)
+        ' The new rows' text boxes follow the option as it was when they were made.
+        Assert.NotEmpty(marked)
+        Assert.All(marked, Sub(b) Assert.Equal(states(0), b))
         Assert.Equal({states(0), Not states(0), states(0)}, states)
     End Sub
 

@@ -203,13 +203,13 @@ Public Class JobsSearchTests
 
     ''' <summary>
     ''' Job 8: the host's Itf.SearchCitation loads its members, opens the citation dialog on them and
-    ''' lists the documents citing them (cited by, level 1), without the starting member.
+    ''' lists the documents citing them ("Citing documents", level 1), without the starting member.
     ''' </summary>
     <Fact>
     Public Sub CitationSearchListsCitingDocuments()
         Dim ids() As Long = Nothing
         OnDialog(Of FormSearchCitation)(Sub(d)
-                                            CType(Ctl(d, "chkCited"), CheckBox).Checked = False
+                                            CType(Ctl(d, "chkCitedBy"), CheckBox).Checked = False
                                             Click(Ctl(d, "btnOK"))
                                         End Sub)
         Dim mems As New Microsoft.VisualBasic.Collection From {1011L}
@@ -312,8 +312,8 @@ Public Class JobsSearchTests
     End Sub
 
     ''' <summary>
-    ''' Job 13: the history window's compare box combines earlier results by their R numbers into a
-    ''' new search.
+    ''' Job 13: the history window's compare box combines earlier results by their R numbers, a bracket
+    ''' after an operator too, into a new search.
     ''' </summary>
     <Fact>
     Public Sub HistoryCombinesEarlierResults()
@@ -326,7 +326,7 @@ Public Class JobsSearchTests
                          Click(Ctl(f, "btnSearchHistory"))
                          Dim h As Form = Glob.FormSearchHistory
                          Assert.True(WaitFor(Function() h.Visible))
-                         Ctl(h, "txtResultSetCompare").Text = "R" & all & " not R" & one
+                         Ctl(h, "txtResultSetCompare").Text = "R" & all & " not (R" & one & ")"
                          Click(Ctl(h, "btnCompare"))
                          ids = Shown(1011, 1012)
                          h.Hide()

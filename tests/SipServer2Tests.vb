@@ -303,7 +303,7 @@ Public Class SipServer2Tests
                       Next
                       rq.AddNew()
                       rq.ValNum("usrid") = 42 : rq.ValNum("citcnt") = 1 : rq.ValStr("svrtabid") = svrTab : rq.ValBool("extrst") = True : rq.ValNum("ordrCitation") = 1 : rq.ValNum("ordrCited") = 1
-                      rq.ValNum("selmask") = mask : rq.ValBool("staticresult") = True : rq.ValBool("cition") = cited : rq.ValBool("cited") = citing : rq.ValBool("fam") = fam : rq.ValBool("sel") = sel.Length > 0
+                      rq.ValNum("selmask") = mask : rq.ValBool("staticresult") = True : rq.ValBool("cition") = citing : rq.ValBool("cited") = cited : rq.ValBool("fam") = fam : rq.ValBool("sel") = sel.Length > 0
                       Return Ok(T.supCitResults, SB(AddList(rq.Source, "selMemId", "m", sel.Cast(Of Object))))
                   End Function
         Dim tab = PatNoTab("DE102012112693U1")

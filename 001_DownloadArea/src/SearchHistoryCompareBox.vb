@@ -91,6 +91,7 @@ Public Class SearchHistoryCompareBox
                 tmpObj.ParentSearch = rObj
 
                 sortID += 1
+                tmpFld.pos = sortID
 
                 rObj.fields.Add(sortID, tmpFld)
                 rObj = tmpObj

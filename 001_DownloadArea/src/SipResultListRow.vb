@@ -20,6 +20,8 @@ Public Class SipResultListRow
         meSubTextPanel.Controls.Add(mePicture)
         AddHandler meSubTextControl.HandleCreated, AddressOf SubText_HandleCreated
         AddHandler meSubTextControl.FontChanged, AddressOf SubText_FontChanged
+        ' A new box starts off; it takes highlighting only while Mark search words is on.
+        SetHighlightingEnabled(True)
         ApplyFormat()
     End Sub
 

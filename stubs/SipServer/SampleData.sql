@@ -12,6 +12,11 @@ CREATE TABLE cls(famid INT, typ TEXT, code TEXT);
 -- Members (one application each), their documents (A and B publications), legal status events
 -- (rsorg: 1,2 published, 3,4 granted, 5 dead, 7 utility model), priorities, citations
 -- (docid cites citdocid; src: 1 search report, 2 applicant, 4 examination, 8 opposition, 16 third party)
+-- Country ids, the CcId of the client's constant database (ccid conditions)
+CREATE TABLE country(id INTEGER PRIMARY KEY, cc TEXT);
+INSERT INTO country VALUES (1, 'AT'), (2, 'AU'), (3, 'BE'), (4, 'BR'), (5, 'CA'), (6, 'CH'), (7, 'CN'), (8, 'CZ'), (9, 'DE'), (10, 'DK'),
+(11, 'EP'), (12, 'ES'), (13, 'FI'), (14, 'FR'), (15, 'GB'), (16, 'IN'), (17, 'IT'), (18, 'JP'), (19, 'KR'), (20, 'MX'), (21, 'NL'),
+(22, 'NO'), (23, 'PL'), (24, 'RU'), (25, 'SE'), (26, 'TW'), (27, 'US'), (28, 'WO');
 CREATE TABLE m0(id, famid, cc, appno, filed, pubno, kd, pubdat, grantno, grantkd, granted, lapsed);
 CREATE TABLE mem(id INTEGER PRIMARY KEY, famid INT, cc TEXT, appno TEXT, filed TEXT, vsn TEXT);
 CREATE TABLE doc(id INTEGER PRIMARY KEY, memid INT, docno TEXT, kd TEXT, pubdat TEXT, lg TEXT);

@@ -127,7 +127,7 @@ Public Module Searching
 
     ''' <summary>
     ''' A col: member lists (memlst), result tables (resultset, resultcomp, nsts), segments (insgt), applicant
-    ''' ids (assid + asslst), class ids (ipcid + ipclst), countries (cclst), dates (d1, d2), a query as typed
+    ''' ids (assid + asslst), class ids (ipcid + ipclst), countries (cclst, with ccid as country ids), dates (d1, d2), a query as typed
     ''' (d1 of a text column) or its own terms.
     ''' </summary>
     Private Function Column(c As Ctx, n As XmlNode, col As String, fld As String) As HashSet(Of Long)
@@ -164,6 +164,7 @@ Public Module Searching
         If n.SelectNodes("*").Count > 0 Then Return Need(Seq(c, n.ChildNodes, cf), col)
         If Attr(n, "cclst") <> "" Then
             Dim l = Attr(n, "cclst").ToUpper().Split(","c).Select(Function(x) x.Trim()).ToList()
+            If col = "ccid" Then l = l.Select(Function(x) Db.First("SELECT cc FROM country WHERE id=?", Row.ToNum(x))?.Str("cc")).ToList()
             Return c.Pick(Function(m) l.Contains(m.Str("cc").ToUpper()))
         End If
         If meDates.Contains(cf) AndAlso (Attr(n, "d1") & Attr(n, "d2")) <> "" Then
@@ -317,8 +318,8 @@ Public Module Searching
     End Function
 
     ''' <summary>
-    ''' supCitResults: par{svrtabid (or, with sel, the members selMemId[m]), cition (the documents they cite),
-    ''' ordrCitation, cited (the documents citing them), ordrCited, fam, selmask} + the search block. A
+    ''' supCitResults: par{svrtabid (or, with sel, the members selMemId[m]), cition (the documents citing them),
+    ''' ordrCitation, cited (the documents they cite), ordrCited, fam, selmask} + the search block. A
     ''' level n follows the citations n steps; selmask picks the sources (bits 1 search report, 2 applicant,
     ''' 4 examination, 8 opposition, 16 third party; 0 all). The members of the citations found, without
     ''' the starting documents; whole families with fam.
@@ -329,7 +330,7 @@ Public Module Searching
         Dim start = If(p.Bool("sel"), r.Rows("selMemId").ConvertAll(Function(x) x.Num("m")), ResultSets.TabMembers(c.U, p.Num("svrtabid")))
         Dim docs As New HashSet(Of Long)(start.SelectMany(Function(m) Db.Ids("SELECT id FROM doc WHERE memid=?", m)))
         Dim found As New HashSet(Of Long)
-        For Each way In {(p.Bool("cition"), p.Num("ordrCitation"), "citdocid FROM cit WHERE docid"), (p.Bool("cited"), p.Num("ordrCited"), "docid FROM cit WHERE citdocid")}
+        For Each way In {(p.Bool("cition"), p.Num("ordrCitation"), "docid FROM cit WHERE citdocid"), (p.Bool("cited"), p.Num("ordrCited"), "citdocid FROM cit WHERE docid")}
             Dim lvl As HashSet(Of Long) = docs
             For n As Long = 1 To If(way.Item1, Math.Max(1, way.Item2), 0)
                 lvl = New HashSet(Of Long)(lvl.SelectMany(Function(d) Db.Ids("SELECT " & way.Item3 & "=? AND (?=0 OR src & ? <> 0)", d, mask, mask)))
