@@ -103,6 +103,15 @@ Public Class JobsDetailTests
     End Function
 
     ''' <summary>
+    ''' Lists the members anew from the server, in a new result table as a new search does.
+    ''' </summary>
+    Private Shared Sub Reload(ByVal ParamArray mems() As Long)
+        Glob.ResultList.Clear()
+        Glob.Search.UploadMember(New ArrayList(mems), True)
+        Assert.True(WaitFor(Function() Shows(mems)))
+    End Sub
+
+    ''' <summary>
     ''' A designer item of the main window by name.
     ''' </summary>
     Private Shared Function Item(ByVal f As Form, ByVal name As String) As Object
@@ -178,7 +187,7 @@ Public Class JobsDetailTests
 
     ''' <summary>
     ''' Job 22: Options > Detail view shows the selected patent; the viewer's next button moves the
-    ''' list and the viewer on.
+    ''' list and the viewer on; a click on a patent number opens the viewer on that patent.
     ''' </summary>
     <Fact>
     Public Sub DetailViewFollowsTheListAndMovesOn()
@@ -196,19 +205,26 @@ Public Class JobsDetailTests
                                                  shown.Add(p.DocNo & "=" & AllCtl(v).OfType(Of Label).First.Text.Contains(p.DocNo))
                                                  If i = 0 Then Click(AllCtl(v).OfType(Of Button).First(Function(b) b.Text = LngSelect.LocalisationDb.GetLng(149)))
                                              Next
+                                             v.Hide()
+                                             CellClick(1031, "colDocNo")
+                                             Assert.True(WaitFor(Function() v.Visible))
+                                             Dim q As PatentMember = Nothing
+                                             sel.Add(l.GetSelMemIds()(0))
+                                             l.GetMember(1031, q)
+                                             shown.Add(q.DocNo & "=" & AllCtl(v).OfType(Of Label).First.Text.Contains(q.DocNo))
                                          End Sub)
-        Assert.Equal(2, sel.Distinct.Count)
+        Assert.Equal(3, sel.Distinct.Count)
         Assert.All(shown, Sub(s) Assert.EndsWith("=True", s))
     End Sub
 
     ''' <summary>
     ''' Job 23: the comment-status cell opens the comment window; a comment with status Important
-    ''' is listed there and raises the row's comment status.
+    ''' is listed there and raises the row's comment status, also when the list is loaded anew.
     ''' </summary>
     <Fact>
     Public Sub DocumentCommentSetsCommentStatus()
         Dim txt As String = "Reviewed " & Guid.NewGuid.ToString("N")
-        Dim listed As Boolean = False, stat As Object = Nothing
+        Dim listed As Boolean = False, stat As Object = Nothing, reloaded As Object = Nothing
         InMainWindow({1011, 1021, 1031}, Sub(f)
                                              CellClick(1021, "colDocCmt")
                                              Dim w As Form = Nothing
@@ -222,19 +238,22 @@ Public Class JobsDetailTests
                                              Click(AllCtl(w).OfType(Of Button).First(Function(b) b.Text = LngSelect.LocalisationDb.GetLng(1164)))
                                              listed = CType(Field(w, "grdDocCmt"), DataGridView).Rows.Cast(Of DataGridViewRow).Any(Function(r) CStr(r.Cells("colComment").Value) = txt)
                                              stat = Cell(1021, "colDocCmt")
+                                             Reload(1011, 1021, 1031)
+                                             reloaded = Cell(1021, "colDocCmt")
                                          End Sub)
         Assert.True(listed)
         Assert.Equal(3, CInt(stat))
+        Assert.Equal(3, CInt(reloaded))
     End Sub
 
     ''' <summary>
     ''' Job 24: the link cell opens the link browser on the document; a new link is listed there
-    ''' and lights the row's link icon.
+    ''' and lights the row's link icon, which a new load shows as it shows the sample's link on 1011.
     ''' </summary>
     <Fact>
     Public Sub DocumentLinkIsAddedAndShown()
         Dim title As String = "Datasheet " & Guid.NewGuid.ToString("N")
-        Dim listed As Boolean = False, icon As Object = Nothing
+        Dim listed As Boolean = False, icon As Object = Nothing, reloaded() As Object = Nothing
         InMainWindow({1011, 1021, 1031}, Sub(f)
                                              CellClick(1031, "colDocLnk")
                                              Dim w As DocumentLinkBrowser.FormDocumentLinkBrowser = Glob.DocLinkBrowser
@@ -243,28 +262,34 @@ Public Class JobsDetailTests
                                              Click(AllCtl(w).OfType(Of Button).First(Function(b) b.Text = "New"))
                                              listed = AllCtl(w).OfType(Of DataGridView).First.Rows.Cast(Of DataGridViewRow).Any(Function(r) CStr(r.Cells("colTitle").Value) = title)
                                              icon = Cell(1031, "colDocLnk")
+                                             Reload(1011, 1021, 1031)
+                                             reloaded = {Cell(1011, "colDocLnk"), Cell(1031, "colDocLnk")}
                                          End Sub)
         Assert.True(listed)
         Assert.Equal(1, CInt(icon))
+        Assert.Equal({1, 1}, reloaded.Select(Function(v) CInt(v)))
     End Sub
 
     ''' <summary>
     ''' Job 25: a double-click into an additional-field cell asks for the value; it is stored on the
-    ''' server and shown in the list.
+    ''' server and shown in the list, also when it is loaded anew (as the sample's REF-0001 on 1011).
     ''' </summary>
     <Fact>
     Public Sub AdditionalFieldValueIsEdited()
         Dim val As String = "REF-" & Guid.NewGuid.ToString("N").Substring(0, 8)
-        Dim shownVal As Object = Nothing, docId As Long
+        Dim shownVal As Object = Nothing, docId As Long, reloaded() As Object = Nothing
         InMainWindow({1011, 1021, 1031}, Sub(f)
                                              Answer(val)
                                              CellClick(1021, "colAdd1", True)
                                              shownVal = Cell(1021, "colAdd1")
+                                             Reload(1011, 1021, 1031)
+                                             reloaded = {Cell(1011, "colAdd1"), Cell(1021, "colAdd1")}
                                              Dim p As PatentMember = Nothing
                                              Glob.ResultList.GetMember(1021L, p)
                                              docId = p.DocId
                                          End Sub)
         Assert.Equal(val, CStr(shownVal))
+        Assert.Equal({"REF-0001", val}, reloaded.Select(Function(v) CStr(v)))
         Dim stored = New SipServerComm.InAdditionalField(New SipServerComm.SimpleInterface).GetFieldData(42, {docId}, 0)
         Assert.Contains(stored, Function(d) d.FldId = 1 AndAlso d.DocId = docId AndAlso d.Value = val)
     End Sub

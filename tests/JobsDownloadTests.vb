@@ -314,7 +314,7 @@ Public Class JobsDownloadTests
     End Sub
 
     ''' <summary>
-    ''' Job 32: Edit ▸ Copy puts the selected patents on the clipboard; dragging them out carries
+    ''' Job 32: Ctrl+C in the list (as Edit ▸ Copy) puts the selected patents on the clipboard; dragging them out carries
     ''' their member ids and a link file per patent in the temp folder.
     ''' </summary>
     <Fact>
@@ -328,7 +328,7 @@ Public Class JobsDownloadTests
                                      WaitFor(Function() Glob.ResultList.GetSubText(1022L).Contains("flexible disc") AndAlso Not CType(dl.GetValue(Glob.ResultList), Threading.Thread).IsAlive)
                                      Clipboard.Clear()
                                      Using Answering(f, Sub(d) Click(Find(Of Button)(d, "Yes")))
-                                         Item(f, "CopyMarkedToolStripMenuItem").PerformClick()
+                                         GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Glob.ResultList, {New KeyEventArgs(Keys.Control Or Keys.C)})
                                          WaitFor(Function() Clipboard.ContainsText(TextDataFormat.Rtf) OrElse Clipboard.ContainsText())
                                      End Using
                                      copied = If(Clipboard.ContainsText(TextDataFormat.Rtf), Clipboard.GetText(TextDataFormat.Rtf), Clipboard.GetText())

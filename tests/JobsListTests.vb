@@ -135,20 +135,35 @@ Public Class JobsListTests
 
     ''' <summary>
     ''' Job 10: a search lists its first page; Result > Next > 50 appends the next rows, and after a
-    ''' new search the drop-down's Complete loads all the rest.
+    ''' new search the drop-down's Complete loads all the rest; once all are loaded, Next says nothing.
     ''' </summary>
     <Fact>
     Public Sub Job10_LoadMoreAndComplete()
-        Dim counts As New List(Of Integer), max As Integer = 0
+        Dim counts As New List(Of Integer), max As Integer = 0, boxed As Boolean = False
         InWindow(Sub(f)
                      counts.Add(Search(f, "a").Length)
                      max = Glob.Search.resultMaxCount
                      counts.Add(Loaded(f, Sub() MenuClick(f, "ResultToolStripMenuItem", "NextToolStripMenuItem", "Next50ToolStripMenuItem")).Length)
                      counts.Add(Search(f, "a").Length)
                      counts.Add(Loaded(f, Sub() MenuClick(f, "btnSearchMore", "btnNextComplete")).Length)
+                     ' With every hit loaded, the server's end-of-result answer opens no box.
+                     Dim watch As New Timer With {.Interval = 100}
+                     AddHandler watch.Tick, Sub()
+                                                Dim box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso x.Text = "Server")
+                                                If box IsNot Nothing Then boxed = True : box.Close()
+                                            End Sub
+                     watch.Start()
+                     ' Error boxes on, as the program sets them after a citation search (earlier calls may have left them off).
+                     Dim shown As Boolean = Glob.Server.SimpleItf.ShowErrorWindow
+                     Glob.Server.SimpleItf.ShowErrorWindow = True
+                     MenuClick(f, "ResultToolStripMenuItem", "NextToolStripMenuItem", "Next50ToolStripMenuItem")
+                     WaitFor(Function() boxed, 3)
+                     watch.Dispose()
+                     Glob.Server.SimpleItf.ShowErrorWindow = shown
                  End Sub)
         Assert.InRange(max, 51, 100)
         Assert.Equal({50, max, 50, max}, counts)
+        Assert.False(boxed)
     End Sub
 
     ''' <summary>

@@ -459,7 +459,7 @@ Partial Public Class FormMainOverView
         ' Row index -1 is the header row. Only data cells in the document number column open the
         ' preview.
         If e.RowIndex > -1 AndAlso e.ColumnIndex = ctrlDwnldLst.Columns.Item("colDocNo").Index Then
-            Dim txC As SipDropDownCell = DirectCast(ctrlDwnldLst.Rows.Item(e.RowIndex).Cells(e.ColumnIndex), SipDropDownCell)
+            Dim txC As SipDropDownCell = DirectCast(ctrlDwnldLst.Rows.ItemByIndex(e.RowIndex).Cells(e.ColumnIndex), SipDropDownCell)
             ' Clicks on the small arrow are left to the drop-down cell. Only the rest of the cell
             ' opens the preview.
             If Not txC.MouseOnSmallArrowRect Then

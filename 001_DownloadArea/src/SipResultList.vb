@@ -2288,7 +2288,7 @@ Partial Public Class SipResultList
 #Region "Proces data"
 
     Private Sub ctrlDwnldLst_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        If e.Control And e.KeyValue = Keys.C Then
+        If e.Control And e.KeyCode = Keys.C Then
             CopySelectedRows()
         End If
     End Sub

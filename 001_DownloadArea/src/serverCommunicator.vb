@@ -30,7 +30,11 @@ Public Class ServerCommunicator
         readList.Upload()
         cmtList.Upload()
         optLst.Upload()
-        Return svr.ExecuteProcess(procNo, inXML, outResult, 0)
+        ' noMsg leaves the server's error box out for this call only.
+        Dim showError As Boolean = svr.ShowErrorWindow
+        If noMsg Then svr.ShowErrorWindow = False
+        ExecuteProcess = svr.ExecuteProcess(procNo, inXML, outResult, 0)
+        svr.ShowErrorWindow = showError
     End Function
 
     Public Function ExecuteSearch _

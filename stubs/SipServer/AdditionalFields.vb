@@ -3,7 +3,7 @@ Imports System.Xml
 
 Public Module AdditionalFields
 
-    Private Const VALUES_SQL As String = "SELECT v.fldid id, v.value, v.docid docId, d.memid memId, v.usrid lModUserId, u.nme lModUserName, v.lmod lModTime " &
+    Friend Const VALUES_SQL As String = "SELECT v.fldid id, v.value, v.docid docId, d.memid memId, v.usrid lModUserId, u.nme lModUserName, v.lmod lModTime " &
         "FROM addfldval v JOIN addfld f ON f.id=v.fldid JOIN doc d ON d.id=v.docid LEFT JOIN usr u ON u.id=v.usrid WHERE f.treeid=? "
 
     ''' <summary>

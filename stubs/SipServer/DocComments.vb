@@ -2,17 +2,9 @@
 
 ''' <summary>
 ''' The comments of a network on its documents, each with one of the network's statuses (cmtstat: name,
-''' rank val, colour). Every network starts with the statuses Open, Relevant and Important.
+''' rank val, colour; SampleData.sql). Every network starts with the statuses Open, Relevant and Important.
 ''' </summary>
 Public Module DocComments
-
-    Sub New()
-        Db.Exec("CREATE TABLE IF NOT EXISTS cmtstat(id INTEGER PRIMARY KEY, treeid INT, name TEXT, val INT, color TEXT)")
-        Db.Exec("CREATE TABLE IF NOT EXISTS doccmt(id INTEGER PRIMARY KEY, treeid INT, docid INT, statid INT, cmt TEXT, crusr INT, crtme TEXT, lmodusr INT, lmod TEXT)")
-        If Db.Num("SELECT count(*) FROM cmtstat") = 0 Then
-            Db.Exec("INSERT INTO cmtstat(treeid, name, val, color) SELECT id, 'Open', 1, '#808080' FROM tree UNION ALL SELECT id, 'Relevant', 2, '#FFA500' FROM tree UNION ALL SELECT id, 'Important', 3, '#D00000' FROM tree")
-        End If
-    End Sub
 
     Private Function Comments(where As String, ParamArray args() As Object) As List(Of Row)
         Return Db.Rows("SELECT c.id cmtid, c.docid, m.famid, c.statid, c.cmt, c.crtme, c.crusr crusrid, k.nme crusrnme, c.lmod, c.lmodusr lmodusrid, l.nme lmodusrnme " &

@@ -22,8 +22,10 @@ Public Module Results
 
     ''' <summary>
     ''' The standard search answer for rows min+1 .. min+cnt of a table (cnt -1: all): info{svrTabId, max,
-    ''' startpos, actrows, srchwords, unread (members the user has not read)}, Result rows and the user's
-    ''' statList of these members. With atEnd, a page past the last row is refused with "all data's read".
+    ''' startpos, actrows, srchwords, unread (members the user has not read)}, Result rows, the user's
+    ''' statList of these members, the members with links of the network (DocumentLink), their additional
+    ''' field values (FieldValues) and their documents' comment status (DocCmtStatList, DocCommentList as
+    ''' inDocComment gives them). With atEnd, a page past the last row is refused with "all data's read".
     ''' </summary>
     Public Function Page(u As Row, tabId As Long, min As Long, cnt As Long, atEnd As Boolean, Optional srchWords As String = "") As String
         If Db.Num("SELECT count(*) FROM rtab WHERE id=? AND (usrid=? OR id IN (SELECT tabid FROM rtabpub WHERE usrid=? AND pms>0))", tabId, u("id"), u("id")) = 0 Then
@@ -38,7 +40,13 @@ Public Module Results
             "unread", Db.Num("SELECT count(*) FROM rtabmem WHERE tabid=? AND memid NOT IN (SELECT memid FROM memstat WHERE usrid=? AND stat & 8 = 8)", tabId, u("id")))
         a.Table("Result")
         rows.ForEach(Sub(x) a.AddRow(x))
-        Return a.Query("statList", "SELECT s.memid memId, s.stat FROM memstat s WHERE s.usrid=? AND s.memid IN (SELECT r.memId" & PAGE_SQL & ")", u("id"), tabId, cnt, min).ToString()
+        Const IN_PAGE As String = " IN (SELECT r.memId" & PAGE_SQL & ")"
+        a.Query("statList", "SELECT s.memid memId, s.stat FROM memstat s WHERE s.usrid=? AND s.memid" & IN_PAGE, u("id"), tabId, cnt, min)
+        a.Query("DocumentLink", "SELECT DISTINCT d.memid FROM doclink l JOIN doc d ON d.id=l.docid WHERE l.treeid=? AND d.memid" & IN_PAGE, u("treeid"), tabId, cnt, min)
+        a.Query("FieldValues", AdditionalFields.VALUES_SQL & "AND d.memid" & IN_PAGE & " ORDER BY v.docid, v.fldid", u("treeid"), tabId, cnt, min)
+        a.Query("DocCmtStatList", "SELECT id, name, val, color FROM cmtstat WHERE treeid=? ORDER BY val", u("treeid"))
+        Return a.Query("DocCommentList", "SELECT d.memid memId, m.famid famId, c.statid statId, s.val FROM doccmt c JOIN cmtstat s ON s.id=c.statid JOIN doc d ON d.id=c.docid " &
+                       "JOIN mem m ON m.id=d.memid WHERE c.id IN (SELECT max(id) FROM doccmt WHERE treeid=? GROUP BY docid) AND d.memid" & IN_PAGE, u("treeid"), tabId, cnt, min).ToString()
     End Function
 
     ''' <summary>

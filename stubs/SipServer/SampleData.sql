@@ -572,3 +572,7 @@ INSERT INTO ipcterm(code) SELECT code FROM cls UNION SELECT substr(code, 1, 4) F
 DELETE FROM ipcterm WHERE id = 1000000;
 CREATE TABLE shsess(id INTEGER PRIMARY KEY, usrid INT, name TEXT DEFAULT '', istemp INT DEFAULT 0);
 CREATE TABLE shentry(id INTEGER PRIMARY KEY, shid INT, svrtabid INT, cond TEXT);
+-- Document comments of a network, each with one of its statuses (DocComments; the result pages show the newest per document)
+CREATE TABLE cmtstat(id INTEGER PRIMARY KEY, treeid INT, name TEXT, val INT, color TEXT);
+CREATE TABLE doccmt(id INTEGER PRIMARY KEY, treeid INT, docid INT, statid INT, cmt TEXT, crusr INT, crtme TEXT, lmodusr INT, lmod TEXT);
+INSERT INTO cmtstat(treeid, name, val, color) SELECT id, 'Open', 1, '#808080' FROM tree UNION ALL SELECT id, 'Relevant', 2, '#FFA500' FROM tree UNION ALL SELECT id, 'Important', 3, '#D00000' FROM tree;
