@@ -283,18 +283,24 @@ Public Class JobsAnalyseTests
     End Sub
 
     ''' <summary>
-    ''' Job 38: Options > Applicant classification lists the result's applicants; the checked one goes into
-    ''' the user's applicant group Competitors (007 UserAss).
+    ''' Job 38: Options > Applicant classification, the first item, opens the overview of the local database;
+    ''' the second lists the result's applicants and the checked one goes into the user's applicant group
+    ''' Competitors (007 UserAss).
     ''' </summary>
     <Fact>
     Public Sub ApplicantClassificationPutsApplicantsIntoAGroup()
         Dim groups As New SipServerComm.UserAss(New SipServerComm.SimpleInterface, 42)
         Dim before As Integer = groups.GetDetails(1).Length, atId As Long = 0, options As String() = Nothing
+        Dim overview = Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso f.GetType() Is GetType(Form) AndAlso f.Text = "Applicant classification")
         Drive({1011, 1021, 1031},
               (Function() Rows().Length = 3, Sub()
                                                  options = Names(Main("OptionsToolStripMenuItem").Items)
-                                                 CType(Main("ApplClassToolStripMenuItem"), ToolStripItem).PerformClick()
+                                                 CType(Main("AppClsToolStripMenuItem"), ToolStripItem).PerformClick()
                                              End Sub),
+              (Function() overview() IsNot Nothing, Sub()
+                                                        overview().Close()
+                                                        CType(Main("ApplClassToolStripMenuItem"), ToolStripItem).PerformClick()
+                                                    End Sub),
               (Function() Shown(Of ApplicantClass.ApplicantClassDialog)() IsNot Nothing, Sub()
                                                                                             Dim d = Shown(Of ApplicantClass.ApplicantClassDialog)()
                                                                                             Dim it As ListViewItem = d.Controls.OfType(Of ListView).Single().Items.Cast(Of ListViewItem).First(Function(i) CLng(i.Tag) <> 1)

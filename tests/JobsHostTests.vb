@@ -286,20 +286,24 @@ Public Class JobsHostTests
     End Sub
 
     ''' <summary>
-    ''' Job 42: Options > Language switches the stored language, Automatic Login flips its option.
+    ''' Job 42: Options > Language switches the stored language and ticks that language alone, Automatic
+    ''' Login flips its option.
     ''' </summary>
     <Fact>
     Public Sub Job42_LanguageAndAutomaticLoginAreStored()
         Dim opt As INavOptions.ExtendedInterface = INavOptions.ExtendedInterface.Default
         Dim smpl As New INavOptions.SimpleInterface
         Dim lng As String = opt.Language, auto As Boolean = smpl.OptionBool("autoLogin")
-        Dim de As String = "", en As String = "", flipped As Boolean
+        Dim de As String = "", en As String = "", flipped As Boolean, ticks As New List(Of String)
+        Dim ticked = Function(f As Form) String.Join(",", {"LngDEToolStripMenuItem", "LngENToolStripMenuItem"}.Where(Function(n) CType(f.GetType.GetProperty(n, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).GetValue(f), ToolStripMenuItem).Checked))
         InWindow(Function() meHost.Itf.ShowDialog(),
                  Sub(f)
                      Pick(f, "OptionsToolStripMenuItem", "LngDEToolStripMenuItem")
                      de = opt.Language
+                     ticks.Add(ticked(f))
                      Pick(f, "OptionsToolStripMenuItem", "LngENToolStripMenuItem")
                      en = opt.Language
+                     ticks.Add(ticked(f))
                      Pick(f, "OptionsToolStripMenuItem", "AutomaticLoginToolStripMenuItem")
                      flipped = smpl.OptionBool("autoLogin") <> auto
                      Pick(f, "OptionsToolStripMenuItem", "AutomaticLoginToolStripMenuItem")
@@ -307,6 +311,7 @@ Public Class JobsHostTests
         opt.Language = lng
         Assert.Equal("DE", de)
         Assert.Equal("EN", en)
+        Assert.Equal({"LngDEToolStripMenuItem", "LngENToolStripMenuItem"}, ticks)
         Assert.True(flipped)
         Assert.Equal(auto, smpl.OptionBool("autoLogin"))
     End Sub

@@ -17,7 +17,7 @@ Public Class StartTests
 
         Dim shown As DownloadArea.FormMainOverView = Nothing
         Dim page As DownloadArea.DownloadAreaStartPage = Nothing
-        Dim fills As Boolean = False
+        Dim fills As Boolean = False, hint As String = Nothing
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
                                shown = Application.OpenForms.OfType(Of DownloadArea.FormMainOverView).FirstOrDefault()
@@ -25,6 +25,8 @@ Public Class StartTests
                                t.Stop()
                                page = FindPage(shown)
                                fills = page IsNot Nothing AndAlso page.Width = page.Parent.ClientSize.Width
+                               ' The page's hint names the menu that holds the start page item (Tools).
+                               If page IsNot Nothing Then hint = Texts(page).FirstOrDefault(Function(x) x.Contains(" " & LngSelect.LocalisationDb.GetLng(1001) & " menu"))
                                shown.Close()
                            End Sub
         t.Start()
@@ -32,7 +34,15 @@ Public Class StartTests
         Assert.NotNull(shown)
         Assert.NotNull(page)
         Assert.True(fills)
+        Assert.NotNull(hint)
     End Sub
+
+    ''' <summary>
+    ''' The texts of c's labels, at any depth.
+    ''' </summary>
+    Private Function Texts(ByVal c As Control) As IEnumerable(Of String)
+        Return c.Controls.OfType(Of Label).Select(Function(l) l.Text).Concat(c.Controls.Cast(Of Control).SelectMany(AddressOf Texts))
+    End Function
 
     ''' <summary>
     ''' The visible start page among c's controls, or Nothing.

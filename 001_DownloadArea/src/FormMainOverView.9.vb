@@ -162,6 +162,9 @@ Partial Public Class FormMainOverView : Inherits SipSimpleForm
         CType(Me.OptionsToolStripMenuItem, SipDropDownButton).SpecificItemCheckStyle.Add(Me.AutomaticLoginToolStripMenuItem, SipContextMenu.CheckType.CheckBox)
         CType(Me.OptionsToolStripMenuItem, SipDropDownButton).SpecificItemCheckStyle.Add(Me.PatSelEnabledToolStripMenuItem, SipContextMenu.CheckType.CheckBox)
         CType(Me.OptionsToolStripMenuItem, SipDropDownButton).SpecificItemCheckStyle.Add(Me.LanguageToolStripMenuItem, SipContextMenu.CheckType.SubMenu)
+        ' The languages are one choice: a tick on one clears the other.
+        CType(Me.OptionsToolStripMenuItem, SipDropDownButton).SpecificItemCheckStyle.Add(Me.LngDEToolStripMenuItem, SipContextMenu.CheckType.RadioButton)
+        CType(Me.OptionsToolStripMenuItem, SipDropDownButton).SpecificItemCheckStyle.Add(Me.LngENToolStripMenuItem, SipContextMenu.CheckType.RadioButton)
         CType(Me.OptionsToolStripMenuItem, SipDropDownButton).SpecificItemCheckStyle.Add(Me.SetToTopToolStripMenuItem, SipContextMenu.CheckType.SubMenu)
         CType(Me.OptionsToolStripMenuItem, SipDropDownButton).SpecificItemCheckStyle.Add(Me.PatToolStripMenuItem, SipContextMenu.CheckType.SubMenu)
         CType(Me.OptionsToolStripMenuItem, SipDropDownButton).SpecificItemCheckStyle.Add(Me.EditHLToolStripMenuItem, SipContextMenu.CheckType.SubMenu)

@@ -230,7 +230,7 @@ INSERT INTO lng (id, DE, EN) VALUES
 (2544, 'Hier suchen Sie Patente, laden sie in Ihre Datenbank und halten sie aktuell.', 'Here you search patents, download them into your database and keep them up to date.'),
 (2545, 'Tipp: Ziehen Sie Ergebnisse, Suchen oder Patentnummern auf eine Ergebnisliste, um sie zu kombinieren.', 'Tip: drag results, searches or patent numbers onto a result list to combine them.'),
 (2546, 'Startseite beim Start nicht anzeigen', 'Do not show the start page on start'),
-(2547, 'Die Startseite können Sie jederzeit über das Menü Ansicht öffnen.', 'You can open the start page at any time from the View menu.'),
+(2547, 'Die Startseite können Sie jederzeit über das Menü Extras öffnen.', 'You can open the start page at any time from the Tools menu.'),
 (2548, 'Suche', 'Search'),
 (2549, 'Online-Hilfe', 'Online help'),
 (2551, 'Netzwerksuche', 'Network search'),
