@@ -140,6 +140,26 @@ Public Class IxsaLixTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Log's writer threads share one mutex, which exists before the first write: a new domain holds
+    ''' Log as a new process does.
+    ''' </summary>
+    <Fact>
+    Public Sub LogHasItsMutexBeforeTheFirstWrite()
+        Dim d As AppDomain = AppDomain.CreateDomain("log", Nothing, AppDomain.CurrentDomain.SetupInformation)
+        Try
+            d.DoCallBack(AddressOf LogMutexMade)
+            Assert.True(CBool(d.GetData("made")))
+        Finally
+            AppDomain.Unload(d)
+        End Try
+    End Sub
+
+    Private Shared Sub LogMutexMade()
+        Dim active As Boolean = IxsaLix.Diagnostics.Log.Active
+        AppDomain.CurrentDomain.SetData("made", GetType(IxsaLix.Diagnostics.Log).GetField("meWriteMutex", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing) IsNot Nothing)
+    End Sub
+
 #Region " Controls "
     <Fact>
     Public Sub TabControlAddsActivatesAndClosesTabs()

@@ -206,11 +206,12 @@ Public Class JobsDetailTests
                                                  If i = 0 Then Click(AllCtl(v).OfType(Of Button).First(Function(b) b.Text = LngSelect.LocalisationDb.GetLng(149)))
                                              Next
                                              v.Hide()
-                                             CellClick(1031, "colDocNo")
+                                             Dim third As Long = {1011L, 1021L, 1031L}.Except(sel).First
+                                             CellClick(third, "colDocNo")
                                              Assert.True(WaitFor(Function() v.Visible))
                                              Dim q As PatentMember = Nothing
                                              sel.Add(l.GetSelMemIds()(0))
-                                             l.GetMember(1031, q)
+                                             l.GetMember(third, q)
                                              shown.Add(q.DocNo & "=" & AllCtl(v).OfType(Of Label).First.Text.Contains(q.DocNo))
                                          End Sub)
         Assert.Equal(3, sel.Distinct.Count)

@@ -296,20 +296,9 @@ Public Class SipServerCommTests
         Assert.Equal("Unknown field 3.", msg)
     End Sub
 
-    ''' <summary>
-    ''' InEval2 takes its server and user from the caller's side (protected members of ServerCommClass).
-    ''' </summary>
-    Private Class Evaluations
-        Inherits InEval2
-        Public Sub New(ByVal svr As SimpleInterface, ByVal usrId As Long)
-            m_svr = svr
-            m_userId = usrId
-        End Sub
-    End Class
-
     <Fact>
     Public Sub Evaluations_CreateEditAssignDelete()
-        Dim ev As New Evaluations(meSvr, 43)
+        Dim ev As New InEval2(meSvr, 43)
         Dim tech As InEval2.EvalGroup = ev.GetEvalGroupsComplete().First(Function(g) g.Id = 1)
         Assert.Equal({"Relevance", "Infringement risk"}, tech.GetEvals().Select(Function(e) e.Name))
         Assert.Equal({"high", "medium", "low"}, tech.GetEvals()(0).GetValues().Select(Function(v) v.Name))

@@ -9,6 +9,27 @@ Imports IxsaLix.Data.XML
 Public Class InEval2
     Inherits ServerCommClass
 
+    ''' <summary>
+    ''' usrId is stored as given and is only checked when a server call is made.
+    ''' </summary>
+    Public Sub New(ByVal simpleItf As SimpleInterface, ByVal usrId As Integer)
+        m_svr = simpleItf
+        m_userId = usrId
+    End Sub
+
+    Public Sub New()
+        m_svr = New SimpleInterface
+    End Sub
+
+    Public Property UserId() As Long
+        Get
+            Return m_userId
+        End Get
+        Set(ByVal value As Long)
+            m_userId = value
+        End Set
+    End Property
+
 #Region "Querys"
     ''' <summary>
     ''' The returned Manager is left on the empty "data" table. Callers add their own fields there

@@ -7,7 +7,8 @@ Namespace Diagnostics
 ''' </summary>
 Public Class Log
 
-    Private Shared meWriteMutex As Mutex
+    ' Made with the class, so that writer threads racing on the first lines share this one mutex.
+    Private Shared ReadOnly meWriteMutex As New Mutex
     Private Shared meLogActive As Boolean = False
     Private Shared meLogDirectory As String = ""
 
@@ -58,7 +59,6 @@ Public Class Log
 
     Private Shared ReadOnly Property WriteMutex() As Mutex
         Get
-            If meWriteMutex Is Nothing Then meWriteMutex = New Mutex
             Return meWriteMutex
         End Get
     End Property
