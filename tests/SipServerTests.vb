@@ -15,12 +15,15 @@ End Class
 ''' <summary>
 ''' Starts the stand-in on a free port, writes that port into config.ini in the test folder and makes
 ''' the WCF client, which keeps one proxy for the whole run, take a new one from it. A test against
-''' another server puts config.ini and the proxy back when it ends (WcfHostFixture).
+''' another server puts config.ini and the proxy back when it ends (WcfHostFixture). The stand-in runs
+''' until the test host ends (its owner), not only to the end of the collection: the download area's
+''' list threads that a test leaves waiting go on in later tests, and against no server they ask "Try
+''' again?" in a box no one answers, whose message loop on that thread takes X events from under the
+''' later tests (under Mono a tree's Expand then waits for ever for the NoExpose of its scroll).
 ''' Sample users: 42 asmith and 43 bjones (group Engineering), 44 ckaya, 45 dadmin (super admin) in
 ''' network 1; 50 enovak in network 2; the password of each is "secret" and the id.
 ''' </summary>
 Public Class SipServerFixture
-    Implements IDisposable
 
     Private ReadOnly meServer As Process
 
@@ -37,10 +40,6 @@ Public Class SipServerFixture
         ' The transport object is shared by every SipServerComm.SimpleInterface: no error dialogs.
         Dim svr As New SipServerComm.SimpleInterface()
         svr.ShowErrorWindow = False
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        meServer.Kill()
     End Sub
 
 End Class
