@@ -6,6 +6,13 @@
 ''' </summary>
 Public Module DocComments
 
+    Friend Const STATUSES_SQL As String = "SELECT id, name, val, color FROM cmtstat WHERE treeid=? ORDER BY val"
+    ''' <summary>
+    ''' A document's comment status row (DocCommentList); the caller adds the condition.
+    ''' </summary>
+    Friend Const STATUS_ROW_SQL As String = "SELECT d.memid memId, m.famid famId, c.statid statId, s.val FROM doccmt c JOIN cmtstat s ON s.id=c.statid JOIN doc d ON d.id=c.docid " &
+        "JOIN mem m ON m.id=d.memid WHERE "
+
     Private Function Comments(where As String, ParamArray args() As Object) As List(Of Row)
         Return Db.Rows("SELECT c.id cmtid, c.docid, m.famid, c.statid, c.cmt, c.crtme, c.crusr crusrid, k.nme crusrnme, c.lmod, c.lmodusr lmodusrid, l.nme lmodusrnme " &
                        "FROM doccmt c JOIN doc d ON d.id=c.docid JOIN mem m ON m.id=d.memid LEFT JOIN usr k ON k.id=c.crusr LEFT JOIN usr l ON l.id=c.lmodusr WHERE " & where & " ORDER BY c.id", args)
@@ -22,13 +29,12 @@ Public Module DocComments
     <Proc(ServerObject.Type.inDocComment)>
     Public Function DocComment(r As Request) As String
         Dim u = r.User(), i = r.Item("info"), tree = u("treeid"), now As String = Db.Now14()
-        Dim a As Answer = New Answer().Query("DocCmtStatList", "SELECT id, name, val, color FROM cmtstat WHERE treeid=? ORDER BY val", tree)
+        Dim a As Answer = New Answer().Query("DocCmtStatList", STATUSES_SQL, tree)
         Select Case i.Num("action")
             Case 0
                 a.Table("DocCommentList")
                 For Each d In r.Rows("doclst")
-                    Dim x = Db.First("SELECT d.memid memId, m.famid famId, c.statid statId, s.val FROM doccmt c JOIN cmtstat s ON s.id=c.statid JOIN doc d ON d.id=c.docid " &
-                                     "JOIN mem m ON m.id=d.memid WHERE c.docid=? AND c.treeid=? ORDER BY c.id DESC LIMIT 1", d.Num("docid"), tree)
+                    Dim x = Db.First(STATUS_ROW_SQL & "c.docid=? AND c.treeid=? ORDER BY c.id DESC LIMIT 1", d.Num("docid"), tree)
                     If x IsNot Nothing Then a.AddRow(x)
                 Next
             Case 1

@@ -44,9 +44,9 @@ Public Module Results
         a.Query("statList", "SELECT s.memid memId, s.stat FROM memstat s WHERE s.usrid=? AND s.memid" & IN_PAGE, u("id"), tabId, cnt, min)
         a.Query("DocumentLink", "SELECT DISTINCT d.memid FROM doclink l JOIN doc d ON d.id=l.docid WHERE l.treeid=? AND d.memid" & IN_PAGE, u("treeid"), tabId, cnt, min)
         a.Query("FieldValues", AdditionalFields.VALUES_SQL & "AND d.memid" & IN_PAGE & " ORDER BY v.docid, v.fldid", u("treeid"), tabId, cnt, min)
-        a.Query("DocCmtStatList", "SELECT id, name, val, color FROM cmtstat WHERE treeid=? ORDER BY val", u("treeid"))
-        Return a.Query("DocCommentList", "SELECT d.memid memId, m.famid famId, c.statid statId, s.val FROM doccmt c JOIN cmtstat s ON s.id=c.statid JOIN doc d ON d.id=c.docid " &
-                       "JOIN mem m ON m.id=d.memid WHERE c.id IN (SELECT max(id) FROM doccmt WHERE treeid=? GROUP BY docid) AND d.memid" & IN_PAGE, u("treeid"), tabId, cnt, min).ToString()
+        a.Query("DocCmtStatList", DocComments.STATUSES_SQL, u("treeid"))
+        Return a.Query("DocCommentList", DocComments.STATUS_ROW_SQL & "c.id IN (SELECT max(id) FROM doccmt WHERE treeid=? GROUP BY docid) AND d.memid" & IN_PAGE,
+                       u("treeid"), tabId, cnt, min).ToString()
     End Function
 
     ''' <summary>
