@@ -295,7 +295,7 @@ Public Class JobsHostTests
         Dim smpl As New INavOptions.SimpleInterface
         Dim lng As String = opt.Language, auto As Boolean = smpl.OptionBool("autoLogin")
         Dim de As String = "", en As String = "", flipped As Boolean, ticks As New List(Of String)
-        Dim ticked = Function(f As Form) String.Join(",", {"LngDEToolStripMenuItem", "LngENToolStripMenuItem"}.Where(Function(n) CType(f.GetType.GetProperty(n, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).GetValue(f), ToolStripMenuItem).Checked))
+        Dim ticked = Function(f As Form) String.Join(",", {"LngDEToolStripMenuItem", "LngENToolStripMenuItem"}.Where(Function(n) CType(Item(f, "OptionsToolStripMenuItem", n), ToolStripMenuItem).Checked))
         InWindow(Function() meHost.Itf.ShowDialog(),
                  Sub(f)
                      Pick(f, "OptionsToolStripMenuItem", "LngDEToolStripMenuItem")
