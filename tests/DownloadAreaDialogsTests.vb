@@ -8,6 +8,10 @@ Imports DownloadArea
 ''' </summary>
 Public Class DownloadAreaDialogsTests
 
+    Public Sub New()
+        InstallConstDbs()
+    End Sub
+
     ''' <summary>
     ''' Every image My.Resources offers, and every resource a form designer reads, loads under Mono:
     ''' images, icons, empty key lists and image lists of placeholder images.

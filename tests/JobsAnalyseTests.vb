@@ -240,8 +240,15 @@ Public Class JobsAnalyseTests
                              Dim r As Rectangle = c.View.ItemBounds(c.View.Items(0))
                              GetType(Control).GetMethod("OnMouseClick", ANY).Invoke(c.View, {New MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0)})
                          End Sub
+        ' A drill-down's rows are read once the list has loaded its new table (loadListReady), not from the list before.
+        Dim lists As Integer = 0, listsBefore As Integer = 0
+        Dim onList As DownloadArea.SipResultList.ResultReadStatusChangedEventHandler = Sub(s) If s = DownloadArea.SipResultList.ResultReadStatus.loadListReady Then lists += 1
+        Dim drilled = Function() meGlob.Search.serverTabId <> tab AndAlso lists > listsBefore
         Drive({1011, 1021, 1031, 1041, 1051},
-              (Function() Rows().Length = 5, Sub() CType(Main("GraphicalAnlToolStripMenuItemSelected"), ToolStripItem).PerformClick()),
+              (Function() Rows().Length = 5, Sub()
+                                                 AddHandler CType(meGlob.ResultList, DownloadArea.SipResultList).ResultReadStatusChanged, onList
+                                                 CType(Main("GraphicalAnlToolStripMenuItemSelected"), ToolStripItem).PerformClick()
+                                             End Sub),
               (Function() Shown(Of DownloadArea.FormAnalyse)() IsNot Nothing, Sub()
                                                                                  Dim a = Shown(Of DownloadArea.FormAnalyse)()
                                                                                  scope = M(a, "optSelected").Checked
@@ -249,31 +256,32 @@ Public Class JobsAnalyseTests
                                                                                  Click(M(a, "imgPatYear"))
                                                                              End Sub),
               (Function() chart() IsNot Nothing, Sub()
-                                                     tab = meGlob.Search.serverTabId
+                                                     tab = meGlob.Search.serverTabId : listsBefore = lists
                                                      clickFirst(chart())
                                                  End Sub),
-              (Function() meGlob.Search.serverTabId <> tab AndAlso Rows().Length > 0, Sub()
-                                                                                          byYear = Rows()
-                                                                                          chart().Close()
-                                                                                          meGlob.FormOverView.ShowPublicSegments(100000001L, 0)
-                                                                                          Click(M(Shown(Of DownloadArea.FormAnalyse)(), "imgFamSeg"))
-                                                                                      End Sub),
+              (drilled, Sub()
+                            byYear = Rows()
+                            chart().Close()
+                            meGlob.FormOverView.ShowPublicSegments(100000001L, 0)
+                            Click(M(Shown(Of DownloadArea.FormAnalyse)(), "imgFamSeg"))
+                        End Sub),
               (Function() chart() IsNot Nothing, Sub()
-                                                     tab = meGlob.Search.serverTabId
+                                                     tab = meGlob.Search.serverTabId : listsBefore = lists
                                                      sgt = chart().View.Items(0).Name
                                                      clickFirst(chart())
                                                  End Sub),
-              (Function() meGlob.Search.serverTabId <> tab AndAlso Rows().Length > 0, Sub()
-                                                                                          Shown(Of DownloadArea.FormAnalyse)().Close()
-                                                                                          CType(Main("GraphicalAnlToolStripMenuItemAll"), ToolStripItem).PerformClick()
-                                                                                      End Sub),
+              (drilled, Sub()
+                            Shown(Of DownloadArea.FormAnalyse)().Close()
+                            CType(Main("GraphicalAnlToolStripMenuItemAll"), ToolStripItem).PerformClick()
+                        End Sub),
               (Function() Shown(Of DownloadArea.FormAnalyse)() IsNot Nothing, Sub() Click(M(Shown(Of DownloadArea.FormAnalyse)(), "imgCntrYear"))),
               (Function() chart() IsNot Nothing, Sub()
-                                                     tab = meGlob.Search.serverTabId
+                                                     tab = meGlob.Search.serverTabId : listsBefore = lists
                                                      cc = chart().View.Items(0).Name & chart().View.Items(0).Year
                                                      clickFirst(chart())
                                                  End Sub),
-              (Function() meGlob.Search.serverTabId <> tab AndAlso Rows().Length = 1, Sub() byCc = Rows()))
+              (drilled, Sub() byCc = Rows()))
+        RemoveHandler CType(meGlob.ResultList, DownloadArea.SipResultList).ResultReadStatusChanged, onList
         Assert.True(scope)
         Assert.InRange(byYear.Length, 1, 4)
         Assert.Equal("Positive displacement pumps", sgt)

@@ -286,8 +286,8 @@ Public Class JobsHostTests
     End Sub
 
     ''' <summary>
-    ''' Job 42: Options > Language switches the stored language and ticks that language alone, Automatic
-    ''' Login flips its option.
+    ''' Job 42: Options > Language switches the stored language and ticks that language alone, also when
+    ''' it is clicked again; Automatic Login flips its option.
     ''' </summary>
     <Fact>
     Public Sub Job42_LanguageAndAutomaticLoginAreStored()
@@ -304,6 +304,9 @@ Public Class JobsHostTests
                      Pick(f, "OptionsToolStripMenuItem", "LngENToolStripMenuItem")
                      en = opt.Language
                      ticks.Add(ticked(f))
+                     ' The ticked language clicked again stays the one ticked.
+                     Pick(f, "OptionsToolStripMenuItem", "LngENToolStripMenuItem")
+                     ticks.Add(ticked(f))
                      Pick(f, "OptionsToolStripMenuItem", "AutomaticLoginToolStripMenuItem")
                      flipped = smpl.OptionBool("autoLogin") <> auto
                      Pick(f, "OptionsToolStripMenuItem", "AutomaticLoginToolStripMenuItem")
@@ -311,7 +314,7 @@ Public Class JobsHostTests
         opt.Language = lng
         Assert.Equal("DE", de)
         Assert.Equal("EN", en)
-        Assert.Equal({"LngDEToolStripMenuItem", "LngENToolStripMenuItem"}, ticks)
+        Assert.Equal({"LngDEToolStripMenuItem", "LngENToolStripMenuItem", "LngENToolStripMenuItem"}, ticks)
         Assert.True(flipped)
         Assert.Equal(auto, smpl.OptionBool("autoLogin"))
     End Sub

@@ -20,6 +20,20 @@ Friend Module TestUserData
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", meOriginal)
         IO.Directory.Delete(dir, True)
     End Sub
+
+    ''' <summary>
+    ''' The program's databases in its Const folder from their SQL, as the installer leaves them, where
+    ''' they are missing. A test makes them before it first uses the program: the language lookups of
+    ''' the download area (its Glob) and of LocalisationDb keep for the whole run the database they
+    ''' first found, and with none every text is empty.
+    ''' </summary>
+    Sub InstallConstDbs()
+        Dim opt As ExtendedInterface = ExtendedInterface.Default
+        For Each db In {(opt.ConstDbPath, "ConstDb.sql"), (opt.InitDbPath, "InitDb.sql"), (opt.LanguageDbPath, "Language.sql"),
+                        (IO.Path.Combine(opt.ConstPath, "QuickXmlEmpty.db"), "QuickXmlEmpty.sql"), (IO.Path.Combine(opt.ConstPath, "DownLd.db"), "DownLd.sql")}
+            Example.Program.CreateDb(db.Item1, db.Item2)
+        Next
+    End Sub
 End Module
 
 Public Class OptionsTests

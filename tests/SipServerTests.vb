@@ -13,13 +13,14 @@ Public Class SipServerCollection
 End Class
 
 ''' <summary>
-''' Starts the stand-in on a free port, writes that port into config.ini in the test folder and makes
-''' the WCF client, which keeps one proxy for the whole run, take a new one from it. A test against
-''' another server puts config.ini and the proxy back when it ends (WcfHostFixture). The stand-in runs
-''' until the test host ends (its owner), not only to the end of the collection: the download area's
-''' list threads that a test leaves waiting go on in later tests, and against no server they ask "Try
-''' again?" in a box no one answers, whose message loop on that thread takes X events from under the
-''' later tests (under Mono a tree's Expand then waits for ever for the NoExpose of its scroll).
+''' Installs the program's databases (InstallConstDbs), starts the stand-in on a free port, writes that
+''' port into config.ini in the test folder and makes the WCF client, which keeps one proxy for the
+''' whole run, take a new one from it. A test against another server puts config.ini and the proxy
+''' back when it ends (WcfHostFixture). The stand-in runs until the test host ends (its owner), not
+''' only to the end of the collection: the download area's list threads that a test leaves waiting go
+''' on in later tests, and against no server they ask "Try again?" in a box no one answers, whose
+''' message loop on that thread takes X events from under the later tests (under Mono a tree's Expand
+''' then waits for ever for the NoExpose of its scroll).
 ''' Sample users: 42 asmith and 43 bjones (group Engineering), 44 ckaya, 45 dadmin (super admin) in
 ''' network 1; 50 enovak in network 2; the password of each is "secret" and the id.
 ''' </summary>
@@ -28,6 +29,7 @@ Public Class SipServerFixture
     Private ReadOnly meServer As Process
 
     Public Sub New()
+        InstallConstDbs()
         Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         l.Start()
         Dim port As Integer = CType(l.LocalEndpoint, Net.IPEndPoint).Port

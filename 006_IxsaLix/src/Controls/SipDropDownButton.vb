@@ -205,7 +205,8 @@ Public Class SipDropDownButton
     Private Sub SetCheck(ByVal item As ToolStripItem, ByVal style As SipContextMenu.CheckType)
         Dim mi As ToolStripMenuItem = TryCast(item, ToolStripMenuItem)
         If mi Is Nothing OrElse style = SipContextMenu.CheckType.SubMenu OrElse style = SipContextMenu.CheckType.FixedText OrElse style = SipContextMenu.CheckType.Show Then Exit Sub
-        mi.Checked = Not mi.Checked
+        ' A radio item that is clicked stays ticked; the other styles toggle.
+        mi.Checked = (style = SipContextMenu.CheckType.RadioButton) OrElse Not mi.Checked
         If mi.Checked AndAlso (style = SipContextMenu.CheckType.RadioButton OrElse style = SipContextMenu.CheckType.Single) Then
             For Each other As ToolStripItem In mi.Owner.Items
                 If Not other Is mi AndAlso TypeOf other Is ToolStripMenuItem Then CType(other, ToolStripMenuItem).Checked = False
