@@ -380,7 +380,7 @@ Partial Public Class FormMainOverView
         Me.btnFilter.ButtonStyle = CType(6, IxsaLix.Controls.SipSimpleButton.SipSimpleButtonStyle)
         Me.btnFilter.ButtonText = "Filter"
         Me.btnFilter.Checked = False
-        Me.btnFilter.CheckStyle = IxsaLix.Controls.SipContextMenu.CheckType.RadioButton
+        Me.btnFilter.CheckStyle = IxsaLix.Controls.SipContextMenu.CheckType.RadioCheck
         Me.btnFilter.ColorStyle = IxsaLix.Controls.Constants.Colors.ColorStyle.NoneStyle
         Me.btnFilter.Dock = System.Windows.Forms.DockStyle.Left
         Me.btnFilter.DrawEdge = True
