@@ -18,9 +18,8 @@ Public Class PremiumHost
         Dim opt As INavOptions.ExtendedInterface = INavOptions.ExtendedInterface.Default
         Dim appData As String = (New INavOptions.Registry).GetAppDataPath
         Dim mainDb As String = Path.Combine(appData, "Patents.db")
-        For Each db In {(mainDb, "MainDb.sql"), (opt.ConstDbPath, "ConstDb.sql"), (opt.InitDbPath, "InitDb.sql"), (opt.LanguageDbPath, "Language.sql"),
-                        (Path.Combine(opt.ConstPath, "QuickXmlEmpty.db"), "QuickXmlEmpty.sql"), (Path.Combine(opt.ConstPath, "DownLd.db"), "DownLd.sql"),
-                        (Path.Combine(appData, "Tmp.db"), "TmpDb.sql"), (opt.SearchDbPath, "SearchDb.sql")}
+        InstallConstDbs()
+        For Each db In {(mainDb, "MainDb.sql"), (Path.Combine(appData, "Tmp.db"), "TmpDb.sql"), (opt.SearchDbPath, "SearchDb.sql")}
             Example.Program.CreateDb(db.Item1, db.Item2)
         Next
         ' A host process starts without licence flags; earlier hosts of this run may have set some.

@@ -20,9 +20,8 @@ Public Class DownloadAreaHost
         Dim opt As INavOptions.ExtendedInterface = INavOptions.ExtendedInterface.Default
         Dim appData As String = (New INavOptions.Registry).GetAppDataPath
         MainDb = Path.Combine(appData, "Patents.db")
-        For Each db In {(MainDb, "MainDb.sql"), (opt.ConstDbPath, "ConstDb.sql"), (opt.InitDbPath, "InitDb.sql"), (opt.LanguageDbPath, "Language.sql"),
-                        (Path.Combine(opt.ConstPath, "QuickXmlEmpty.db"), "QuickXmlEmpty.sql"), (Path.Combine(opt.ConstPath, "DownLd.db"), "DownLd.sql"),
-                        (Path.Combine(appData, "Tmp.db"), "TmpDb.sql"), (opt.SearchDbPath, "SearchDb.sql")}
+        InstallConstDbs()
+        For Each db In {(MainDb, "MainDb.sql"), (Path.Combine(appData, "Tmp.db"), "TmpDb.sql"), (opt.SearchDbPath, "SearchDb.sql")}
             Directory.CreateDirectory(Path.GetDirectoryName(db.Item1))
             SipServer2Tests.NewDb(db.Item2, db.Item1)
         Next
