@@ -45,6 +45,7 @@ Public Class DaoTableDef
 
         Return True
 p0:
+        dbs.Close()
     End Function
 
 
