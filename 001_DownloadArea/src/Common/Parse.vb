@@ -66,6 +66,7 @@ Public Class Parse
         Dim curWrd As Long
         Dim clsDone As Boolean
         Dim inFct As Boolean                    'if a function is found (like near()), set to True
+        Dim prvStr As String = ""
         Dim fctCnt As Long
         Dim hlpStr As String
         Dim lgStr As String
@@ -119,7 +120,7 @@ Public Class Parse
                     ' Quotes are doubled SQL-style; only phrases wrapped in [] keep them, since
                     ' RemoveSpecChar turns ' into a space in other tokens.
                     curStr = Replace(curStr, "'", "''")
-                    curStr = ReplaceWildcard(curStr)
+                    If curStr <> "," Then curStr = ReplaceWildcard(curStr)
 
                     ' The expression cannot start with an operator, e.g. "or cat".
                     If curWrd = 0 And (curStr = "and" Or curStr = "or" Or curStr = "not") Then
@@ -129,9 +130,10 @@ Public Class Parse
                     End If
 
                     ' With no explicit operator, "red car" becomes "red and car".
-                    If curWrd <> 0 And outPar = -1 Then
+                    If curWrd <> 0 And outPar = -1 And curStr <> ")" And curStr <> "," And prvStr <> "(" And prvStr <> "," And prvStr <> "near" Then
                         xmlSrch.AddOp("and", curLoc)
                     End If
+                    prvStr = curStr
                     curWrd = curWrd + 1
 
                     Select Case curStr
@@ -152,8 +154,8 @@ Public Class Parse
                                 fctCnt = fctCnt - 1
                                 If fctCnt = 0 Then
                                     xmlSrch.CloseFct()
+                                    inFct = False
                                 End If
-                                inFct = False
                             End If
 
                         Case "and", "not", "or", ","
