@@ -8,16 +8,16 @@ Public Class ConditionMaker
     End Function
 
     ''' <summary>
-    ''' Sub-search fields are skipped. The idx counter still counts them, so the operator is left
-    ''' off only for the field in the first sorted position.
+    ''' Sub-search fields are skipped. The idx counter counts only the emitted fields, so the
+    ''' operator is left off only for the first emitted field.
     ''' </summary>
     Public Shared Function CreateStdCondition(ByVal sObj As Search.Object, ByVal withRootNode As Boolean) As String
         Dim tCond As String = ""
         Dim arrFields() As Search.Field = sObj.fields.GetSortedList()
         Dim idx As Integer = 0
         For Each tField As Search.Field In arrFields
-            idx += 1
             If Not tField.isSubSearch Then
+                idx += 1
                 If idx = 1 Then
                     tCond &= tField.xmlCond
                 Else
@@ -203,6 +203,7 @@ Public Class ConditionMaker
         ' The name list format is id#name##. For example, 42 and "Pumps" give "42#Pumps##".
         SearchXML.xmlSrch.AddMoreAttribute("sgtnamelist", sgtId.ToString & "#" & sgtName & "##")
         SearchXML.xmlSrch.CloseCol()
+        SearchXML.xmlSrch.CloseBrk()
 
         If noTopNode Then
             Return GetFieldXML(SearchXML.GetSource)
