@@ -282,7 +282,7 @@ Public Class DownloadAreaStartPage
 
     Private Sub InitRightPanel()
         pnlContentRight = New Panel
-        pnlContentLeft.Size = New Size(1000, 1000)
+        pnlContentRight.Size = New Size(1000, 1000)
         pnlContentRight.BackColor = Color.Transparent
         pnlContentRight.Dock = DockStyle.Fill
 
