@@ -61,9 +61,9 @@ Public Class DownloadBibData
             xmlFileList = New List(Of TypeDownloadEntry)
 
             If svrMemLst.Count > loadMemCnt Then
-                ' Half steps round up, e.g. for 1200 ids 1200 / 500 + 0.5 = 2.9 gives 3
+                ' Partial steps round up, e.g. for 1200 ids 1200 / 500 = 2.4 gives 3
                 ' batches of 500, 500 and 200.
-                maxSteps = CLng((svrMemLst.Count / loadMemCnt) + 0.5)
+                maxSteps = (svrMemLst.Count + loadMemCnt - 1) \ loadMemCnt
             Else
                 maxSteps = 1
                 ' A single batch covers the whole list. With an empty list the loop never runs
@@ -151,6 +151,7 @@ hell:
         SetXmlMemList(x, svrMemLst, iFrom, iTo)
 
         db.Connect(Glob.Options.ConstPath & "\DownLd.db")
+        Try
         ' Entities with isRs set are requested only when legal status is active.
         If Glob.Options.OptionBool("LegStatActive") = True Then
             lstRst = db.GetRecordSet("select * from Entity")
@@ -218,15 +219,21 @@ hell:
                         AddXmlRow(x, "val", rst.ValStr("Attribute"))
                     End While
                     rst.Close()
+                    rst = Nothing
                 End If
 
             End While
             lstRst.Close()
+            lstRst = Nothing
         End If
 
         xmlStr = x.Source
 
-        db.Close()
+        Finally
+            If rst IsNot Nothing Then rst.Close()
+            If lstRst IsNot Nothing Then lstRst.Close()
+            db.Close()
+        End Try
 
         Return True
     End Function
