@@ -340,7 +340,10 @@ Public Class DownloadClmDsc
                 For Each tmpAtb In atbli
                     If tmpAtb.typ = "dte" Then
                         valStr = xmlSrc.get_ValStr(tmpAtb.atbName)
-                        If Len(valStr) > 0 Then tarRs.set_ValDate(tmpAtb.colName, valDate)
+                        If Len(valStr) > 0 Then
+                            valDate = New Date(CInt(Mid(valStr, 1, 4)), CInt(Mid(valStr, 5, 2)), CInt(Mid(valStr, 7, 2)))
+                            tarRs.set_ValDate(tmpAtb.colName, valDate)
+                        End If
                     Else
                         valStr = xmlSrc.get_ValStr(tmpAtb.atbName)
                         ' Claim, description and abstract texts have their entities converted and
