@@ -19,8 +19,8 @@ Public Class DownloadOriginalPatent
   ''' </summary>
   Private mePDFProgressList As Dictionary(Of String, PDFDownloadProgressWindow) = New Dictionary(Of String, PDFDownloadProgressWindow)
   ''' <summary>
-  ''' One flag serves all downloads: the value from the latest DownloadPDF call decides whether any
-  ''' finishing PDF is opened.
+  ''' One flag holds the value from the latest DownloadPDF call. A finishing PDF is opened when its
+  ''' progress window is still listed.
   ''' </summary>
   Private meStartPDF As Boolean = True
 
@@ -250,7 +250,7 @@ Public Class DownloadOriginalPatent
       Dim PDFDir As INavOptions.TempDirectory = New INavOptions.TempDirectory
       Dim fileName As String = CStr(PDFDir.ImageDirectory + "\" + p.Document.OrgCC + p.Document.OrgDocNo + ".pdf")
       pdfDwnld.CreatePDF(p.Document, fileName)
-      If meStartPDF Then
+      If mePDFProgressList.ContainsKey(p.Document.OrgCC & p.Document.OrgDocNo) Then
         ExecuteFile(fileName, p.Document.OrgCC, p.Document.OrgDocNo)
       End If
     ElseIf status = SipImageDownload.DocumentPage.PageStatus.NotFound Then
@@ -283,9 +283,11 @@ Public Class DownloadOriginalPatent
 #Region "PDF Download Progress Window"
 
   Public Sub ShowPDFDownloadProgress(ByVal cc As String, ByVal docNo As String)
-    ' An earlier window for the same key is only dropped from the list. It is not hidden and its
-    ' download is not cancelled.
+    ' An earlier window for the same key is hidden and dropped from the list. Its download is not
+    ' cancelled.
     If mePDFProgressList.ContainsKey(cc & docNo) Then
+      mePDFProgressList(cc & docNo).Key = ""
+      mePDFProgressList(cc & docNo).Hide(False)
       mePDFProgressList.Remove(cc & docNo)
     End If
     mePDFProgressList.Add(cc & docNo, New PDFDownloadProgressWindow)
