@@ -235,6 +235,32 @@ Public Class JobsDownloadTests
     End Sub
 
     ''' <summary>
+    ''' Job 27: once the download has ended, the download page counts down from 10 and closes itself;
+    ''' its listeners hear of the close once.
+    ''' </summary>
+    <Fact>
+    Public Sub DownloadPageClosesItselfOnce()
+        Dim closes As Integer = 0
+        Sql("delete from Mem where MemId = 1071")
+        WithList({1071L}, Sub(f)
+                              Dim dlg As DownloadProgressDialog = Glob.DownloadProgress
+                              Dim onAction As DownloadProgressDialog.ActionEventHandler = Sub(t, ByRef ids) If t = DownloadProgressDialog.ActionType.CLOSE Then closes += 1
+                              AddHandler dlg.Action, onAction
+                              Item(f, "AllToolStripMenuItem").PerformClick()
+                              Item(f, "DownloadToolStripMenuItem").PerformClick()
+                              WaitFor(Function()
+                                          If Find(Of Control)(Glob.ResultList, Glob(2388)) IsNot Nothing Then Click(Find(Of Control)(Glob.ResultList, Glob(87)))
+                                          Return closes > 0
+                                      End Function)
+                              WaitFor(Function() closes > 1, 2)
+                              RemoveHandler dlg.Action, onAction
+                              Item(f, "AllToolStripMenuItem1").PerformClick()
+                          End Sub)
+        Assert.Equal(1L, CLng(Sql("select count(*) from Mem where MemId = 1071")))
+        Assert.Equal(1, closes)
+    End Sub
+
+    ''' <summary>
     ''' Job 28: Itf.DownloadFullText writes the claims, description and abstract of a document into
     ''' the main database.
     ''' </summary>

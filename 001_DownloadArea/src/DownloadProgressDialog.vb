@@ -49,6 +49,8 @@ Public Class DownloadProgressDialog
     Private thDataImplement As Thread
     Private thFTDownload As Thread
     Private thDownloadQueue As Thread
+    Private queueRunning As Boolean = False
+    Private closeCountThread As Thread = Nothing
     Private meDialogType As DialogType = DialogType.PAT_DOWNLOAD
     Private xmlFileQueue As New List(Of String)
     Private doShowQueueProgress As Boolean = False
@@ -215,17 +217,22 @@ Public Class DownloadProgressDialog
     Private Sub StartDownload(ByVal inMemLst() As Long)
         ' Files queued by a previous run are dropped so they are not written into this run's
         ' database.
-        xmlFileQueue.Clear()
+        SyncLock xmlFileQueue
+            xmlFileQueue.Clear()
+        End SyncLock
         dataImplement.InitXmlObject(MeGlob.Glob.InavOpenPath)
         dataDownload.Download(DownloadMemberList.FromLongArray(inMemLst), xmlFileList)
     End Sub
     Private Sub WriteXmlToDb(ByVal inFilePath As String)
         ' Add the xml to the queue and make sure the Database function is running.
-        xmlFileQueue.Add(inFilePath)
-        If Not IsThreadAlive(thDownloadQueue) Then
-            SetThread(thDownloadQueue, AddressOf THREAD_WriteXmlToDb)
-            thDownloadQueue.Start()
-        End If
+        SyncLock xmlFileQueue
+            xmlFileQueue.Add(inFilePath)
+            If Not queueRunning Then
+                queueRunning = True
+                SetThread(thDownloadQueue, AddressOf THREAD_WriteXmlToDb)
+                thDownloadQueue.Start()
+            End If
+        End SyncLock
     End Sub
     ''' <summary>
     ''' Runs on its own thread and drains xmlFileQueue while the download keeps adding to it. It
@@ -237,9 +244,15 @@ Public Class DownloadProgressDialog
         Dim xmlFilePath As String = ""
         Dim progressStep As Integer = 0
         Dim progressMaximum As Integer = -1
-        While xmlFileQueue.Count > 0
-            closestIndex = xmlFileQueue.Count - 1
-            xmlFilePath = xmlFileQueue(closestIndex)
+        While True
+            SyncLock xmlFileQueue
+                If xmlFileQueue.Count = 0 Then
+                    queueRunning = False
+                    Exit Sub
+                End If
+                closestIndex = xmlFileQueue.Count - 1
+                xmlFilePath = xmlFileQueue(closestIndex)
+            End SyncLock
             ' Show progress count
             If doShowQueueProgress Then
                 ' The maximum is captured once, on the first pass after progress display is
@@ -253,10 +266,15 @@ Public Class DownloadProgressDialog
             If Not dataImplement.WriteXmlFileToDb(xmlFilePath) Then
                 '  Cancel the download
                 CancelDownload()
+                SyncLock xmlFileQueue
+                    queueRunning = False
+                End SyncLock
                 Exit Sub
             End If
             ' Remove the file from the que
-            xmlFileQueue.Remove(xmlFilePath)
+            SyncLock xmlFileQueue
+                xmlFileQueue.Remove(xmlFilePath)
+            End SyncLock
         End While
     End Sub
     Public Function GetDownloadList() As DownloadMemberList
@@ -275,7 +293,7 @@ Public Class DownloadProgressDialog
         ' LoadedMemIds is reset before each write, so the ids reported with SUCCESS or FAIL belong
         ' only to this run.
         LoadedMemIds = {}
-        Success = dataImplement.WriteToDb(xmlFileList, handleDuplicates, LoadedMemIds, LoadedDocIds)
+        If Not dataImplement.WriteToDb(xmlFileList, handleDuplicates, LoadedMemIds, LoadedDocIds) Then Success = False
     End Sub
     Private Sub StartDownloadFullText(ByVal ldAbst As Boolean, ByVal ldClm As Boolean, ByVal ldDsc As Boolean)
         SetThread(thFTDownload, AddressOf THREAD_StartDownloadFullText)
@@ -578,15 +596,16 @@ Public Class DownloadProgressDialog
         ' The caption is captured once, so each tick appends a single number to the original text
         ' instead of stacking numbers.
         Dim caption As String = btnCancel.Text
+        Dim self As Thread = Thread.CurrentThread
         While closeTime >= 0
             msg = caption + " " + CStr(closeTime)
-            If Not btnCancel.Visible Then Exit Sub
+            If Not btnCancel.Visible Or closeCountThread IsNot self Then Exit Sub
             ' Always runs on a worker thread, so the call goes through Invoke without checking.
-            meProgressForm.Invoke(New OneParameterHandler(AddressOf INVOKE_CancelClose), New Object() {msg})
+            meProgressForm.Invoke(New NoParameterHandler(Sub() If closeCountThread Is self Then INVOKE_CancelClose(msg)))
             Threading.Thread.Sleep(999)
             closeTime -= 1
         End While
-        meProgressForm.Invoke(New NoParameterHandler(AddressOf INVOKE_Close), New Object() {})
+        meProgressForm.Invoke(New NoParameterHandler(Sub() If closeCountThread Is self Then INVOKE_Close()))
     End Sub
     Private Sub INVOKE_Close()
         CancelButton_Click(Me, EventArgs.Empty)
@@ -604,7 +623,7 @@ Public Class DownloadProgressDialog
             btnCancel.Focus()
             AddHandler btnCancel.Click, AddressOf CancelButton_Click
             ' Each call with isClose True starts its own countdown thread.
-            Dim closeCountThread As New Thread(AddressOf THREAD_CloseCount)
+            closeCountThread = New Thread(AddressOf THREAD_CloseCount)
             closeCountThread.Start()
         Else
             btnCancel.Text = MeGlob.Glob(24) 'Cancel
@@ -646,6 +665,7 @@ Public Class DownloadProgressDialog
         Dim pnlWhiteSep2 As New Panel
         Dim pnlWhiteSep3 As New Panel
         Dim pnlWhiteSep4 As New Panel
+        closeCountThread = Nothing
         ' Clear all controls from the progress form
         meProgressForm.ClearControls()
         ' Add title
@@ -977,6 +997,7 @@ Public Class DownloadProgressDialog
         Dim belowButtonsPanel As New Panel
         Dim rightButtonPanel As New Panel
         Dim dowloadLabel As New Label
+        closeCountThread = Nothing
         ' Calculate vertical offset
         Dim vertOffsetPanel As New Panel
         vertOffsetPanel.Dock = DockStyle.Top
