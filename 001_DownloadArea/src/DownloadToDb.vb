@@ -56,12 +56,21 @@ Public Class DownloadToDb
             ' qXmlDb. QuickXml is Nothing until InitXmlObject has run; the late-bound access
             ' then throws and is reported with error-ID 1. Failed attaches or connects return
             ' without any Progress event.
-            If Not lckDb.AttachDb(Glob.InavOpenPath, Me.QuickXml.dbpath, qXmlDb) Then Return False
+            If Not lckDb.AttachDb(Glob.InavOpenPath, Me.QuickXml.dbpath, qXmlDb) Then
+                lckDb.Close()
+                Return False
+            End If
             actErrCde = 1
             ' qMem is an in-memory database; its work tables exist only until lckDb is closed.
-            If Not lckDb.AttachDb(Glob.InavOpenPath, ":memory:", "qMem") Then Return False
+            If Not lckDb.AttachDb(Glob.InavOpenPath, ":memory:", "qMem") Then
+                lckDb.Close()
+                Return False
+            End If
             actErrCde = 2
-            If Not dscDb.Connect(Glob.Options.ConstPath & "\DownLd.db") Then Return False
+            If Not dscDb.Connect(Glob.Options.ConstPath & "\DownLd.db") Then
+                lckDb.Close()
+                Return False
+            End If
             actErrCde = 4
             etyLst = GetLinkList(dscDb, qXmlDb)
 
@@ -78,6 +87,7 @@ Public Class DownloadToDb
                 If wasCancelled Then Throw New SipThreadAbortException
                 actErrCde = 8
                 lckDb.Close()
+                dscDb.Close()
                 ' --->
                 RaiseEvent Progress("Import failed, error-ID: " & actErrCde.ToString, 1, 1, DownloadProgressDialog.ActionType.FAIL)
                 Return False
@@ -116,6 +126,7 @@ Public Class DownloadToDb
             If actErrCde > 0 Then
                 If useTrans Then lckDb.RollbackTransaction()
                 lckDb.Close()
+                dscDb.Close()
                 ' --->
                 RaiseEvent Progress("Implement data failed, error-ID: " & actErrCde.ToString, 1, 1, DownloadProgressDialog.ActionType.FAIL)
                 Return False
@@ -127,6 +138,7 @@ Public Class DownloadToDb
                 If useTrans Then lckDb.RollbackTransaction()
                 actErrCde = 13
                 lckDb.Close()
+                dscDb.Close()
                 ' --->
                 RaiseEvent Progress("Insert documents failed, error-ID: " & actErrCde.ToString, 1, 1, DownloadProgressDialog.ActionType.FAIL)
                 Return False
@@ -160,6 +172,7 @@ Public Class DownloadToDb
                 If useTrans Then lckDb.RollbackTransaction()
                 actErrCde = 15
                 lckDb.Close()
+                dscDb.Close()
                 ' --->
                 RaiseEvent Progress("Create download segment failed, error-ID: " & actErrCde.ToString, 1, 1, DownloadProgressDialog.ActionType.FAIL)
                 Return False
@@ -173,6 +186,7 @@ Public Class DownloadToDb
                 If useTrans Then lckDb.RollbackTransaction()
                 actErrCde = 16
                 lckDb.Close()
+                dscDb.Close()
                 ' --->
                 RaiseEvent Progress("Set IPC segmentation failed, error-ID: " & actErrCde.ToString, 1, 1, DownloadProgressDialog.ActionType.FAIL)
                 Return False
@@ -210,6 +224,7 @@ Public Class DownloadToDb
                 If useTrans Then lckDb.RollbackTransaction()
                 actErrCde = 17
                 lckDb.Close()
+                dscDb.Close()
                 ' --->
                 RaiseEvent Progress("Set Legal Status failed, error-ID: " & actErrCde.ToString, 1, 1, DownloadProgressDialog.ActionType.FAIL)
                 Return False
@@ -245,6 +260,7 @@ Public Class DownloadToDb
         Catch exThx As SipThreadAbortException
             If useTrans Then lckDb.RollbackTransaction()
             lckDb.Close()
+            dscDb.Close()
             ' --->
             RaiseEvent Progress(Glob(2385), 1, 1, DownloadProgressDialog.ActionType.ABORT)
             Return False
@@ -255,6 +271,7 @@ Public Class DownloadToDb
             ' rollback and the ABORT message.
             If useTrans Then lckDb.RollbackTransaction()
             lckDb.Close()
+            dscDb.Close()
             ' --->
             RaiseEvent Progress(Glob(2385), 1, 1, DownloadProgressDialog.ActionType.ABORT)
             Return False
@@ -262,6 +279,7 @@ Public Class DownloadToDb
         Catch ex As Exception
             If useTrans Then lckDb.RollbackTransaction()
             lckDb.Close()
+            dscDb.Close()
             ' --->
             RaiseEvent Progress("Error occured:" & Environment.NewLine & ex.Message & Environment.NewLine & "error-ID: " & actErrCde.ToString, 1, 1, DownloadProgressDialog.ActionType.FAIL)
             Return False
@@ -504,6 +522,9 @@ Public Class DownloadToDb
             If rs.ValStr("sqlCmd").Trim.Length > 0 Then
                 If tarDb.Execute(rs.ValStr("sqlCmd")) Then
                     Continue While
+                Else
+                    rs.Close()
+                    Return False
                 End If
             Else
                 pos += 1
@@ -642,7 +663,7 @@ Public Class DownloadToDb
 
     ''' <summary>
     ''' Builds one RsValueList per staging row, keyed by the lowercased, trimmed column name. An
-    ''' exception ends reading; rows collected so far are still returned.
+    ''' exception ends reading and is passed on to the caller.
     ''' </summary>
     Private Function GetKeyValList(atbLst As Collection, xmlRs As RecordSet) As RsValueList()
         Dim v As RsValueList, lst As New List(Of RsValueList)
@@ -661,8 +682,7 @@ Public Class DownloadToDb
                         dta = Nothing
                         str = xmlRs.ValStr(atb.atbName)
                         If Len(str) > 0 Then
-                            StrToDate(Mid(str, 7), Mid(str, 5, 2), Mid(str, 1, 4), date1)
-                            dta = date1
+                            If StrToDate(Mid(str, 7), Mid(str, 5, 2), Mid(str, 1, 4), date1) Then dta = date1
                         End If
                     Else
                         dta = xmlRs.Value(atb.atbName)
@@ -674,6 +694,7 @@ Public Class DownloadToDb
 
         Catch ex As Exception
             Dim exMsg As String = ex.Message
+            Throw
         End Try
 
         Return lst.ToArray
@@ -727,7 +748,7 @@ L_Err:
 
         On Error GoTo L_Err
 
-        dte = m & "/" & d & "/" & y
+        dte = New Date(CInt(y), CInt(m), CInt(d))
         Return True
 
 L_Err:
