@@ -261,6 +261,29 @@ Public Class JobsDownloadTests
     End Sub
 
     ''' <summary>
+    ''' Job 27's import keeps the data of families the server has regrouped (FamRescue.PreRun, on a
+    ''' database with FRel and the download's fmRelAll attached as qXml): members 1081 and 1101 of the old
+    ''' family 900008 have gone to families 8 and 10, 1091 of 900009 to 9. The rows of one old family need
+    ''' not come one after the other; each old family is listed once with all its new ones.
+    ''' </summary>
+    <Fact>
+    Public Sub FamilyRescueTakesAnOldFamilyWhoseRowsComeApart()
+        Dim dbFile As String = Path.GetTempFileName
+        Dim db As New IxsaLix.Data.Database.Connector
+        Assert.True(db.AttachDb(dbFile, ":memory:", "qXml"))
+        db.Execute("create table FRel (FamId integer, MemId integer)")
+        db.Execute("insert into FRel values (900008, 1081), (900009, 1091), (900008, 1101)")
+        db.Execute("create table qXml.fmRelAll (frafid integer, framid integer)")
+        db.Execute("insert into qXml.fmRelAll values (8, 1081), (9, 1091), (10, 1101)")
+        Try
+            Assert.True(New FamRescue().PreRun(db, "qXml"))
+        Finally
+            db.Close()
+            File.Delete(dbFile)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Job 28: Itf.DownloadFullText writes the claims, description and abstract of a document into
     ''' the main database.
     ''' </summary>

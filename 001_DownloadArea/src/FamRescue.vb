@@ -31,12 +31,16 @@ Public Class FamRescue
     While rs.ReadNext
       oldFamId = rs.ValNum("oldFamId")
       newFamId = rs.ValNum("newFamId")
-      ' A new entry starts whenever oldFamId differs from the previous row. famRscLst is keyed by
-      ' oldFamId.
+      ' A new entry starts for an oldFamId not yet listed; an already listed one is picked up again.
+      ' famRscLst is keyed by oldFamId.
       If oldFamId <> badFamId Then
-        oneRecoverent = New TypeFamIdRescue
-        oneRecoverent.oldFamId = oldFamId
-        famRscLst.Add(oneRecoverent, CStr(oldFamId))
+        If InCollection(famRscLst, CStr(oldFamId)) Then
+          oneRecoverent = CType(famRscLst.Item(CStr(oldFamId)), TypeFamIdRescue)
+        Else
+          oneRecoverent = New TypeFamIdRescue
+          oneRecoverent.oldFamId = oldFamId
+          famRscLst.Add(oneRecoverent, CStr(oldFamId))
+        End If
       End If
       ' merken, welche newFamId ignoriert werden kann
       oneRecoverent.newFamIdLst.Add(newFamId, CStr(newFamId))
