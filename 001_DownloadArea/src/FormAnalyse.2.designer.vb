@@ -1076,8 +1076,8 @@ Partial Class FormAnalyse
         Me.TableLayoutPanel15.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 25.0!))
         Me.TableLayoutPanel15.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 25.0!))
         Me.TableLayoutPanel15.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 25.0!))
-        Me.TableLayoutPanel15.Controls.Add(Me.TableLayoutPanel18, 0, 0)
-        Me.TableLayoutPanel15.Controls.Add(Me.tlpFamSeg, 0, 0)
+        Me.TableLayoutPanel15.Controls.Add(Me.TableLayoutPanel18, 2, 0)
+        Me.TableLayoutPanel15.Controls.Add(Me.tlpFamSeg, 1, 0)
         Me.TableLayoutPanel15.Controls.Add(Me.TableLayoutPanel13, 0, 0)
         Me.TableLayoutPanel15.Dock = System.Windows.Forms.DockStyle.Fill
         Me.TableLayoutPanel15.Location = New System.Drawing.Point(3, 451)
