@@ -18,6 +18,8 @@ Public Class FormCompareResultSet
 
     Public Op As ResultOp = ResultOp.none
 
+    Private ReadOnly mOriginalImages As New System.Collections.Generic.Dictionary(Of LngSelect.LocalisedControls.SipSimpleButton, System.Drawing.Image)
+
     Private Sub FormCompareResultSet_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
     End Sub
@@ -65,7 +67,8 @@ Public Class FormCompareResultSet
     ''' </summary>
     Private Sub SetImage(ByVal inButton As LngSelect.LocalisedControls.SipSimpleButton)
         If Not inButton.Image Is Nothing Then
-            inButton.Image = inButton.Image.GetThumbnailImage(inButton.Width, inButton.Height, Nothing, IntPtr.Zero)
+            If Not mOriginalImages.ContainsKey(inButton) Then mOriginalImages(inButton) = inButton.Image
+            inButton.Image = mOriginalImages(inButton).GetThumbnailImage(inButton.Width, inButton.Height, Nothing, IntPtr.Zero)
         End If
     End Sub
 
