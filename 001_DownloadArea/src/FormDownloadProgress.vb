@@ -12,8 +12,9 @@ Partial Public Class FormDownloadProgress
     ''' resize applies to all of them.
     ''' </summary>
     Private contentPanel As New Panel
+    Private Shared ReadOnly downloadIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(My.Resources.download.GetHicon)
     Public Sub New()
-        Icon = System.Drawing.Icon.FromHandle(My.Resources.download.GetHicon)
+        Icon = downloadIcon
         BackColor = Color.FromArgb(&HFFF0F0F0)
         contentPanel.BackColor = BackColor
         Controls.Add(contentPanel)
