@@ -347,8 +347,11 @@ Partial Public Class FormMainOverView
         ' Segment clicks stay locked while the server call runs, so no second segment load can
         ' start during it.
         MeGlob.Glob.PubSgtPool.LockSegmentClick(True)
-        svrData = MeGlob.Glob.Server.ExtendedItf.UploadMember(localSegRead.GetSegmentMemIds(sgtId))
-        MeGlob.Glob.PubSgtPool.LockSegmentClick(False)
+        Try
+            svrData = MeGlob.Glob.Server.ExtendedItf.UploadMember(localSegRead.GetSegmentMemIds(sgtId))
+        Finally
+            MeGlob.Glob.PubSgtPool.LockSegmentClick(False)
+        End Try
 
         MeGlob.Glob.Search.ReadSearchResult(svrData, True)
         ' The title is set again after the result is read, so the segment name is what shows at
@@ -368,18 +371,23 @@ Partial Public Class FormMainOverView
         MeGlob.Glob.ResultList.ShowWaitMessage()
 
         MeGlob.Glob.PubSgtPool.LockSegmentClick(True)
-        svrData = MeGlob.Glob.Server.GetSvrTabFromSgt(sgtId, False)
-        MeGlob.Glob.PubSgtPool.LockSegmentClick(False)
+        Try
+            svrData = MeGlob.Glob.Server.GetSvrTabFromSgt(sgtId, False)
+        Finally
+            MeGlob.Glob.PubSgtPool.LockSegmentClick(False)
+        End Try
         ' This exact server reply means the segment has nothing to show, so the empty message
         ' replaces the result list.
         If svrData = "all data's read" Then
             MeGlob.Glob.ResultList.ShowEmptyMessage()
         Else
-            ' Any exception while reading the result is dropped, so the title below is still set.
+            ' Any exception while reading the result shows the empty message and the error text,
+            ' so the title below is still set.
             Try
                 MeGlob.Glob.Search.ReadSearchResult(svrData, True)
             Catch ex As Exception
-
+                MeGlob.Glob.ResultList.ShowEmptyMessage()
+                Call (New DialogBox).ShowOk(ex.Message)
             End Try
         End If
         SetTitle(sgtName)
