@@ -295,6 +295,7 @@ Partial Public Class FormMainOverView
         If frml.isOk Then
             Glob.ResultList.ReShowList()
         End If
+        frml.Dispose()
     End Sub
     Private Sub btnDropDownView_CheckClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs)
         ViewButtonChecked(sender)
