@@ -407,11 +407,11 @@ Public Class JobsSearchTests
 
     ''' <summary>
     ''' Job 16: "Publish" on a saved result set adds a user by name and gives him read access; the
-    ''' dialog shows it when opened again.
+    ''' dialog shows it when opened again. His name entered a second time adds no second row.
     ''' </summary>
     <Fact>
     Public Sub ResultSetIsPublishedToAnotherUser()
-        Dim right As String = Nothing
+        Dim right As String = Nothing, rows As Integer = -1
         InMainWindow(Sub(f)
                          SearchNumbers(f, "DE102012112693U1; EP3103517A1", 1022, 1031)
                          SaveFromHistory(f, "102012112693", "Shared pumps")
@@ -423,6 +423,11 @@ Public Class JobsSearchTests
                                                                l.EditingControl.Text = "bjones"
                                                                l.EndEdit()
                                                                ChooseItem(CType(l.Rows.Item(43).Cells("colPms"), IxsaLix.Controls.SipDropDownCell).dropDownMenu, "1")
+                                                               ' The same name again adds no second row.
+                                                               Raise(l, "OnCellClick", New DataGridViewCellEventArgs(0, l.Rows.Item(-99).Index))
+                                                               l.EditingControl.Text = "bjones"
+                                                               l.EndEdit()
+                                                               rows = l.Rows.Cast(Of IxsaLix.Controls.SipViewRow).Count(Function(x) x.Key = 43)
                                                                d.Close()
                                                            End Sub)
                          Click(Ctl(r, "btnPublish"))
@@ -434,6 +439,7 @@ Public Class JobsSearchTests
                          Click(Ctl(r, "btnPublish"))
                          r.Hide()
                      End Sub)
+        Assert.Equal(1, rows)
         Assert.Equal("read", right)
     End Sub
 

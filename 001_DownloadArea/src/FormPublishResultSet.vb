@@ -10,9 +10,14 @@ Public Class FormPublishResultSet
     Private resultId As Long
     Private isOwner As Boolean = False
     Private isClosed As Boolean = False
+    Private ReadOnly closeLock As New Object()
+
+    Private Shared ReadOnly publishIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(My.Resources.set_2.GetHicon)
 
     Private Sub FormPublishResultSet_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        isClosed = True
+        SyncLock closeLock
+            isClosed = True
+        End SyncLock
     End Sub
 
     Public Sub Show(ByVal frmParent As Form, ByVal resId As Long, ByVal inIsOwner As Boolean)
@@ -20,12 +25,13 @@ Public Class FormPublishResultSet
         isClosed = False
         resultId = resId
         isOwner = inIsOwner
+        lstOrgUsrLst.Rows.Clear()
         InitList()
         Me.ShowDialog(frmParent)
     End Sub
 
     Private Sub FormPublishResultSet_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.set_2.GetHicon)
+        Me.Icon = publishIcon
         MeGlob.Glob.LanguageManager.SetLanguage(Me)
     End Sub
 
@@ -206,8 +212,10 @@ Public Class FormPublishResultSet
             newUsrArr = ServerUserChecker.GetExistingUsers(New String() {usrName})
             If Not newUsrArr Is Nothing AndAlso newUsrArr.Length Then
                 ' A new user starts at 0 (none) and is editable (2). Only the first match is used.
-                AddRow(newUsrArr(0), 0, 2)
-                AddUser(newUsrArr(0).Id)
+                If newUsrArr(0).Id <> MeGlob.Glob.User.Id AndAlso lstOrgUsrLst.Rows.Item(newUsrArr(0).Id) Is Nothing Then
+                    AddRow(newUsrArr(0), 0, 2)
+                    AddUser(newUsrArr(0).Id)
+                End If
             End If
         Else
             lstOrgUsrLst.CancelEdit()
@@ -227,9 +235,11 @@ Public Class FormPublishResultSet
         ' thread.
         Thread.Sleep(10)
         ' Set by FormClosing, this stops the grid from being invoked once the form is closing.
-        If Not isClosed Then
-            lstOrgUsrLst.BeginInvoke(New SetEmptyRowDelegate(AddressOf Me.SetEmptyRow))
-        End If
+        SyncLock closeLock
+            If Not isClosed Then
+                lstOrgUsrLst.BeginInvoke(New SetEmptyRowDelegate(AddressOf Me.SetEmptyRow))
+            End If
+        End SyncLock
     End Sub
 
     Private Delegate Sub SetEmptyRowDelegate()
