@@ -833,11 +833,16 @@ Public Class FormSearchHistoryView
     ''' thread.
     ''' </summary>
     Private Sub HandleResize()
+        Dim handleNow As Boolean = mResizeHandler.MayHandle(300)
+        If Not IsHandleCreated Then Return
+        Me.Invoke(New IxsaLix.Handlers.OneParameterHandler(AddressOf INVOKE_HandleResize), New Object() {handleNow})
+    End Sub
+    Private Sub INVOKE_HandleResize(ByVal handleNow As Boolean)
         If ctrlSHList.Rows.ContainsKey(lastRowKey) Then
             Dim selRow As SearchHistoryRow = ctrlSHList.Rows.Item(lastRowKey)
-            If mResizeHandler.MayHandle(300) Then
+            If handleNow Then
                 selRow.SetRepaintEnabled(True)
-                Me.Invoke(New IxsaLix.Handlers.NoParameterHandler(AddressOf selRow.RefreshButtons))
+                selRow.RefreshButtons()
             Else
                 selRow.SetRepaintEnabled(False)
             End If
