@@ -36,12 +36,14 @@ Public Class FormSearchTreeView
     Private mSrchWords As String = ""
     Private tMnu As SipControlBackGround
 
+    Private Shared ReadOnly treeIcon As Icon = Icon.FromHandle(My.Resources.tree.GetHicon)
+
     Private Delegate Sub SetNodeTextHandler(node As SearchTreeNode, txt As String)
     Private Delegate Sub SelectNodeHandler()
     Private Delegate Sub SetCancelEnabledHandler(isEnabled As Boolean)
 
     Private Sub Me_Load(sender As Object, e As System.EventArgs) Handles Me.Load
-        Me.Icon = Icon.FromHandle(My.Resources.tree.GetHicon)
+        Me.Icon = treeIcon
         btnOptions.Items.Add(optHalfTransparent)
         Glob.LanguageManager.SetLanguage(Me)
 
@@ -95,6 +97,10 @@ Public Class FormSearchTreeView
     End Sub
 
     Public Sub RunSearch(sObj As IxsaLix.Types.Search.Object, [async] As Boolean, ftTerms As String)
+        If searchThread IsNot Nothing AndAlso searchThread.IsAlive Then
+            searchThread.Abort()
+            searchThread.Join()
+        End If
         LastSObj = sObj
         mSrchWords = ftTerms
         btnCancel.Enabled = True
@@ -228,7 +234,7 @@ Public Class FormSearchTreeView
             If searchedWords.Length > 0 Then
                 ' Words are appended with a trailing comma and skipped when already contained.
                 ' Example: "a," plus "b" gives "a,b,".
-                If Not srchWords.Contains(searchedWords) Then
+                If Not ("," & srchWords).Contains("," & searchedWords.TrimEnd(","c) & ",") Then
                     srchWords = srchWords & CType(inNode, SearchTreeNode).TextSearchWords & ","
                 End If
             End If
