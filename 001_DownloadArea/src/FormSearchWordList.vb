@@ -74,6 +74,7 @@ Public Class FormSearchWordList
             End If
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Copy", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Sub
     Private Sub btnOptions_CheckClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles btnOptions.CheckClicked
@@ -138,7 +139,7 @@ Public Class FormSearchWordList
         Dim strWordList As String = ""
         Dim arrWordList() As String = Nothing
 
-        Dim searchWord As String = txtSearchWord.Text
+        Dim searchWord As String = CStr(strSrchWord)
 
         ' This runs off the UI thread, so the controls are changed through BeginInvoke.
         txtSearchWord.BeginInvoke(New SetCtrlEnabledHandler(AddressOf SetCtrlEnabled), txtSearchWord, False)
