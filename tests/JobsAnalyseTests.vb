@@ -174,6 +174,24 @@ Public Class JobsAnalyseTests
         Assert.Equal(1011L, shownBefore)
     End Sub
 
+    ''' <summary>
+    ''' Job 21: a saved top list whose positions have a gap (Japan saved at position 1, none at 0)
+    ''' still shows its country in the dialog's top list.
+    ''' </summary>
+    <Fact>
+    Public Sub SetToTopShowsASavedListWithAGap()
+        Dim top As String() = Nothing
+        meGlob.Server.Options.ValStr("SetToTopList") = "18:1"
+        Drive({1011},
+              (Function() Rows().Length = 1, Sub() meGlob.FormOverView.BeginInvoke(Sub() CType(Main("SetToTopToolStripMenuItem"), ToolStripItem).PerformClick())),
+              (Function() Shown(Of DownloadArea.FormSetToTop)() IsNot Nothing, Sub()
+                                                                                  Dim l As DataGridView = M(Shown(Of DownloadArea.FormSetToTop)(), "ctrlTopList")
+                                                                                  top = l.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value)).ToArray()
+                                                                              End Sub))
+        meGlob.Server.Options.ValStr("SetToTopList") = ""
+        Assert.Equal({"Japan"}, top)
+    End Sub
+
     Private Shared Function TopList(ByVal title As String) As ListView
         Dim f = Application.OpenForms.OfType(Of TopIpcClasses.TopListForm).FirstOrDefault(Function(x) x.Visible AndAlso x.Text = title)
         Return If(f Is Nothing, Nothing, f.Controls.OfType(Of ListView).Single())

@@ -63,12 +63,12 @@ Public Class FormSetToTop
     End Function
 
     ''' <summary>
-    ''' Adds saved entries in position order. Only positions 0 to count-1 are shown; SetTopList
-    ''' writes 0..n-1, so a list it saved fills every slot.
+    ''' Adds saved entries in position order. Positions 0 to the highest saved position are
+    ''' scanned, so a gap left by a missing country skips no entry.
     ''' </summary>
     Private Sub FillTopList()
         Dim row As TypeCountry
-        For x = 0 To topList.Values.Count - 1
+        For x = 0 To topListMaxId
             For Each s In topList.Values
                 row = CType(s, TypeCountry)
                 If x = row.pos Then ctrlTopList.Rows.Add(row.pos, row.cc, row.text)
@@ -328,13 +328,15 @@ Public Class FormSetToTop
     End Sub
 
     ''' <summary>
-    ''' Any drop on the left grid uses the rows captured at the last top-list drag start. They are
-    ''' shown again on the left and removed from the top list.
+    ''' A drop on the left grid that started in the top list uses the rows captured at that drag
+    ''' start. They are shown again on the left and removed from the top list.
     ''' </summary>
     Private Sub ctrlOrgCCList_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles ctrlCCList.DragDrop
         Try
-            SetRowsVisible(ctrlCCList.RowsOrg, topListSelRows.Rows.Values, True)
-            RemoveRows(ctrlTopList.RowsOrg, topListSelRows.Rows.Values)
+            If e.Data.GetDataPresent("sender") AndAlso e.Data.GetData("sender").ToString.ToLower.Equals("ctrlorgtoplist") Then
+                SetRowsVisible(ctrlCCList.RowsOrg, topListSelRows.Rows.Values, True)
+                RemoveRows(ctrlTopList.RowsOrg, topListSelRows.Rows.Values)
+            End If
         Catch ex As Exception
             Dim s As String = ex.Message
         Finally
