@@ -4,6 +4,8 @@ Public Class FormSortOrder
 
     Private mDialogResult As DialogResult = DialogResult.None
 
+    Private Shared ReadOnly sortIcon As Icon = Icon.FromHandle(My.Resources.Resources.sort.GetHicon())
+
     ''' <summary>
     ''' Returns the value set by the OK or Cancel button; closing the form any other way leaves it
     ''' at the last value set, None at first.
@@ -15,7 +17,7 @@ Public Class FormSortOrder
     End Function
 
     Private Sub FormSortOrder_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        Me.Icon = Icon.FromHandle(My.Resources.Resources.sort.GetHicon())
+        Me.Icon = sortIcon
 
         Me.lstSortOrder.Columns(0).SortMode = DataGridViewColumnSortMode.NotSortable
         Me.lstSortOrder.Columns(0).AutoSizeMode = DataGridViewAutoSizeColumnMode.None
