@@ -25,7 +25,8 @@ Partial Public Class FormAnalyse
             End If
         Catch ex As Exception
             ErrorReporting.ReportError(ex)
-            ErrorReporting.ReportError(ex)
+        Finally
+            MeGlob.Glob.Analyse = Nothing
         End Try
     End Sub
 
