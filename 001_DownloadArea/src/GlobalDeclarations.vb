@@ -163,8 +163,8 @@ Public Class GlobalDeclarations
                         mLsImgLst.Add(ls, My.Resources.RS_NotSpec_20)
                 End Select
             End If
+            Return mLsImgLst.Item(ls)
         End SyncLock
-        Return mLsImgLst.Item(ls)
     End Function
     ''' <summary>
     ''' The manager is created on first access and reused afterwards.
