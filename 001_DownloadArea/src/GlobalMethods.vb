@@ -74,7 +74,7 @@ Public Class GlobalMethods
         pos = InStr(1, inPassword, "/")
         length = InStr(1, inPassword, "@")
 
-        If pos = 0 And length = 0 Then Exit Function
+        If pos = 0 Then Exit Function
         If length <= pos Then length = Len(inPassword) + 1
 
         s = Mid(inPassword, pos + 1, length - pos - 1)
