@@ -15,7 +15,9 @@ Public Class ImagePreView
                 bgImg = ResultListImage.CreateValidThumbnail(iImg, 400)
                 frmImgView.Size = New Size(250, 340)
                 frmImgView.BackColor = Color.White
+                Dim oldImg As Image = frmImgView.BackgroundImage
                 frmImgView.BackgroundImage = bgImg
+                If oldImg IsNot Nothing AndAlso oldImg IsNot bgImg Then oldImg.Dispose()
                 Dim cursorPos As Point = Cursor.Position
                 cursorPos.X = cursorPos.X + 40
                 cursorPos.Y = cursorPos.Y - 80
