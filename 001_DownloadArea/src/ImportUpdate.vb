@@ -211,11 +211,10 @@ Public Class ImportUpdate
     Catch exc As ThreadAbortException
       wasCancelled = True
     Catch ex As Exception
-      ' After the rollback and the dialog the result is still True; only the dialog reports the
-      ' failure.
+      ' After the rollback and the dialog the result is False, so the caller sees the failure.
       tarDb.RollbackTransaction()
       Call (New IxsaLix.Forms.DialogBox).ShowOk(Glob.LanguageManager.GetTxt(1139) & vbCrLf & Err.Description, "SIP")
-      Return True
+      Return False
     End Try
   End Function
 
