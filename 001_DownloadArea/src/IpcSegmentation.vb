@@ -115,10 +115,13 @@ ErrExit:
       hryRs = db.GetRecordSet("select id, parid from sgthry")
 
       ' Dictionary.Add throws on a repeated id, which ends the run in the error dialog.
-      While hryRs.ReadNext
-        hryLst.Add(hryRs.get_ValNum("id"), hryRs.get_ValNum("ParId"))
-      End While
-      hryRs.Close()
+      Try
+        While hryRs.ReadNext
+          hryLst.Add(hryRs.get_ValNum("id"), hryRs.get_ValNum("ParId"))
+        End While
+      Finally
+        hryRs.Close()
+      End Try
 
       ' first add all possible modifications of IPC to FamSgt from updDoc
       db.Execute("drop table " & qMemDb & ".tmpFamSgt")
@@ -152,7 +155,7 @@ ErrExit:
 
       ' ##################################
       ' now add SgtValues to pints with memId but no famId
-      sql = "SELECT DISTINCT FRel.FamId, Ipc.ItId " _
+      sql = "SELECT DISTINCT FRel.FamId, Ipc.ItId as sgtid " _
       & "FROM FRel INNER JOIN DocRel ON FRel.MemId = DocRel.MemId " _
       & "INNER JOIN " & qMemDb & ".UpdDoc ON UpdDoc.DocId = DocRel.DocId " _
       & "INNER JOIN Ipc ON Ipc.DocId = UpdDoc.DocId " _
