@@ -261,6 +261,35 @@ Public Class JobsDownloadTests
     End Sub
 
     ''' <summary>
+    ''' Job 27 with legal status and with patents ending at their term (options LegStatActive and
+    ''' IsLsPatDead20): the German utility model 1031 (DE U1, filed 2011, ten years' term) comes in with
+    ''' legal status 8, dead. The options are set back afterwards.
+    ''' </summary>
+    <Fact>
+    Public Sub DownloadMarksAUtilityModelPastItsTermDead()
+        Dim opt As New INavOptions.SimpleInterface
+        Dim ls As Boolean = opt.OptionBool("LegStatActive"), dead As Boolean = opt.OptionBool("IsLsPatDead20")
+        Sql("delete from Mem where MemId = 1031; delete from Rs where MemId = 1031")
+        opt.OptionBool("LegStatActive") = True
+        opt.OptionBool("IsLsPatDead20") = True
+        Try
+            WithList({1031L}, Sub(f)
+                                  Item(f, "AllToolStripMenuItem").PerformClick()
+                                  Item(f, "DownloadToolStripMenuItem").PerformClick()
+                                  WaitFor(Function()
+                                              If Find(Of Control)(Glob.ResultList, Glob(2388)) IsNot Nothing Then Click(Find(Of Control)(Glob.ResultList, Glob(87)))
+                                              Return All(Glob.ResultList).OfType(Of Label).Any(Function(l) l.Visible AndAlso l.Text.EndsWith(Glob(620)))
+                                          End Function)
+                                  Item(f, "AllToolStripMenuItem1").PerformClick()
+                              End Sub)
+        Finally
+            opt.OptionBool("LegStatActive") = ls
+            opt.OptionBool("IsLsPatDead20") = dead
+        End Try
+        Assert.Equal(8L, CLng(Sql("select RS from Rs where MemId = 1031")))
+    End Sub
+
+    ''' <summary>
     ''' Job 27's import keeps the data of families the server has regrouped (FamRescue.PreRun, on a
     ''' database with FRel and the download's fmRelAll attached as qXml): members 1081 and 1101 of the old
     ''' family 900008 have gone to families 8 and 10, 1091 of 900009 to 9. The rows of one old family need

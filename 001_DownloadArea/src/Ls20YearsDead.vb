@@ -10,6 +10,7 @@ Public Class Ls20YearsDead
     ' load deadDossiers back to normal
     Dim openDb As New IxsaLix.Data.Database.Connector
     Dim cons As INavOptions.ExtendedInterface = INavOptions.ExtendedInterface.[Default]
+    Dim rsdd As IxsaLix.Data.Database.RecordSet = Nothing
     On Error GoTo ErrExit
 
     If iNavOpenDb Is Nothing Then
@@ -36,7 +37,7 @@ Public Class Ls20YearsDead
       openDb.Execute(sql)
 
       sql = "select distinct cc, duration from constdb.utilityDuration"
-      Dim rsdd As IxsaLix.Data.Database.RecordSet = openDb.GetRecordSet(sql)
+      rsdd = openDb.GetRecordSet(sql)
       ' Runs one insert per country code, using that country's term in years. For example,
       ' duration 15 gives date('now', '-15 year').
       While rsdd.ReadNext
@@ -44,10 +45,11 @@ Public Class Ls20YearsDead
         + "INNER JOIN DocRel on bib.docid = docrel.docid INNER JOIN constDb.UtilityKd " _
         + "ON DocRel.Kd = UtilityKd.kd AND DocRel.cc = UtilityKd.cc " _
         + "where utilityKd.cc = '" _
-        + rsdd.get_ValStr("cc") + "' and bib.filed < data ('now', '-" & rsdd.get_ValStr("duration") + " year') AND UtilityDuration.duration > 0"
-        openDb.Execute(sql)
+        + rsdd.get_ValStr("cc") + "' and bib.filed < date ('now', '-" & rsdd.get_ValStr("duration") + " year')"
+        If rsdd.get_ValNum("duration") > 0 Then openDb.Execute(sql)
       End While
       rsdd.Close()
+      rsdd = Nothing
 
       sql = "UPDATE rs set rs = 8 where memid in (select memid from qMem.UpdMemDead)"
       openDb.Execute(sql)
@@ -68,6 +70,8 @@ Public Class Ls20YearsDead
     End If
     Return True
 ErrExit:
+    If rsdd IsNot Nothing Then rsdd.Close()
+    If iNavOpenDb Is Nothing Then openDb.Close()
     Return False
   End Function
 
