@@ -157,6 +157,7 @@ Public Class MyPatentListManager
             rst = db.GetRecordSet("select id from tmpPatlst")
             If rst IsNot Nothing Then
                 rst.ArrayInsert(id, "id", True)
+                rst.Close()
             End If
         End If
     End Sub
