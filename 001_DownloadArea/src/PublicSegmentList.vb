@@ -23,7 +23,7 @@ Public Class PublicSegmentList
         Public FamilyCount As Long
         Public Search As IxsaLix.Types.Search.Object
         Public Filter As SegmentFilter
-        Public Segments As SegmentCollection
+        Public Segments As New SegmentCollection
         ''' <summary>
         ''' Left False while fields are filled from the server, so loading does not trigger writes
         ''' back.
