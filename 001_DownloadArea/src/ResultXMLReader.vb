@@ -526,17 +526,25 @@ Public Class ResultXMLReader
                 End If
             End If
 
-            If isTitle = True Or isAbst = True Then
-                ' When both Title and Abstract are flagged, only the title is stored. The abstract
-                ' of that document is not read here.
-                ptr = IIf(isTitle = True, DocDataDownload.DownloadParameter.Title, DocDataDownload.DownloadParameter.Abstract)
+            If isTitle = True Then
+                ' When both Title and Abstract are flagged, the title is stored here and the
+                ' abstract of that document is read in its own step below.
+                ptr = DocDataDownload.DownloadParameter.Title
 
                 If ddd.Values.ContainsKey(ptr) Then
                     ffe = ddd.Values(ptr)
-                    AddFullTextToList(ddd.MemId, ffe.Text, IIf(isTitle, 1, 2), IIf(isTitle, titleList, abstractList), memberDataStatList)
+                    AddFullTextToList(ddd.MemId, ffe.Text, 1, titleList, memberDataStatList)
 
                 End If
 
+            End If
+
+            If isAbst = True Then
+                ptr = DocDataDownload.DownloadParameter.Abstract
+                If ddd.Values.ContainsKey(ptr) Then
+                    ffe = ddd.Values(ptr)
+                    AddFullTextToList(ddd.MemId, ffe.Text, 2, abstractList, memberDataStatList)
+                End If
             End If
 
             If isFmcmt = True Then
