@@ -280,15 +280,29 @@ Public Class JobsListTests
     End Sub
 
     ''' <summary>
-    ''' Job 20: Result > Sort result set: Rank moved to the top and set to Descending orders the
+    ''' Clicks a column header of the result list: the list's CellClick handler with row -1 (Mono's
+    ''' grid takes no header cell in OnCellClick).
+    ''' </summary>
+    Private Shared Sub HeaderClick(ByVal f As Form, ByVal col As String)
+        GetType(SipResultList).GetMethod("SipResultList_CellClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(List(f), New Object() {List(f), New DataGridViewCellEventArgs(List(f).Columns(col).Index, -1)})
+    End Sub
+
+    ''' <summary>
+    ''' Job 20: a click on the Rank header sorts the list by rising rank, a second click by falling
+    ''' rank. Result > Sort result set: Rank moved to the top and set to Descending orders the
     ''' list by falling rank, Ascending by rising rank (the stored order is put back afterwards).
     ''' </summary>
     <Fact>
     Public Sub Job20_SortList()
-        Dim desc(), asc() As Long
+        Dim byHeader(), byHeaderAgain(), desc(), asc() As Long
         Dim opts As Object = Glob.Server.Options, stored As String = opts.ValStr("ColumnSortDirection")
         InWindow(Sub(f)
                      Search(f, "pump")
+                     HeaderClick(f, "colFiled")
+                     HeaderClick(f, "colRank")
+                     byHeader = Keys(f)
+                     HeaderClick(f, "colRank")
+                     byHeaderAgain = Keys(f)
                      SortByRank(f, "2")
                      desc = Keys(f)
                      SortByRank(f, "1")
@@ -296,6 +310,8 @@ Public Class JobsListTests
                  End Sub)
         opts.ValStr("ColumnSortDirection") = stored
         opts.Upload()
+        Assert.Equal(PUMP, byHeader)
+        Assert.Equal(PUMP.Reverse(), byHeaderAgain)
         Assert.Equal(PUMP.Reverse(), desc)
         Assert.Equal(PUMP, asc)
     End Sub

@@ -43,9 +43,9 @@ Public Class RowSorter
     Return SortOrder.Ascending
   End Function
   Public Sub SwitchSortDirection(ByVal colKey As Int32)
-    ' A column with no stored direction gets Ascending on its first switch, the same as the
-    ' GetSortOrder default.
-    Dim newDir As SortOrder = SortOrder.Descending
+    ' A column with no stored direction starts from the GetSortOrder default, Ascending, so its
+    ' first switch gives Descending.
+    Dim newDir As SortOrder = SortOrder.Ascending
     If mSortOrder.ContainsKey(colKey) Then
       newDir = mSortOrder(colKey)
     End If
