@@ -200,7 +200,7 @@ Public Class SearchConditionEncoder
 
     Private Shared Function GetSrchString(cond As String, makeShort As Boolean) As String
         Dim rStr As String = ""
-        rStr = Glob.Search.SearchToText(cond, True)
+        rStr = Glob.Search.SearchToText(cond, makeShort)
         Return rStr
     End Function
 
