@@ -335,6 +335,35 @@ Public Class JobsSearchTests
     End Sub
 
     ''' <summary>
+    ''' Job 13 with a result named twice, each time in its place, and with two results side by side
+    ''' after an "or": those two are joined by the default "and", not by the earlier "or".
+    ''' </summary>
+    <Fact>
+    Public Sub HistoryCombinesResultsNamedTwiceOrSideBySide()
+        Dim twice() As Long = Nothing, sideBySide() As Long = Nothing
+        InMainWindow(Sub(f)
+                         SearchNumbers(f, "DE102011104231A1; EP3103517A1; JP2011105021A", 1011, 1012, 1022)
+                         Dim all As Long = Glob.SearchHistory.SHList(HistoryKey("2011105021")).idx
+                         SearchNumbers(f, "EP3103517A1", 1022)
+                         Dim one As Long = Glob.SearchHistory.SHList(HistoryKey("3103517")).idx
+                         SearchNumbers(f, "JP2011105021A", 1012)
+                         Dim jp As Long = Glob.SearchHistory.SHList(HistoryKey("2011105021")).idx
+                         Click(Ctl(f, "btnSearchHistory"))
+                         Dim h As Form = Glob.FormSearchHistory
+                         Assert.True(WaitFor(Function() h.Visible))
+                         Ctl(h, "txtResultSetCompare").Text = "(R" & all & " not R" & one & ") or R" & one
+                         Click(Ctl(h, "btnCompare"))
+                         twice = Shown(1011, 1012, 1022)
+                         Ctl(h, "txtResultSetCompare").Text = "R" & one & " or R" & jp & " R" & all
+                         Click(Ctl(h, "btnCompare"))
+                         sideBySide = Shown(1012, 1022)
+                         h.Hide()
+                     End Sub)
+        Assert.Equal(New Long() {1011, 1012, 1022}, twice)
+        Assert.Equal(New Long() {1012, 1022}, sideBySide)
+    End Sub
+
+    ''' <summary>
     ''' Saves the result of the latest history entry whose query holds text as the result set name:
     ''' F2 on its R number in the history window, the name typed in.
     ''' </summary>

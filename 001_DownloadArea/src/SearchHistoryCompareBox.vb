@@ -105,7 +105,7 @@ Public Class SearchHistoryCompareBox
                     If isOp Then
                     Else
                         'only add keyword if is are no "and" key word before (fist key word)
-                        If strOp.Length = 0 Then
+                        If Not lastOp Then
                             strOp = "and"
                         End If
                         ' The first field of any object, including a fresh sub-search, never
@@ -238,7 +238,7 @@ nextShift:
     End Sub
     Private Sub ReplaceNames(r As TypeResult, ByRef inText As String, ByRef idx As Long, ByRef outList As Dictionary(Of Long, TypeResult))
         Dim tmpKey As String = r.Name.Trim.ToLower
-        ' Only the first occurrence of each name is replaced.
+        ' Every occurrence of each name is replaced by the same placeholder.
         Dim foundPos As Integer = inText.IndexOf(tmpKey)
         If foundPos > -1 Then
             Dim pre As String = ""
@@ -249,7 +249,7 @@ nextShift:
             post = inText.Substring(foundPos + tmpKey.Trim.ToLower.Length)
             ' idx only grows, so outList.Add never meets a duplicate key.
             idx = idx + 1
-            inText = pre + "#" + idx.ToString + "#" + post
+            inText = pre + "#" + idx.ToString + "#" + post.Replace(tmpKey, "#" + idx.ToString + "#")
 
             outList.Add(idx, r)
 
