@@ -3,8 +3,8 @@ Public Class SipShortCut
   Public Shared Function GetSimpleLinkData(ByVal linkURL As String, ByVal shortCutName As String) As DataObject
     Dim lnkData As New DataObject
 
-    ' The check is case-sensitive, so "x.URL" becomes "x.URL.url".
-    If Not Strings.Right(shortCutName, 4).Equals(".url") Then
+    ' The check ignores case, so "x.URL" keeps its name.
+    If Not Strings.Right(shortCutName, 4).Equals(".url", StringComparison.OrdinalIgnoreCase) Then
       shortCutName = shortCutName & ".url"
     End If
     ' The shortcut is offered as in-memory file contents, so nothing is written to disk.
@@ -93,6 +93,8 @@ Public Class SipShortCut
     Dim nsItm As Object
     Dim nsLnk As Object
     Dim lnkDst As Object
+    Dim origPath As String = linkPath
+    Dim created As Boolean = False
 
     Try
       If Not Strings.Right(linkPath, 4).Equals(".lnk") Then
@@ -102,6 +104,7 @@ Public Class SipShortCut
       ' The shell lookup below only finds files that already exist, so an empty file is created
       ' first.
       System.IO.File.WriteAllText(linkPath, "")
+      created = True
 
 
       ' create the shortcut file
@@ -116,6 +119,13 @@ Public Class SipShortCut
 
       Return True
     Catch ex As Exception
+      If created Then
+        Try
+          System.IO.File.Delete(linkPath)
+        Catch
+        End Try
+      End If
+      linkPath = origPath
       Return False
     End Try
 
@@ -147,7 +157,7 @@ Public Class SipShortCut
   ''' <summary>
   ''' The array is one byte longer than the text, which leaves a trailing zero. With zeroBetween,
   ''' each character is followed by a zero byte and two zeros end the buffer. Characters above 255
-  ''' make Convert.ToByte throw.
+  ''' are written as a question mark.
   ''' </summary>
   Private Shared Function ToMemStream(ByVal inStr As String, Optional ByVal zeroBetween As Boolean = False) As System.IO.MemoryStream
     Dim cArr As Char() = inStr.ToCharArray
@@ -160,7 +170,11 @@ Public Class SipShortCut
     End If
 
     For i = 0 To cArr.Length - 1
-      byteArr(byteIdx) = Convert.ToByte(cArr(i))
+      If Convert.ToInt32(cArr(i)) > 255 Then
+        byteArr(byteIdx) = Convert.ToByte("?"c)
+      Else
+        byteArr(byteIdx) = Convert.ToByte(cArr(i))
+      End If
       byteIdx = byteIdx + 1
       If zeroBetween = True Then
         byteIdx = byteIdx + 1
@@ -184,7 +198,8 @@ Public Class SipShortCut
     byteArr(5) = 128
 
     For i = 0 To cArr.Length - 1
-      byteArr(byteIdx) = Convert.ToByte(cArr(i))
+      byteArr(byteIdx) = CByte(Convert.ToInt32(cArr(i)) And &HFF)
+      byteArr(byteIdx + 1) = CByte(Convert.ToInt32(cArr(i)) >> 8)
       byteIdx = byteIdx + 2
     Next
 
