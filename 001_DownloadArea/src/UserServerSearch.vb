@@ -157,7 +157,7 @@ Public Class WordListParser
             If CurStrLenPos = n Then
                 ' A digit after the first one makes a two-digit length, so lengths go up to
                 ' 99.
-                workChar = inChar(n + 1).ToString
+                workChar = If(n + 1 < inChar.Length, inChar(n + 1).ToString, "")
                 If IsNumeric(workChar) Then
                     workChar = inChar(n).ToString & inChar(n + 1).ToString
                     n += 1
