@@ -152,7 +152,7 @@ Public Class xmlSearch
     ''' gives one node with val="a b" and pos="1".
     ''' </summary>
     Public Sub AddVal(ByVal val As String, ByVal pos As Long, Optional ByVal cmp As compareType = compareType.xsDefault)
-        If IsVal(lastNde) Then
+        If IsVal(lastNde) AndAlso (lastNde Is actNde OrElse lastNde.ParentNode Is actNde) Then
             Call ConcatVal(val)
         Else
             lastNde = xDoc.CreateNode(XmlNodeType.Element, "val", "")
@@ -305,6 +305,7 @@ Public Class xmlSearch
         ' declaration. Here rootNde is the top element, one level higher than the entry
         ' CreateRootEntry sets.
         rootNde = xDoc.FirstChild
+        mainNde = rootNde
         actNde = rootNde
     End Sub
 
@@ -313,9 +314,10 @@ Public Class xmlSearch
     End Sub
 
     Public Sub Clear()
-        xDoc.RemoveChild(rootNde)
+        xDoc.RemoveChild(xDoc.DocumentElement)
         rootNde = xDoc.CreateNode(XmlNodeType.Element, "cnd", "")
         xDoc.AppendChild(rootNde)
+        mainNde = rootNde
         actNde = rootNde
         lastNde = actNde
     End Sub
