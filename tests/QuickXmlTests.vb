@@ -85,14 +85,14 @@ Public Class QuickXmlTests
     Public Sub XmlToDbImportsTagValueText()
         Dim vDb As String = Path.Combine(meDir, "x.db")
         CreateDb(vDb, "QuickXmlEmpty.sql")
-        Dim vXml As String = "<SipRoot SipVersion=""1""><frel TabVersion=""1""><Row><frfid>8</frfid><frmid>2001</frmid></Row></frel>" &
-            "<title TabVersion=""1""><Row><tdid>601</tdid><tt>A &amp; B</tt></Row></title><ipc TabVersion=""1"">" &
+        Dim vXml As String = "<SipRoot SipVersion=""1""><frel TabVersion=""1""><Row><frfid>8</frfid><frmid>2001</frmid></Row><Row><frfid>9</frfid><frmid/></Row></frel>" &
+            "<title TabVersion=""1""><Row><tdid>601</tdid><tt>A <![CDATA[&]]> B</tt></Row></title><ipc TabVersion=""1"">" &
             "<Row><icd>601</icd><ici>5</ici><ict>3</ict></Row><Row><icd>601</icd><ici>5</ici><ict>7</ict></Row></ipc></SipRoot>"
 
         Assert.True((New QuickXml.Itf).XmlToDb(vXml, , vDb))
 
-        Assert.Equal({"8|2001"}, Rows(vDb, "frel"))
-        Assert.Equal({"601||A & B"}, Rows(vDb, "title"))
+        Assert.Equal({"8|2001", "9|"}, Rows(vDb, "frel"))    ' an empty field stays NULL
+        Assert.Equal({"601||A & B"}, Rows(vDb, "title"))    ' the text of all its chunks
         Assert.Equal(2, Rows(vDb, "ipc").Length)    ' no ipc clean-up here
     End Sub
 

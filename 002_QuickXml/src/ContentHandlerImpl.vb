@@ -18,6 +18,7 @@ Public Class ContentHandlerImpl
     Private isField As Boolean
     Private actTab As String = ""
     Private actAttr As String = ""
+    Private fieldText As String = ""
 
     ''' <summary>
     ''' After CloseDb sets dbAcc to Nothing, reading this returns 0 instead of throwing.
@@ -74,6 +75,7 @@ Public Class ContentHandlerImpl
             isField = True
         ElseIf isField Then
             actAttr = strLocalName
+            fieldText = ""
         Else
             actTab = strLocalName
             dbAcc.OpenTab(actTab)
@@ -104,14 +106,14 @@ Public Class ContentHandlerImpl
                 dbAcc.OpenTab(strLocalName)
                 actTab = strLocalName
                 writeToDb = True
-            ElseIf Len(xmlTblNme) > 0 Or LCase$(xmlTblNme) = LCase$(strLocalName) Then
+            ElseIf Len(xmlTblNme) > 0 And LCase$(xmlTblNme) = LCase$(strLocalName) Then
                 dbAcc.OpenTab(dbTblNme)
                 actTab = strLocalName
                 writeToDb = True
             Else
                 writeToDb = False
             End If
-        Else
+        ElseIf writeToDb Then
             dbAcc.AddNew()
             Dim i As Long
             For i = 0 To oAttributes.length - 1
@@ -153,14 +155,14 @@ Public Class ContentHandlerImpl
     End Sub
 
     Public Sub CloseDb()
+        If dbAcc Is Nothing Then Exit Sub
+        ' A failed commit is passed on; the connection is closed either way.
         Try
-            If Not dbAcc Is Nothing Then
-                dbAcc.CommitTrans()
-                dbAcc.CloseDb()
-                ' Clearing dbAcc makes a second CloseDb call do nothing.
-                dbAcc = Nothing
-            End If
-        Catch ex As Exception
+            dbAcc.CommitTrans()
+        Finally
+            dbAcc.CloseDb()
+            ' Clearing dbAcc makes a second CloseDb call do nothing.
+            dbAcc = Nothing
         End Try
     End Sub
 
@@ -176,9 +178,9 @@ Public Class ContentHandlerImpl
             ByRef strChars As String _
             ) Implements MSXML2.IVBSAXContentHandler.characters
 
-        ' Text is stored only inside a row, under the latest child element name.
+        ' Text is collected only inside a row, and stored under the child element name when it ends.
         If isField Then
-            dbAcc.SetValue(actAttr, strChars)
+            fieldText = fieldText & strChars
         End If
 
     End Sub
@@ -191,6 +193,9 @@ Public Class ContentHandlerImpl
         If isOld Then
             If Not (strLocalName.ToLower.Trim.Equals("rn") Or strLocalName.ToLower.Trim.Equals("search") Or strLocalName.ToLower.Trim.Equals("v")) Then dbAcc.CloseTab(If(LCase$(strLocalName) = LCase$(xmlTblNme), dbTblNme, strLocalName))
         Else
+            If isField And strLocalName = actAttr And Len(fieldText) > 0 Then
+                dbAcc.SetValue(actAttr, fieldText)
+            End If
             If LCase$(strLocalName) = "row" Then
                 isField = False
             End If
