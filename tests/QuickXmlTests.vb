@@ -18,7 +18,7 @@ Public Class QuickXmlTests
     Private Const cAnswer As String = "<SipRoot><frel><Row frfid=""7"" frmid=""1001""/><Row frfid=""7"" frmid=""1002""/></frel>" &
         "<docrel><Row drdid=""501"" drmid=""1001"" drcc=""EP"" drdn=""1234567"" drkd=""A1"" nocol=""x""/></docrel>" &
         "<bib><Row bdid=""501"" ban=""EP20010001"" bf=""20010203""/></bib><mem><Row mmid=""1001"" mvsn=""20200115103000""/></mem>" &
-        "<title><Row tdid=""501"" tlg=""en"" tt=""Gr&amp;#252;n &amp; blau""/><Row tdid=""502"" tt=""{0}""/></title>" &
+        "<title><Row tdid=""501"" tlg=""en"" tt=""Gr&amp;#252;n &amp; blau""/><Row tdid=""502"" tt=""{0}""/><Row tdid=""503"" tt=""May 2001""/></title>" &
         "<ipc><Row icd=""501"" ici=""200001"" ict=""3""/><Row icd=""501"" ici=""200001"" ict=""7""/></ipc><memmiss/></SipRoot>"
 
     Public Sub New()
@@ -77,7 +77,7 @@ Public Class QuickXmlTests
         Assert.Equal({"501|1001|EP|1234567|A1"}, Rows(meStaging, "docrel"))
         Assert.Equal({"501|EP20010001|2001-02-03 00:00:00"}, Rows(meStaging, "bib"))
         Assert.Equal({"1001|2020-01-15 10:30:00"}, Rows(meStaging, "mem"))
-        Assert.Equal({"501|en|Grün & blau", "502||" & New String("x"c, 254)}, Rows(meStaging, "select * from title order by tdid"))
+        Assert.Equal({"501|en|Grün & blau", "502||" & New String("x"c, 254), "503||May 2001"}, Rows(meStaging, "select * from title order by tdid"))    ' a title that reads as a date stays text
         Assert.Equal({"501|200001|7"}, Rows(meStaging, "ipc"))
     End Sub
 

@@ -50,7 +50,12 @@ Err:
     ''' </summary>
     Public Sub OpenTab(ByVal tabNme As String)
         On Error GoTo Err
+        If Not isOra Then CloseTab(lstTabNme)
         UpdateTab()
+        If Not sipRs Is Nothing Then
+            sipRs.Close()
+            sipRs = Nothing
+        End If
         dteFieldCol = New Collection
         lstTabNme = tabNme
 
@@ -132,8 +137,8 @@ Err:
                     oraFill.SetVal(atNme, fmtVal)
                 End If
             Else
-                ' For a local database, any value that reads as a date is stored as Date.
-                If IsDate(fmtVal) Then
+                ' For a local database, a non-text value that reads as a date is stored as Date.
+                If IsDate(fmtVal) AndAlso Not TypeOf fmtVal Is String Then
                     Dim outDat As Date = CDate(fmtVal)
                     ErrorId = 4
                     actValLst.Add(atNme, New IxsaLix.Data.Database.RSKeyValue(atNme, outDat))
@@ -186,13 +191,13 @@ Err:
     End Sub
 
     ''' <summary>
-    ''' In Oracle mode a transaction is opened only for ADO inserts; Rollback and Commit follow the
-    ''' same rule.
+    ''' In Oracle mode a transaction is opened whatever the insert mode, which OpenTab sets later;
+    ''' Rollback and Commit act only for ADO inserts.
     ''' </summary>
     Public Sub BeginTrans()
         On Error GoTo Err
         If isOra Then
-            If adoInsert Then sipDb.BeginTransaction()
+            sipDb.BeginTransaction()
         Else
             sipDb.BeginTransaction()
         End If
@@ -221,7 +226,7 @@ Err:
                 sipDb.CommitTransaction()
             End If
         Catch e As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -229,8 +234,8 @@ Err:
         Dim clnLst As DataColumnCollection
         DoWithAdo = True
 
-        clnLst = sipRs.Columns
         On Error GoTo Err1
+        clnLst = sipRs.Columns
         Exit Function
 Err1:
     End Function
