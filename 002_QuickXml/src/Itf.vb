@@ -37,6 +37,7 @@ Public Class Itf
     Public Sub ClearTabs(ByVal dbPath As String)
         Dim db As New IxsaLix.Data.Database.Connector
         db.Connect(dbPath)
+        Try
         db.BeginTransaction()
         db.Execute("delete from abst")
         db.Execute("delete from ass")
@@ -64,7 +65,10 @@ Public Class Itf
         db.Execute("delete from updDoc")
         db.Execute("delete from updFam")
         db.CommitTransaction()
-        db.Close()
+        Finally
+            ' Closing without a commit discards the open transaction.
+            db.Close()
+        End Try
     End Sub
 
     Public Function XmlToDb(ByRef xmlPath As String, Optional ByVal statLab As Object = Nothing, Optional ByVal iDbPath As String = "", Optional ByVal closeDatabase As Boolean = False, Optional ByVal tblPfx As String = "") As Boolean
@@ -105,6 +109,7 @@ Public Class Itf
         Return True
 Err:
         MsgBox("Error parsing Server String. " + vbCrLf + "Reason:" + vbCrLf + Err.Description)
+        cHandler.Rollback()
     End Function
 
     Public Function SetSource(ByRef xmlPath As String, Optional ByVal statLab As Object = Nothing, Optional ByVal iDbPath As String = "", Optional ByVal closeDatabase As Boolean = False, Optional ByVal uncriticalTabLst As Collection = Nothing, Optional ByVal tblPfx As String = "", Optional ByVal isOraDb As Boolean = False) As Boolean
@@ -257,6 +262,7 @@ Err:
         Return True
 Err:
         MsgBox("Error parsing Server String. " + vbCrLf + "Reason:" + vbCrLf + Err.Description)
+        cHandler.Rollback()
     End Function
 
     ''' <summary>
@@ -266,6 +272,7 @@ Err:
     Private Function isOldXml(ByVal xmlPath As String)
         Dim dom As New MSXML2.DOMDocument
         Dim rootNde As MSXML2.IXMLDOMNode
+        dom.async = False
 
         On Error GoTo Err
         If System.IO.File.Exists(xmlPath) Then
@@ -273,7 +280,7 @@ Err:
         Else
             dom.loadXML(xmlPath)
         End If
-        rootNde = dom.firstChild
+        rootNde = dom.documentElement
         If rootNde.attributes.getNamedItem("SipVersion") Is Nothing Then
             Return True
         Else

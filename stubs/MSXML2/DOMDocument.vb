@@ -1,10 +1,13 @@
 Imports System.Xml
 
 ' Stand-in for the DOM document of Microsoft's MSXML 3.0 COM library, which can't be had here.
-' Only loading and the first child's attributes, built on System.Xml.
+' Only loading and the root element's attributes, built on System.Xml.
 Public Class DOMDocument
 
     Private meDoc As New XmlDocument()
+
+    ' Loading here is always synchronous; the flag is only kept.
+    Public Property [async] As Boolean = True
 
     Public Function load(url As Object) As Boolean
         Try
@@ -24,10 +27,10 @@ Public Class DOMDocument
         End Try
     End Function
 
-    Public ReadOnly Property firstChild As IXMLDOMNode
+    Public ReadOnly Property documentElement As IXMLDOMNode
         Get
-            If meDoc.FirstChild Is Nothing Then Return Nothing
-            Return New Node(meDoc.FirstChild)
+            If meDoc.DocumentElement Is Nothing Then Return Nothing
+            Return New Node(meDoc.DocumentElement)
         End Get
     End Property
 
