@@ -68,7 +68,7 @@ Public Class Itf
    Private Function CreateResponseList(ByVal inXmlStr As String) As Collection
       Dim retList As New Collection
       Dim p As Manager
-      Dim i As Integer = -1
+      Dim i As Long = -1
       Dim xml As String = ""
       Dim st As ServerResponse
 
@@ -78,7 +78,7 @@ Public Class Itf
       If p.IsValid AndAlso p.SetTable("ResponseList") Then
          While Not p.EOF
             st = New ServerResponse
-            i = CInt(p.ValNum("key"))
+            i = CLng(p.ValNum("key"))
             Dim retId As Long = p.ValNum("retId")
             xml = p.Value("response")
             st.key = i
