@@ -102,7 +102,7 @@ Public Class FormLanguage
     End Function
 
     Private Function IsMenuStrip(ByVal obj As Object) As Boolean
-        If obj.GetType.ToString.Equals("System.Windows.Forms.MenuStrip") Or obj.GetType.ToString.Equals("Lngselect.localisedControls.SipToolStripDropDownButtonControl") Then
+        If obj.GetType.ToString.Equals("System.Windows.Forms.MenuStrip") Or obj.GetType.ToString.Equals("LngSelect.LocalisedControls.SipToolStripDropDownButtonControl", System.StringComparison.OrdinalIgnoreCase) Then
             Return True
         End If
         Return False
