@@ -127,6 +127,7 @@ Public Class LanguageListBasic
             Return txt
         Else
             Dim s As String = GetItemFromDb(lngId)
+            If s Is Nothing Then Return ""
             'wir greifen direkt auf die Datenbank zu um zu sehen ob der Text leer ist oder nicht
             Try
                 ' This is checked again because Dictionary.Add throws on a duplicate key.
@@ -143,7 +144,7 @@ Public Class LanguageListBasic
 
     ''' <summary>
     ''' Reads the DE or EN column of table lng. Any language other than "de" (trimmed, any case)
-    ''' reads EN. A missing row or any error gives an empty string.
+    ''' reads EN. A missing row gives an empty string; any error gives Nothing.
     ''' </summary>
     Protected Overridable Function GetItemFromDb(ByVal lngId As Long) As String
         Dim ret As String
@@ -151,7 +152,7 @@ Public Class LanguageListBasic
         Dim sql As String = ""
         Dim erg As String = ""
 
-        If m_actLng.Trim.ToLower.Equals("de") Then
+        If m_actLng IsNot Nothing AndAlso m_actLng.Trim.ToLower.Equals("de") Then
             sql = "select DE as val from lng where id = " & lngId.ToString
         Else
             sql = "select EN as val from lng where id = " & lngId.ToString
@@ -172,7 +173,8 @@ Public Class LanguageListBasic
             db.Close()
             ret = erg
         Catch ex As Exception
-            ret = ""
+            Log.Write("GetText - ID: " & lngId.ToString & " ; Error: " & ex.Message)
+            ret = Nothing
         End Try
 
         Return ret
