@@ -126,7 +126,7 @@ Public Class SimpleInterface
             'check if there is still an answer to this request
             Try
                 While index <= reqLst.Count - 1
-                    If reqLst.Item(index).ToString().StartsWith("1" & "|" & procNo & "|" & inXML) Then
+                    If reqLst.Item(index).ToString().StartsWith("1" & "|" & procNo & "|" & EscReqVal(inXML) & "|") Then
                         Call Me.GetReqLstValues(reqLst, index, reqProcNo, reqXml, reqOutRes, reqOutRetId)
                         If reqOutRes.ToString <> "" Then
                             outResult = reqOutRes
@@ -141,7 +141,7 @@ Public Class SimpleInterface
             Catch ex As Exception
                 Return False
             End Try
-            reqLst.Add("0" & "|" & procNo & "|" & inXML & "|" & outResult & "|" & outRetId)
+            reqLst.Add("0" & "|" & procNo & "|" & EscReqVal(inXML) & "|" & EscReqVal(outResult) & "|" & outRetId)
             If reqLst.Count > reqCount Then
                 reqLst.RemoveAt(0)
             End If
@@ -162,8 +162,8 @@ Public Class SimpleInterface
                             If Not Me.IsReqLstValAnswered(procNo, inXML) Then                'request has not been answered yet
                                 Me.tmeout = abortTmeout
                                 retVal = Me.ExecuteProcessInQueue(procNo, inXML, outResult, outRetId)
-                                While Me.GetReqLstValNewestIndx(reqLst, "0|" & procNo & "|" & inXML) <> -1        'for msg processes this loop is required, because there have to be change multiple requests (resend don't work correctly, so there are multiple verify request waiting at the end of the loop in this function, so on resend the request are not answeerd in the right way, because there could be more than one verifyrequest for one msg id)
-                                    reqLst.Item(Me.GetReqLstValNewestIndx(reqLst, ("0" & "|" & procNo & "|" & inXML))) = "1" & "|" & procNo & "|" & inXML & "|" & outResult & "|" & outRetId
+                                While Me.GetReqLstValNewestIndx(reqLst, "0|" & procNo & "|" & EscReqVal(inXML) & "|") <> -1        'for msg processes this loop is required, because there have to be change multiple requests (resend don't work correctly, so there are multiple verify request waiting at the end of the loop in this function, so on resend the request are not answeerd in the right way, because there could be more than one verifyrequest for one msg id)
+                                    reqLst.Item(Me.GetReqLstValNewestIndx(reqLst, ("0" & "|" & procNo & "|" & EscReqVal(inXML) & "|"))) = "1" & "|" & procNo & "|" & EscReqVal(inXML) & "|" & EscReqVal(outResult) & "|" & outRetId
                                 End While
                                 Return retVal
                             Else                                 'req is already answered
@@ -192,8 +192,8 @@ Public Class SimpleInterface
                 End If
             End If
             procNo = Convert.ToInt32(reqValues(1))
-            xml = reqValues(2)
-            outResult = reqValues(3)
+            xml = UnescReqVal(reqValues(2))
+            outResult = UnescReqVal(reqValues(3))
             outRetId = Convert.ToInt32(reqValues(4))
         Catch ex As Exception
             Return False
@@ -231,7 +231,7 @@ Public Class SimpleInterface
     Private Function IsReqLstValAnswered(procNo As Integer, xml As String) As Boolean
         Try
             For i As Integer = reqLst.Count - 1 To 0 Step -1
-                If reqLst.Item(i).ToString().Contains(procNo & "|" & xml) Then
+                If reqLst.Item(i).ToString().Contains("|" & procNo & "|" & EscReqVal(xml) & "|") Then
                     If reqLst.Item(i).ToString().StartsWith("1") Then
                         'req already answered
                         Return True
@@ -307,6 +307,7 @@ Public Class SimpleInterface
         Catch EX As System.Threading.ThreadAbortException
         Catch ex As Exception
         End Try
+        If outRetId = 0 Then outRetId = -9009
         Return ""
     End Function
 
@@ -315,6 +316,16 @@ Public Class SimpleInterface
         '---------------------------
         serverDlg = New ServerErrorDialog(meParentForm)
         Return serverDlg.ShowErrorDialog(inMsg)
+    End Function
+
+    Private Shared Function EscReqVal(s As String) As String
+        If s Is Nothing Then Return s
+        Return s.Replace("%", "%25").Replace("|", "%7C")
+    End Function
+
+    Private Shared Function UnescReqVal(s As String) As String
+        If s Is Nothing Then Return s
+        Return s.Replace("%7C", "|").Replace("%25", "%")
     End Function
 
 End Class
