@@ -42,6 +42,7 @@ Public Class RectangleFiller
                     New LinearGradientBrush(FirstHalfRectangle, c1, c2, _
                                             LinearGradientMode.Vertical)
         g.FillRectangle(FirstHalfBrush, FirstHalfRectangle)
+        FirstHalfBrush.Dispose()
     End Sub
 
     Private Shared Sub FillSecondHalf(ByVal g As Graphics, ByVal rect As Rectangle, _
@@ -50,11 +51,12 @@ Public Class RectangleFiller
         ' upper half with no gap. For Height 22, the upper half is rows 0 to 10 and the lower half
         ' is rows 10 to 21.
         Dim SecondHalfRectangle As New Rectangle(rect.X, rect.Y + CInt(rect.Height / 2) - 1, _
-                                        rect.Width, CInt(rect.Height / 2) + 1)
+                                        rect.Width, rect.Height - CInt(rect.Height / 2) + 1)
         Dim SecondHalfBrush As Brush = _
                     New LinearGradientBrush(SecondHalfRectangle, c1, c2, _
                                             LinearGradientMode.Vertical)
         g.FillRectangle(SecondHalfBrush, SecondHalfRectangle)
+        SecondHalfBrush.Dispose()
     End Sub
 
 End Class
