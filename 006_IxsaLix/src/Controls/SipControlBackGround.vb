@@ -46,6 +46,7 @@ Public Class SipControlBackGround
                 If lRect.Width > 0 AndAlso lRect.Height > 0 Then
                     myBrush = New Drawing2D.LinearGradientBrush(lRect, clr1, clr2, Drawing2D.LinearGradientMode.Vertical)
                     g.FillRectangle(myBrush, lRect)
+                    myBrush.Dispose()
                 End If
                 'FILL GLOSSY areA
                 lRect = New Rectangle(x, x, sender.Width - x * 2, CInt(sender.Height / 2) - x)
@@ -54,6 +55,7 @@ Public Class SipControlBackGround
                 If lRect.Width > 0 AndAlso lRect.Height > 0 Then
                     myBrush = New Drawing2D.LinearGradientBrush(lRect, clr1, clr2, Drawing2D.LinearGradientMode.Vertical)
                     g.FillRectangle(myBrush, lRect)
+                    myBrush.Dispose()
                 End If
             ElseIf style = SipControlGradientSyle.linear Then
                 'FILL
@@ -63,6 +65,7 @@ Public Class SipControlBackGround
                 Dim clr2 As Color = Constants.Colors.GetColor(meColorStyle, meMState, False).Color2
                 myBrush = New Drawing2D.LinearGradientBrush(lRect, clr1, clr2, Drawing2D.LinearGradientMode.Vertical)
                 g.FillRectangle(myBrush, lRect)
+                myBrush.Dispose()
             End If
 
         Catch ex As Exception
