@@ -163,8 +163,7 @@ Public Class SipRibbonMenu
     End Sub
 
     ''' <summary>
-    ''' The menu needs at least one item, or the panel lookup in AddMenuItems throws
-    ''' KeyNotFoundException.
+    ''' A menu that has no items yet shows an empty item row until its first item is added.
     ''' </summary>
     Public Sub SelectMenu(ByVal inMenuName As String)
         mSecletedMenu = inMenuName
@@ -190,7 +189,7 @@ Public Class SipRibbonMenu
         ' Clear only detaches the previous menu's panel, so it can be shown again later.
         mItemPanel.Controls.Clear()
 
-        mItemPanel.Controls.Add(mItemPanelList(inMenuName))
+        If mItemPanelList.ContainsKey(inMenuName) Then mItemPanel.Controls.Add(mItemPanelList(inMenuName))
     End Sub
 
 End Class
