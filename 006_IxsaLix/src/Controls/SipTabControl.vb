@@ -165,9 +165,8 @@ Namespace Controls
             Dim cancel As Boolean = False
             RaiseEvent TabClosing(tab, cancel)
 
-            RemoveFromHistory(tab)
-
             If Not cancel Then
+                RemoveFromHistory(tab)
 
 
                 mHeaderPanel.Controls.Remove(tab)
