@@ -306,7 +306,7 @@ Namespace Controls
       y = meBounds.Y + y
 
       Dim clr As Color = Color.Gray
-      Dim p As New Pen(clr)
+      Using p As New Pen(clr)
 
       If plusMinusBorderR > 0 Then
         x2 = plusMinusBorderR
@@ -333,6 +333,8 @@ Namespace Controls
         g.DrawLine(p, x2, y, x2, Me.Bounds.Bottom)
       End If
 
+      End Using
+
       DrawParentLines(g, clr)
     End Sub
     ''' <summary>
@@ -341,7 +343,7 @@ Namespace Controls
     ''' </summary>
     Private Sub DrawParentLines(ByVal g As System.Drawing.Graphics, ByVal clr As Color)
       Dim prnt As SipTreeNode = Me.Parent
-      Dim p As New Pen(clr)
+      Using p As New Pen(clr)
 
       Do Until prnt Is Nothing
         If Me.HasNodeAfter(prnt) Then
@@ -350,6 +352,7 @@ Namespace Controls
         End If
         prnt = prnt.Parent
       Loop
+      End Using
     End Sub
 
     Private Function HasParent(ByVal nde As SipTreeNode) As Boolean
@@ -413,7 +416,9 @@ Namespace Controls
       End If
 
       If drawBorder Then
-        g.FillRectangle(New SolidBrush(Me.TreeView.BackColor), x + 7, y + 4, 8, 8)
+        Using boxBrush As New SolidBrush(Me.TreeView.BackColor)
+          g.FillRectangle(boxBrush, x + 7, y + 4, 8, 8)
+        End Using
 
         'Top
         g.DrawLine(Pens.Gray, x + 8, y + 4, x + 14, y + 4)
@@ -436,7 +441,7 @@ Namespace Controls
 
       If Me.Nodes.Count > 0 Then
 
-        Dim centerLinePen As New Pen(Color.FromArgb(255, 41, 66, 114))
+        Using centerLinePen As New Pen(Color.FromArgb(255, 41, 66, 114))
 
         'Middle bar
         g.DrawLine(centerLinePen, x + 9, y + 8, x + 13, y + 8)
@@ -445,6 +450,7 @@ Namespace Controls
         If Not Me.IsExpanded Then
           g.DrawLine(centerLinePen, x + 11, y + 6, x + 11, y + 10)
         End If
+        End Using
       ElseIf meDrawSmallPoint Then
         g.FillRectangle(Brushes.Black, x + 10, y + 7, 3, 3)
 
@@ -477,10 +483,14 @@ Namespace Controls
 
           Dim selBounds As Rectangle = Me.GetSelBounds
           RectangleFiller.FillRectangle(g, selBounds, clr1, clr2, clr3, clr4)
-          g.DrawRectangle(New Pen(Color.FromArgb(244, 225, 155)), selBounds)
+          Using selPen As New Pen(Color.FromArgb(244, 225, 155))
+            g.DrawRectangle(selPen, selBounds)
+          End Using
         Else
           ' Unselected rows are cleared to the tree colour so an earlier highlight disappears.
-          g.FillRectangle(New SolidBrush(Me.TreeView.BackColor), meBounds)
+          Using bgBrush As New SolidBrush(Me.TreeView.BackColor)
+            g.FillRectangle(bgBrush, meBounds)
+          End Using
         End If
       End If
     End Sub
@@ -496,7 +506,9 @@ Namespace Controls
         Dim clr As Color = Me.ForeColor
         ' An alpha of 0, as in Color.Empty, is painted black rather than invisible.
         If clr.A = 0 Then clr = Color.Black
-        g.DrawString(Me.Text, Me.Font, New SolidBrush(clr), meTextBounds, New StringFormat(StringFormatFlags.NoWrap))
+        Using textBrush As New SolidBrush(clr), sf As New StringFormat(StringFormatFlags.NoWrap)
+          g.DrawString(Me.Text, Me.Font, textBrush, meTextBounds, sf)
+        End Using
       End If
     End Sub
 
