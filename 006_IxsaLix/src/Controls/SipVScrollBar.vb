@@ -61,12 +61,16 @@ Namespace Controls
       If completeRepaint Then
         rct = New Rectangle(0, 0, pnlTrack.Width - 1, pnlTrack.Height - 1)
       End If
-      e.Graphics.FillRectangle(New SolidBrush(Me.BackColor), rct)
+      Using brsh As New SolidBrush(Me.BackColor)
+        e.Graphics.FillRectangle(brsh, rct)
+      End Using
 
       For Each KV As KeyValuePair(Of Integer, System.Drawing.Color) In meMarkerList
         ' Markers outside the track height are skipped.
         If KV.Key >= rct.Top And KV.Key <= rct.Top + rct.Height Then
-          e.Graphics.DrawLine(New System.Drawing.Pen(KV.Value), 2, KV.Key, e.ClipRectangle.Width - 4, KV.Key)
+          Using pn As New System.Drawing.Pen(KV.Value)
+            e.Graphics.DrawLine(pn, 2, KV.Key, e.ClipRectangle.Width - 4, KV.Key)
+          End Using
         End If
       Next
     End Sub
