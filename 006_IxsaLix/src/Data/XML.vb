@@ -704,7 +704,10 @@ Public Class XML
             ' stay encoded.
             While FindEntity(inStr, tempEntity, lastStrPosition, lastStrPosition_end)
                 ascCode = GetEntityAscCode(tempEntity)
-                If ascCode > 0 Then
+                If ascCode > &H10FFFF Then ascCode = 0
+                If ascCode > &HFFFF Then
+                    inStr = inStr.Replace(tempEntity, Char.ConvertFromUtf32(ascCode))
+                ElseIf ascCode > 0 Then
                     'SAVE IN TEMP
                     tempChar = System.Convert.ToChar(ascCode)
                     inStr = inStr.Replace(tempEntity, tempChar.ToString)
