@@ -80,7 +80,8 @@ Public Class SipFileSystemItem
             g.Clear(Color.White)
             g.DrawImage(bmp, New Point(0, 0))
             g.Dispose()
-            Icon = Drawing.Image.FromHbitmap(vNIcoBmp.GetHbitmap())
+            Icon = vNIcoBmp
+            bmp.Dispose()
         End If
     End Sub
 
