@@ -57,10 +57,10 @@ Public Class ServerSegmentDetail
                 End While
             End If
 
+            If (filterLst Is Nothing) Then
+                filterLst = New Hashtable
+            End If
             If (x.SetTable("fltnet")) Then
-                If (filterLst Is Nothing) Then
-                    filterLst = New Hashtable
-                End If
                 While Not x.EOF
                     ' Hashtable.Add throws on a repeated filterid, and also on a server filter
                     ' with id -1 because of the entry added below.
