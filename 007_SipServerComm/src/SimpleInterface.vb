@@ -23,6 +23,8 @@ Public Class SimpleInterface
     ''' </summary>
     Private Shared msgCmp As Object
 
+    <System.ThreadStatic()> Private Shared changeRetry As Boolean
+
     Private meCancelDialogTimeS As Integer
 
 #End Region
@@ -121,13 +123,23 @@ Public Class SimpleInterface
     Public Function ExecuteProcessINav(procNoIn As Long, inXML As String, ByRef outResult As String, ByRef outRetId As Long, Optional silent As Boolean = False, Optional firstReq As Boolean = False) As Boolean
         Dim procNo As ServerObject.Type
         procNo = CType(procNoIn, ServerObject.Type)
-        ' The flags are changed on the shared comm object and never restored, so later calls from
-        ' any instance stay silent.
+        ' The flags are changed on the shared comm object for this call and restored afterwards.
+        Dim prevWait As Boolean
+        Dim prevError As Boolean
         If silent Then
+            prevWait = ShowWaitWindow
+            prevError = ShowErrorWindow
             ShowWaitWindow = False
             ShowErrorWindow = False
         End If
-        Return ExecuteServerProcess(procNo, inXML, outResult, outRetId, False, False, firstReq)
+        Try
+            Return ExecuteServerProcess(procNo, inXML, outResult, outRetId, False, False, firstReq)
+        Finally
+            If silent Then
+                ShowWaitWindow = prevWait
+                ShowErrorWindow = prevError
+            End If
+        End Try
     End Function
 
     Public Function ExecuteProcessF(procNo As ServerObject.Type, ByVal inXML As String, ByRef outResult As String, ByRef outRetId As Long, Optional firstReq As Boolean = False) As Boolean
@@ -146,6 +158,8 @@ Public Class SimpleInterface
         Dim locProcCount As Integer
         Dim usrMsgCmp As Boolean
         Dim clientChange As Boolean
+        Dim prevErrorWindow As Boolean
+        Dim restoreErrorWindow As Boolean
 
         locProcCount = procCount
         usrMsgCmp = False
@@ -153,9 +167,11 @@ Public Class SimpleInterface
         Log.Write("Vor" & GetProcNo(procNo, locProcCount, True))
         clientChange = False
         ' This is a substring match, so any request text containing both "pw" and "usrnme" counts.
-        ' The flag stays off on the shared object afterwards.
+        ' The flag is restored on the shared object once the call returns.
         If inXML.Contains("pw") And inXML.Contains("usrnme") Then
             'bei einem Login oder Registrieren kein Error-Dialog anzeigen
+            prevErrorWindow = msgCmp.ShowErrorWindow
+            restoreErrorWindow = True
             msgCmp.ShowErrorWindow = False
         End If
         immediate = True
@@ -176,10 +192,13 @@ Public Class SimpleInterface
 
         Log.Write("Nach" & GetProcNo(procNo, locProcCount, True))
 
+        If restoreErrorWindow Then
+            msgCmp.ShowErrorWindow = prevErrorWindow
+        End If
+
         ' The request is sent once more on the new comm object. firstReq is not passed, so it
-        ' falls back to False. outResult and outRetId hold the retry's output, but the returned
-        ' flag is still the first call's.
-        If outResult = "change" Then
+        ' falls back to False. outResult, outRetId and the returned flag are the retry's.
+        If outResult = "change" AndAlso Not changeRetry Then
             SyncLock Me
                 'WCF Server hat in Thread PING festgestellt dass die Version im Client und Server nicht kompatibel ist
                 'Nach erst Wechsel: Wenn nochmals auf change im Result kommt, dann koennte ein Server-Fehler vorliegen
@@ -188,7 +207,12 @@ Public Class SimpleInterface
                 End If
                 outResult = ""
                 outRetId = 0
-                ExecuteServerProcess(procNo, inXML, outResult, outRetId, forceCall, immediate)
+                changeRetry = True
+                Try
+                    retSuccess = ExecuteServerProcess(procNo, inXML, outResult, outRetId, forceCall, immediate)
+                Finally
+                    changeRetry = False
+                End Try
             End SyncLock
         End If
         Return retSuccess
