@@ -55,6 +55,7 @@ Partial Public Class SipServerSegment
         newSeg.IsGarbageCollector = IsGarbageCollector
         newSeg.IsObservated = IsObservated
         newSeg.IsMyFolder = IsMyFolder
+        newSeg.IsTopLevel = IsTopLevel
         Return newSeg
     End Function
 End Class
