@@ -42,8 +42,10 @@ Public Class FormOpenSaveSearchHistory
         End Get
     End Property
 
+    Private Shared ReadOnly historyIcon As Icon = Icon.FromHandle(My.Resources.history.GetHicon)
+
     Private Sub FormOpenSaveSearchHistory_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Me.Icon = Icon.FromHandle(My.Resources.history.GetHicon)
+        Me.Icon = historyIcon
         Glob.LanguageManager.SetLanguage(Me)
         FillList()
     End Sub

@@ -6,8 +6,10 @@
 Public Class FormResultSet
     Public Event ResultSelected(ByVal result As TypeResult)
 
+    Private Shared ReadOnly setIcon As Icon = Icon.FromHandle(My.Resources.set_2.GetHicon)
+
     Private Sub FormResultSet_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Me.Icon = Icon.FromHandle(My.Resources.set_2.GetHicon)
+        Me.Icon = setIcon
         Glob.LanguageManager.SetLanguage(Me)
     End Sub
 

@@ -25,9 +25,11 @@ Public Class FormSearchCitation
         MyBase.ShowDialog()
 
     End Sub
+    Private Shared ReadOnly citationsIcon As Icon = Icon.FromHandle(My.Resources.Citations.GetHicon)
+
     Private Sub frmCitationSearch_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
 
-        Me.Icon = Icon.FromHandle(My.Resources.Citations.GetHicon)
+        Me.Icon = citationsIcon
         MeGlob.Glob.LanguageManager.SetLanguage(Me)
 
         ' Load runs on the first show, so this resets any level or selection set before then to 1,

@@ -13,6 +13,7 @@ Public Class FormSearchHistoryView
     Dim lastColIdx As Integer = 0
     Dim lastRowKey As Integer = 0
     Private tMnu As IxsaLix.Controls.SipControlBackGround
+    Private Shared ReadOnly historyIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(My.Resources.history.GetHicon)
     Dim oldName As String = ""
     Dim newName As String = ""
     Private mResizeHandler As New IxsaLix.Threading.MultipleCallHandler(False)
@@ -33,7 +34,7 @@ Public Class FormSearchHistoryView
         InitSearchHistory()
         InitContextMenu()
         ctrlSHList.ResizeColumn = 2
-        Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.history.GetHicon)
+        Me.Icon = historyIcon
         optSplitButton.Items.Add(optHalfTransparent)
         If LicenceInfo.LicenceInfo.IsProfessional Or LicenceInfo.LicenceInfo.IsPremium Then
             optSession.Items.Add(btnOpenSession)

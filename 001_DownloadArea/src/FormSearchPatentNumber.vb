@@ -57,8 +57,10 @@ Public Class FormSearchPatentNumber
         chkFamily.Checked = (opt And PatSearchOption.family) <> 0
     End Sub
 
+    Private Shared ReadOnly patNoIcon As Icon = Icon.FromHandle(My.Resources.patNo.GetHicon)
+
     Private Sub FormSearchPatentNumber_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Me.Icon = Icon.FromHandle(My.Resources.patNo.GetHicon)
+        Me.Icon = patNoIcon
         Glob.LanguageManager.SetLanguage(Me)
     End Sub
 

@@ -22,9 +22,11 @@ Public Class FormSearchWordList
     End Sub
 
 
+    Private Shared ReadOnly loupeIcon As Icon = Icon.FromHandle(My.Resources.loupe_2.GetHicon)
+
     'Events
     Private Sub FormSearchWordList_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        Me.Icon = Icon.FromHandle(My.Resources.loupe_2.GetHicon)
+        Me.Icon = loupeIcon
 
         btnOptions.Items.Add(optHalfTransparent)
         btnOptions.Items.Add(optLimitText)

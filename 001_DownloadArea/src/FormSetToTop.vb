@@ -31,8 +31,10 @@ Public Class FormSetToTop
     Private topListSelRows As GridRowManager
     Private ccListSelRows As GridRowManager
 
+    Private Shared ReadOnly setToTopIcon As Icon = Icon.FromHandle(My.Resources.setToTop.GetHicon)
+
     Private Sub frmSetToTop_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Icon = Icon.FromHandle(My.Resources.setToTop.GetHicon)
+        Icon = setToTopIcon
         MeGlob.Glob.LanguageManager.SetLanguage(Me)
         ' Both lists must be loaded before either grid is filled, since FillCCList hides entries
         ' found in topList.
