@@ -35,9 +35,9 @@ Public Class SipControlBackGround
             ' Double gradient: the lower part is filled first, then the glossy top half is drawn
             ' over it.
             If style = SipControlGradientSyle.doubleGradient Then
-                ' Starts one row above the middle and is one row taller, matching RectangleFiller.
+                ' Starts one row above the middle and reaches the bottom, matching RectangleFiller.
                 ' For Height 22 that is rows 10 to 21.
-                Dim lRect As New Rectangle(x, CInt(sender.Height / 2) - 1, sender.Width - x * 2, CInt(sender.Height / 2) + 1 + x)
+                Dim lRect As New Rectangle(x, CInt(sender.Height / 2) - 1, sender.Width - x * 2, sender.Height - CInt(sender.Height / 2) + 1 + x)
                 'FILL INNARSIDE
                 Dim clr1 As Color = Constants.Colors.GetColor(meColorStyle, meMState, False).Color1
                 Dim clr2 As Color = Constants.Colors.GetColor(meColorStyle, meMState, False).Color2
