@@ -405,6 +405,7 @@ Partial Public Class FormMainOverView
         If frmOptions.ShowDialog(Me) = DialogResult.OK Then
             Itf.InitInternServerOptions()
         End If
+        frmOptions.Dispose()
     End Sub
 
     Private Sub SortOrderToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SortOrderToolStripMenuItem.Click
@@ -414,6 +415,7 @@ Partial Public Class FormMainOverView
             Case DialogResult.OK
                 Glob.ResultList.PerformSort()
         End Select
+        frmSortOrder.Dispose()
     End Sub
 
     Private Sub btnKeyWordsMain_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnKeyWordsMain.Click

@@ -566,6 +566,7 @@ Public Class FormSearchHistoryView
         If openFrm.IsOk Then
             Glob.SearchHistory.OpenSession(openFrm.selectedId)
         End If
+        openFrm.Dispose()
     End Sub
     Private Sub btnSaveSession_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSaveSession.Click
         Dim saveFrm As New FormOpenSaveSearchHistory(FormOpenSaveSearchHistory.OpenSaveSHType.save)
@@ -573,6 +574,7 @@ Public Class FormSearchHistoryView
         If saveFrm.IsOk Then
             Glob.SearchHistory.SaveActiveSession(saveFrm.selectedName)
         End If
+        saveFrm.Dispose()
     End Sub
 #End Region
     Private Sub ShowBelongTo(ByVal inKey As Integer)
