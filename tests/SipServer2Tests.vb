@@ -44,7 +44,7 @@ Public Class DownloadAreaHost
 End Class
 
 ''' <summary>
-''' The jobs of 001_DownloadArea that send the processes of issue 12, against the SipServer stand-in: through
+''' The jobs of 001_DownloadArea that search, download and keep result sets and history, against the SipServer stand-in: through
 ''' 001's own ServerCommunicator, ConditionMaker, PatentNumberParser, WordListParser, DownloadServerRequest,
 ''' DownloadBibData and DownloadClmDsc where they run without the main window; paging, citations, the
 ''' query in members, sharing a result set and the search history through SipServerComm.SimpleInterface with

@@ -8,7 +8,6 @@ Public Class RowComparer
   Public Sub New(ByVal inRowSorter As RowSorter)
     mSorter = inRowSorter
   End Sub
-  ' cQG1233: use and show result list sorter
   Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
     Dim xPat As PatentMember = Nothing
     Dim yPat As PatentMember = Nothing
