@@ -1,4 +1,0 @@
-Partial Class FormAnalyse
-    Inherits System.Windows.Forms.Form
-
-End Class

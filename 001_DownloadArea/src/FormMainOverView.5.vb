@@ -1,6 +1,0 @@
-Imports SipServerTree
-
-Partial Public Class FormMainOverView
-    Inherits IxsaLix.Forms.SipSimpleForm
-
-End Class
