@@ -5,11 +5,11 @@ Imports SipServerComm
 Imports Xunit
 
 ''' <summary>
-''' The modules of part 2 (downloads, images, analyses, export, highlighting) against the patent-server
+''' The modules for downloads, images, analyses, export and highlighting against the patent-server
 ''' stand-in (SipServerFixture), as user 42.
 ''' </summary>
 <Collection("SipServer")>
-Public Class Modules2Tests
+Public Class ModulesDownloadAnalyseTests
 
     Private ReadOnly meUsr As New User(42, "asmith")
 

@@ -23,7 +23,7 @@ Public Class DownloadAreaHost
         InstallConstDbs()
         For Each db In {(MainDb, "MainDb.sql"), (Path.Combine(appData, "Tmp.db"), "TmpDb.sql"), (opt.SearchDbPath, "SearchDb.sql")}
             Directory.CreateDirectory(Path.GetDirectoryName(db.Item1))
-            SipServer2Tests.NewDb(db.Item2, db.Item1)
+            DownloadAreaServerTests.NewDb(db.Item2, db.Item1)
         Next
         Dim o As New INavOptions.SimpleInterface
         o.OptionBool("LegStatActive") = True
@@ -52,7 +52,7 @@ End Class
 ''' SearchHistoryManager build them (users see SipServerFixture).
 ''' </summary>
 <Collection("SipServer")>
-Public Class SipServer2Tests
+Public Class DownloadAreaServerTests
     Implements IClassFixture(Of DownloadAreaHost)
 
     Private ReadOnly meHost As DownloadAreaHost
@@ -257,7 +257,7 @@ Public Class SipServer2Tests
     <InlineData("<brk val='addfldpub'><col val='addfldpub' cmp='7'><val val='aqua' cmp='7' /></col></brk>", "1")>
     <InlineData("<brk val='ft'><col val='nclm' cmp='7'><fct val='near'><brk><val val='impeller' /><op val=',' /><val val='coupling' /></brk></fct></col></brk>", "1")>
     Public Sub Search_FieldsOperatorsAndTerms(field As String, fams As String)
-        Assert.Equal(fams, SipServer2Tests.Fams(Search(field.Split({"<op val='and' />"}, StringSplitOptions.None))))
+        Assert.Equal(fams, DownloadAreaServerTests.Fams(Search(field.Split({"<op val='and' />"}, StringSplitOptions.None))))
     End Sub
 
     <Fact>
