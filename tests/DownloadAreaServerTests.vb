@@ -44,11 +44,11 @@ Public Class DownloadAreaHost
 End Class
 
 ''' <summary>
-''' The jobs of 001_DownloadArea that search, download and keep result sets and history, against the SipServer stand-in: through
-''' 001's own ServerCommunicator, ConditionMaker, PatentNumberParser, WordListParser, DownloadServerRequest,
+''' The jobs of DownloadArea that search, download and keep result sets and history, against the SipServer stand-in: through
+''' DownloadArea's own ServerCommunicator, ConditionMaker, PatentNumberParser, WordListParser, DownloadServerRequest,
 ''' DownloadBibData and DownloadClmDsc where they run without the main window; paging, citations, the
 ''' query in members, sharing a result set and the search history through SipServerComm.SimpleInterface with
-''' requests built as 001's ServerCommunicator, FormSemantikSearch, FormPublishResultSet and
+''' requests built as DownloadArea's ServerCommunicator, FormSemantikSearch, FormPublishResultSet and
 ''' SearchHistoryManager build them (users see SipServerFixture).
 ''' </summary>
 <Collection("SipServer")>
@@ -99,7 +99,7 @@ Public Class DownloadAreaServerTests
     End Function
 
     ''' <summary>
-    ''' A request of one table and one row, as 001 writes it: Req("info", "usrId", 42, ...).
+    ''' A request of one table and one row, as DownloadArea writes it: Req("info", "usrId", 42, ...).
     ''' </summary>
     Private Shared Function Req(tab As String, ParamArray nameVal() As Object) As String
         Dim x As New Manager()
@@ -115,7 +115,7 @@ Public Class DownloadAreaServerTests
     End Function
 
     ''' <summary>
-    ''' Adds a table of one field with a row per value, as 001 writes its id lists.
+    ''' Adds a table of one field with a row per value, as DownloadArea writes its id lists.
     ''' </summary>
     Private Shared Function AddList(xml As String, tab As String, fld As String, vals As IEnumerable(Of Object)) As String
         Dim x As New Manager(xml)

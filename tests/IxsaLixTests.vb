@@ -5,7 +5,7 @@ Imports IxsaLix.Data
 Imports Xunit
 
 ''' <summary>
-''' 006_IxsaLix through its own code: the XML request manager, the entity helper, the log file and
+''' IxsaLix through its own code: the XML request manager, the entity helper, the log file and
 ''' the controls' jobs.
 ''' </summary>
 Public Class IxsaLixTests

@@ -310,7 +310,7 @@ Public Class JobsAnalyseTests
     ''' <summary>
     ''' Job 38: Options > Applicant classification, the first item, opens the overview of the local database;
     ''' the second lists the result's applicants and the checked one goes into the user's applicant group
-    ''' Competitors (007 UserAss).
+    ''' Competitors (SipServerComm UserAss).
     ''' </summary>
     <Fact>
     Public Sub ApplicantClassificationPutsApplicantsIntoAGroup()
@@ -436,7 +436,7 @@ Public Class JobsAnalyseTests
     End Sub
 
     ''' <summary>
-    ''' 005's transport with error windows on (as the host runs it): the server refuses the evaluation chart
+    ''' WcfClient's transport with error windows on (as the host runs it): the server refuses the evaluation chart
     ''' (no family is evaluated), the error dialog offers to send it again, Retry asks the server once more,
     ''' Cancel gives up and the analysis reports the server's message.
     ''' </summary>
@@ -474,7 +474,7 @@ Public Class JobsAnalyseTests
     End Sub
 
     ''' <summary>
-    ''' 005's transport when the server can't be reached: after failed attempts it asks whether to try
+    ''' WcfClient's transport when the server can't be reached: after failed attempts it asks whether to try
     ''' again; Yes tries once more, No gives up and the program's request fails. Once the server is back,
     ''' the same request is answered.
     ''' </summary>

@@ -5,8 +5,8 @@ Imports SipServerComm
 Imports Xunit
 
 ''' <summary>
-''' The modules of 009_Modules against the SipServer stand-in, through the members
-''' 001_DownloadArea calls: the search dialog and the saved searches, the segment tree, the patent
+''' The modules (Modules project) against the SipServer stand-in, through the members
+''' DownloadArea calls: the search dialog and the saved searches, the segment tree, the patent
 ''' view, the comment window, the saved result sets and what they rest on.
 ''' </summary>
 <Collection("SipServer")>

@@ -5,7 +5,7 @@ Imports SipServerComm
 Imports Xunit
 
 ''' <summary>
-''' The jobs of 007_SipServerComm and 003_ServerRequestManager through their own classes, against the
+''' The jobs of SipServerComm and ServerRequestManager through their own classes, against the
 ''' SipServer stand-in and its sample data (users see SipServerFixture).
 ''' </summary>
 <Collection("SipServer")>

@@ -47,8 +47,8 @@ Public Class SipServerFixture
 End Class
 
 ''' <summary>
-''' The processes the result list of 001_DownloadArea sends, with requests shaped as its code builds
-''' them (006 XML.Manager layout); those of 007 and 003 are tested through their classes in
+''' The processes the result list of DownloadArea sends, with requests shaped as its code builds
+''' them (IxsaLix XML.Manager layout); those of SipServerComm and ServerRequestManager are tested through their classes in
 ''' SipServerCommTests.
 ''' </summary>
 <Collection("SipServer")>

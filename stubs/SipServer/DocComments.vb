@@ -1,4 +1,4 @@
-' Stand-in for the patent server: document comments with a status (inDocComment, 009 CommentHistory and 007 ServerDocComment).
+' Stand-in for the patent server: document comments with a status (inDocComment, Modules CommentHistory and SipServerComm ServerDocComment).
 
 ''' <summary>
 ''' The comments of a network on its documents, each with one of the network's statuses (cmtstat: name,

@@ -1,4 +1,4 @@
-' Stand-in for the patent server: downloads - what a download brings (orderfampre), bibliographic data in the staging format 002 QuickXml imports (documentdetail), full texts (pattextClmDsc) and the CSV export (downloadCSV).
+' Stand-in for the patent server: downloads - what a download brings (orderfampre), bibliographic data in the staging format QuickXml imports (documentdetail), full texts (pattextClmDsc) and the CSV export (downloadCSV).
 Imports System.Security
 Imports System.Text.RegularExpressions
 
@@ -10,7 +10,7 @@ Public Module Download
     Private Const TEXTS As String = DOCS & " d.id IN (SELECT id FROM dldoc)"
 
     ''' <summary>
-    ''' Per entity of the client's download mapping (002 DownLd.sql) the query of its rows for the members in
+    ''' Per entity of the client's download mapping (QuickXml DownLd.sql) the query of its rows for the members in
     ''' dlmem (the documents in dldoc for the full texts), one column per attribute; the first column is the
     ''' entity's key and always goes along. incmt takes the network id.
     ''' </summary>

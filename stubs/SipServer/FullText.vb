@@ -1,4 +1,4 @@
-' Stand-in for the patent server: the texts of one document (SBOFullText) for 007's FullTextLoader.
+' Stand-in for the patent server: the texts of one document (SBOFullText) for SipServerComm's FullTextLoader.
 
 Public Module FullText
 

@@ -1,4 +1,4 @@
-' Stand-in for the patent server: hosts the contract of 005_WcfClient (WcfClient.Itf) with the binding WcfManager uses.
+' Stand-in for the patent server: hosts the contract of WcfClient (WcfClient.Itf) with the binding WcfManager uses.
 Imports System.IO
 Imports System.ServiceModel
 Imports System.Threading

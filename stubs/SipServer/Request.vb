@@ -1,4 +1,4 @@
-' Stand-in for the patent server: reads a request in the client's table XML (006 XML.Manager, either layout).
+' Stand-in for the patent server: reads a request in the client's table XML (IxsaLix XML.Manager, either layout).
 Imports System.Xml
 
 ''' <summary>

@@ -1,4 +1,4 @@
-' Stand-in for the patent server: saved result sets - result tables the user named (SBOResultSet, 009 ResultList).
+' Stand-in for the patent server: saved result sets - result tables the user named (SBOResultSet, Modules ResultList).
 
 ''' <summary>
 ''' A saved set is a result table with an entry in rset (name, change times, observed); its key is the

@@ -4,7 +4,7 @@ Imports System.Text.RegularExpressions
 Imports System.Xml
 
 ''' <summary>
-''' A condition (search area grammar, 001 xmlSearch / 009 SearchArea) is a sequence of nodes joined by
+''' A condition (search area grammar, DownloadArea xmlSearch / Modules SearchArea) is a sequence of nodes joined by
 ''' op nodes (and, or, not, ","; none between two nodes means and), evaluated from left to right:
 ''' brk (a bracket, or a field group when val names a field), col (a column with its terms, or with lists
 ''' and dates as attributes), val (a term: words, a phrase when it has several, * and ? or _ as wildcards)

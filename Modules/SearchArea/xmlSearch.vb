@@ -6,7 +6,7 @@ Namespace SearchArea
 ''' holding &lt;col val=column cmp=...&gt; nodes; a col holds its terms as &lt;val val=term&gt; joined by
 ''' &lt;op val=and|or|not&gt;, or carries lists and dates as attributes. Every node has val, idx,
 ''' pos and cmp. The SB* builders hand a criterion out wrapped in &lt;search&gt;&lt;cnd&gt;, which
-''' ContFinal.GetFieldXML strips. DownloadArea.xmlSearch (001) writes the same grammar.
+''' ContFinal.GetFieldXML strips. DownloadArea.xmlSearch writes the same grammar.
 ''' </summary>
 Public Class xmlSearch
 
