@@ -9,7 +9,7 @@ Partial Public Class FormAnalyse
     ''' <summary>
     ''' Despite the name, this handles Click, so a single click starts the chart.
     ''' </summary>
-    Private Sub imgAppYear_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles imgAppYear.Click
+    Private Sub imgAppYear_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles imgAppYear.Click
         ' Each form creates its own instance once and reuses it for later clicks.
         If grpclAnalyse Is Nothing Then
             grpclAnalyse = New SIPGraphicalAnalyse.Itf(Me)

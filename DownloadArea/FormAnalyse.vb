@@ -76,7 +76,7 @@ Partial Public Class FormAnalyse
     ''' Runs on a single click. Each chart handler below follows the same steps: create the chart
     ''' object, share it, check the input, then start the chart.
     ''' </summary>
-    Private Sub imgCntrYear_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles imgCntrYear.Click
+    Private Sub imgCntrYear_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles imgCntrYear.Click
         ' The chart object is created on first use and owned by this form.
         If grpclAnalyse Is Nothing Then
             grpclAnalyse = New SIPGraphicalAnalyse.Itf(Me)
@@ -174,7 +174,7 @@ Partial Public Class FormAnalyse
         End If
     End Sub
 
-    Private Sub imgFamSeg_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles imgFamSeg.Click
+    Private Sub imgFamSeg_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles imgFamSeg.Click
         If grpclAnalyse Is Nothing Then
             grpclAnalyse = New SIPGraphicalAnalyse.Itf(Me)
 
@@ -228,7 +228,7 @@ Partial Public Class FormAnalyse
     ''' Runs on a single click. It is the only segment chart that passes the chosen year range
     ''' instead of zeros.
     ''' </summary>
-    Private Sub imgFamSegYear_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles imgFamSegYear.Click
+    Private Sub imgFamSegYear_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles imgFamSegYear.Click
         If grpclAnalyse Is Nothing Then
             grpclAnalyse = New SIPGraphicalAnalyse.Itf(Me)
 
@@ -257,7 +257,7 @@ Partial Public Class FormAnalyse
     ''' Runs on a single click. Same subset rules as the countries-per-year chart, using the patent
     ''' year spinners.
     ''' </summary>
-    Private Sub imgPatYear_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles imgPatYear.Click
+    Private Sub imgPatYear_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles imgPatYear.Click
         If grpclAnalyse Is Nothing Then
             grpclAnalyse = New SIPGraphicalAnalyse.Itf(Me)
 

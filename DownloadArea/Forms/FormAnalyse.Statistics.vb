@@ -39,7 +39,7 @@ Partial Public Class FormAnalyse
         End Try
     End Sub
 
-    Private Sub imgPatYear_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles fam_imgPatYear.Click
+    Private Sub imgPatYear_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles fam_imgPatYear.Click
         Try
             If _sipAnalyse Is Nothing Then _sipAnalyse = New ChartCreator.Itf(MeGlob.Glob.User)
             If MeGlob.Glob.Analyse Is Nothing Then MeGlob.Glob.Analyse = _sipAnalyse
@@ -60,7 +60,7 @@ Partial Public Class FormAnalyse
         End Try
     End Sub
 
-    Private Sub imgAppYear_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles fam_imgAppYear.Click
+    Private Sub imgAppYear_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles fam_imgAppYear.Click
         Try
             Dim analyse As ApplicantAnalise
             If _sipAnalyse Is Nothing Then _sipAnalyse = New ChartCreator.Itf(MeGlob.Glob.User)

@@ -138,7 +138,7 @@ Partial Public Class FormAnalyse
     ''' <summary>
     ''' This runs on a single Click of fam_imgCntrYear, whatever the method name says.
     ''' </summary>
-    Private Sub imgCntrYear_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles fam_imgCntrYear.Click
+    Private Sub imgCntrYear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles fam_imgCntrYear.Click
 
         Try
             ' The engine is created on first use. The global slot is filled only when it is empty,
