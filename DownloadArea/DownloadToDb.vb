@@ -56,21 +56,12 @@ Public Class DownloadToDb
             ' qXmlDb. QuickXml is Nothing until InitXmlObject has run; the late-bound access
             ' then throws and is reported with error-ID 1. Failed attaches or connects return
             ' without any Progress event.
-            If Not lckDb.AttachDb(Glob.InavOpenPath, Me.QuickXml.dbpath, qXmlDb) Then
-                lckDb.Close()
-                Return False
-            End If
+            If Not lckDb.AttachDb(Glob.InavOpenPath, Me.QuickXml.dbpath, qXmlDb) Then Return False
             actErrCde = 1
             ' qMem is an in-memory database; its work tables exist only until lckDb is closed.
-            If Not lckDb.AttachDb(Glob.InavOpenPath, ":memory:", "qMem") Then
-                lckDb.Close()
-                Return False
-            End If
+            If Not lckDb.AttachDb(Glob.InavOpenPath, ":memory:", "qMem") Then Return False
             actErrCde = 2
-            If Not dscDb.Connect(Glob.Options.ConstPath & "\DownLd.db") Then
-                lckDb.Close()
-                Return False
-            End If
+            If Not dscDb.Connect(Glob.Options.ConstPath & "\DownLd.db") Then Return False
             actErrCde = 4
             etyLst = GetLinkList(dscDb, qXmlDb)
 
@@ -87,7 +78,6 @@ Public Class DownloadToDb
                 If wasCancelled Then Throw New SipThreadAbortException
                 actErrCde = 8
                 lckDb.Close()
-                dscDb.Close()
                 ' --->
                 RaiseEvent Progress("Import failed, error-ID: " & actErrCde.ToString, 1, 1, DownloadProgressDialog.ActionType.FAIL)
                 Return False
@@ -126,7 +116,6 @@ Public Class DownloadToDb
             If actErrCde > 0 Then
                 If useTrans Then lckDb.RollbackTransaction()
                 lckDb.Close()
-                dscDb.Close()
                 ' --->
                 RaiseEvent Progress("Implement data failed, error-ID: " & actErrCde.ToString, 1, 1, DownloadProgressDialog.ActionType.FAIL)
                 Return False
@@ -138,7 +127,6 @@ Public Class DownloadToDb
                 If useTrans Then lckDb.RollbackTransaction()
                 actErrCde = 13
                 lckDb.Close()
-                dscDb.Close()
                 ' --->
                 RaiseEvent Progress("Insert documents failed, error-ID: " & actErrCde.ToString, 1, 1, DownloadProgressDialog.ActionType.FAIL)
                 Return False
@@ -172,7 +160,6 @@ Public Class DownloadToDb
                 If useTrans Then lckDb.RollbackTransaction()
                 actErrCde = 15
                 lckDb.Close()
-                dscDb.Close()
                 ' --->
                 RaiseEvent Progress("Create download segment failed, error-ID: " & actErrCde.ToString, 1, 1, DownloadProgressDialog.ActionType.FAIL)
                 Return False
@@ -186,7 +173,6 @@ Public Class DownloadToDb
                 If useTrans Then lckDb.RollbackTransaction()
                 actErrCde = 16
                 lckDb.Close()
-                dscDb.Close()
                 ' --->
                 RaiseEvent Progress("Set IPC segmentation failed, error-ID: " & actErrCde.ToString, 1, 1, DownloadProgressDialog.ActionType.FAIL)
                 Return False
@@ -224,7 +210,6 @@ Public Class DownloadToDb
                 If useTrans Then lckDb.RollbackTransaction()
                 actErrCde = 17
                 lckDb.Close()
-                dscDb.Close()
                 ' --->
                 RaiseEvent Progress("Set Legal Status failed, error-ID: " & actErrCde.ToString, 1, 1, DownloadProgressDialog.ActionType.FAIL)
                 Return False
@@ -260,7 +245,6 @@ Public Class DownloadToDb
         Catch exThx As SipThreadAbortException
             If useTrans Then lckDb.RollbackTransaction()
             lckDb.Close()
-            dscDb.Close()
             ' --->
             RaiseEvent Progress(Glob(2385), 1, 1, DownloadProgressDialog.ActionType.ABORT)
             Return False
@@ -271,7 +255,6 @@ Public Class DownloadToDb
             ' rollback and the ABORT message.
             If useTrans Then lckDb.RollbackTransaction()
             lckDb.Close()
-            dscDb.Close()
             ' --->
             RaiseEvent Progress(Glob(2385), 1, 1, DownloadProgressDialog.ActionType.ABORT)
             Return False
@@ -279,10 +262,13 @@ Public Class DownloadToDb
         Catch ex As Exception
             If useTrans Then lckDb.RollbackTransaction()
             lckDb.Close()
-            dscDb.Close()
             ' --->
             RaiseEvent Progress("Error occured:" & Environment.NewLine & ex.Message & Environment.NewLine & "error-ID: " & actErrCde.ToString, 1, 1, DownloadProgressDialog.ActionType.FAIL)
             Return False
+        Finally
+            ' Every way out, early returns included, leaves both connections closed; a second Close does nothing.
+            lckDb.Close()
+            dscDb.Close()
         End Try
     End Function
 
