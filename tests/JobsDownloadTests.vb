@@ -141,6 +141,20 @@ Public Class JobsDownloadTests
         Return CType(f.GetType.GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(f), ToolStripItem)
     End Function
 
+    ''' <summary>
+    ''' Result ▸ Download of all patents of the list in the main window, keeping existing data when
+    ''' the download page asks, until done holds; the patents are unticked again afterwards.
+    ''' </summary>
+    Private Shared Sub DownloadAll(ByVal f As Form, ByVal done As Func(Of Boolean))
+        Item(f, "AllToolStripMenuItem").PerformClick()
+        Item(f, "DownloadToolStripMenuItem").PerformClick()
+        WaitFor(Function()
+                    If Find(Of Control)(Glob.ResultList, Glob(2388)) IsNot Nothing Then Click(Find(Of Control)(Glob.ResultList, Glob(87)))
+                    Return done()
+                End Function)
+        Item(f, "AllToolStripMenuItem1").PerformClick()
+    End Sub
+
     Private Shared Function All(ByVal c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(All(x)))
     End Function
@@ -246,15 +260,9 @@ Public Class JobsDownloadTests
                               Dim dlg As DownloadProgressDialog = Glob.DownloadProgress
                               Dim onAction As DownloadProgressDialog.ActionEventHandler = Sub(t, ByRef ids) If t = DownloadProgressDialog.ActionType.CLOSE Then closes += 1
                               AddHandler dlg.Action, onAction
-                              Item(f, "AllToolStripMenuItem").PerformClick()
-                              Item(f, "DownloadToolStripMenuItem").PerformClick()
-                              WaitFor(Function()
-                                          If Find(Of Control)(Glob.ResultList, Glob(2388)) IsNot Nothing Then Click(Find(Of Control)(Glob.ResultList, Glob(87)))
-                                          Return closes > 0
-                                      End Function)
+                              DownloadAll(f, Function() closes > 0)
                               WaitFor(Function() closes > 1, 2)
                               RemoveHandler dlg.Action, onAction
-                              Item(f, "AllToolStripMenuItem1").PerformClick()
                           End Sub)
         Assert.Equal(1L, CLng(Sql("select count(*) from Mem where MemId = 1071")))
         Assert.Equal(1, closes)
@@ -273,15 +281,7 @@ Public Class JobsDownloadTests
         opt.OptionBool("LegStatActive") = True
         opt.OptionBool("IsLsPatDead20") = True
         Try
-            WithList({1031L}, Sub(f)
-                                  Item(f, "AllToolStripMenuItem").PerformClick()
-                                  Item(f, "DownloadToolStripMenuItem").PerformClick()
-                                  WaitFor(Function()
-                                              If Find(Of Control)(Glob.ResultList, Glob(2388)) IsNot Nothing Then Click(Find(Of Control)(Glob.ResultList, Glob(87)))
-                                              Return All(Glob.ResultList).OfType(Of Label).Any(Function(l) l.Visible AndAlso l.Text.EndsWith(Glob(620)))
-                                          End Function)
-                                  Item(f, "AllToolStripMenuItem1").PerformClick()
-                              End Sub)
+            WithList({1031L}, Sub(f) DownloadAll(f, Function() All(Glob.ResultList).OfType(Of Label).Any(Function(l) l.Visible AndAlso l.Text.EndsWith(Glob(620)))))
         Finally
             opt.OptionBool("LegStatActive") = ls
             opt.OptionBool("IsLsPatDead20") = dead
