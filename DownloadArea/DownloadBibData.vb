@@ -35,8 +35,7 @@ Public Class DownloadBibData
 
     ''' <summary>
     ''' Returns the member count on success, 1 when all batches were up to date and -1 on an
-    ''' exception. When the first batch fails, the jump to hell skips Return and the function
-    ''' returns 0.
+    ''' exception. When a batch fails, the jump to hell skips Return and the function returns 0.
     ''' </summary>
     Private Function DownloadBib(ByVal svrMemLst As DownloadMemberList, ByRef xmlFileList As List(Of TypeDownloadEntry), ByRef outErrDsc As String) As Long
         Dim maxLoadSteps As Long = 5000
@@ -107,19 +106,17 @@ Public Class DownloadBibData
                         'go back one step
                         If idCnt > 1 Then
                             idCnt = idCnt - 1
-                        Else
-                            'show error message
-                            outErrDsc = xmlResStr
-                            resul = -1
-                            GoTo hell
                         End If
+                        'show error message
+                        outErrDsc = xmlResStr
+                        resul = -1
+                        GoTo hell
                     End If
                 End If
                 iFrom = iTo
             End While
 
-            ' Up-to-date batches are compared with the counted batches, and failed batches are
-            ' not counted.
+            ' Up-to-date batches are compared with the counted batches.
             If nrvCnt = idCnt Then
                 'your database is already up to date, no download required
                 RaiseEvent Progress("", CInt(filledCnt), CInt(maxSteps), DownloadProgressDialog.ActionType.UPTODATE)

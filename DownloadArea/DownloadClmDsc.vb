@@ -273,6 +273,8 @@ Public Class DownloadClmDsc
             tarDb.Close()
             dscDb.Close()
             ToDb = False
+            ' Download reports the error and stops, rather than counting the batch as loaded.
+            Throw
         End Try
     End Function
     Private Function UpdateTable(ByVal tblName As String, ByVal etyName As String, ByVal atbDocId As String, ByRef xmlSrc As IxsaLix.Data.XML.Manager, ByRef dscDb As IxsaLix.Data.Database.Connector, ByRef tarDb As IxsaLix.Data.Database.Connector, ByVal lgFld As String) As Boolean

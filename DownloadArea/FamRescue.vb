@@ -64,7 +64,7 @@ Public Class FamRescue
     ' creates empty Clearfam
     Dim clearFamExist = CreateClearFam(dbSrc)
     ' ClearFam is built after FRel holds the new ids, so it captures the families left without
-    ' members. UpdateFamids must move their rows before ClearFamids deletes whatever still carries
+    ' members. UpdateFamids must copy their rows to each new id before ClearFamids deletes whatever still carries
     ' the old ids.
     UpdateFamids(dbSrc)
     If clearFamExist Then
@@ -123,12 +123,17 @@ Public Class FamRescue
   End Sub
 
   ''' <summary>
-  ''' tbl and the ids are concatenated into SQL, so tbl must name a table with a famid column.
+  ''' Each new id gets its own copy of the old family's rows, and the old rows stay for a family
+  ''' that keeps members. tbl and the ids are concatenated into SQL, so tbl must name a table with
+  ''' a famid column.
   ''' </summary>
   Private Sub DuplicateFamRecords(dbSrc As IxsaLix.Data.Database.Connector, tbl As String, famEty As TypeFamIdRescue)
     For pos As Long = 1 To famEty.newFamIdLst.Count
       Dim newFamId As Long = CLng(famEty.newFamIdLst.Item(pos))
-      dbSrc.Execute("Update " & tbl & " set famid = " & newFamId & " where famid = " & famEty.oldFamId)
+      dbSrc.Execute("create temp table FamCopy as select * from " & tbl & " where famid = " & famEty.oldFamId)
+      dbSrc.Execute("Update FamCopy set famid = " & newFamId)
+      dbSrc.Execute("insert into " & tbl & " select * from FamCopy")
+      dbSrc.Execute("drop table FamCopy")
     Next
   End Sub
 

@@ -14,6 +14,7 @@ Partial Public Class FormDownloadProgress
     Private contentPanel As New Panel
     Private Shared ReadOnly downloadIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(My.Resources.download.GetHicon)
     Public Sub New()
+        InitializeComponent()
         Icon = downloadIcon
         BackColor = Color.FromArgb(&HFFF0F0F0)
         contentPanel.BackColor = BackColor

@@ -26,14 +26,14 @@ Public Class ServerCommunicator
     ''' works with the latest local changes. Every wrapper that goes through here triggers those
     ''' uploads.
     ''' </summary>
-    Public Function ExecuteProcess(ByVal procNo As SipServerComm.ServerObject.Type, ByVal inXML As String, ByRef outResult As String, Optional ByVal noMsg As Boolean = False) As Boolean
+    Public Function ExecuteProcess(ByVal procNo As SipServerComm.ServerObject.Type, ByVal inXML As String, ByRef outResult As String, Optional ByVal noMsg As Boolean = False, Optional ByRef outRetId As Long = 0) As Boolean
         readList.Upload()
         cmtList.Upload()
         optLst.Upload()
         ' noMsg leaves the server's error box out for this call only.
         Dim showError As Boolean = svr.ShowErrorWindow
         If noMsg Then svr.ShowErrorWindow = False
-        ExecuteProcess = svr.ExecuteProcess(procNo, inXML, outResult, 0)
+        ExecuteProcess = svr.ExecuteProcess(procNo, inXML, outResult, outRetId)
         svr.ShowErrorWindow = showError
     End Function
 
@@ -757,7 +757,7 @@ Public Class ServerCommunicator
         If Len(statMsg) = 0 Then statMsg = MeGlob.Glob.LanguageManager.GetTxt(1124)
 
         ' Goes through the global server instance, so its pending uploads are sent first.
-        res = MeGlob.Glob.Server.ExecuteProcess(SipServerComm.ServerObject.Type.documentdetail, srchStr, resStr)
+        res = MeGlob.Glob.Server.ExecuteProcess(SipServerComm.ServerObject.Type.documentdetail, srchStr, resStr, False, resCode)
 
         If res = False Then
             If resCode = -5117 Then

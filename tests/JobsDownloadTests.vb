@@ -211,7 +211,7 @@ Public Class JobsDownloadTests
     <InlineData(True, 1151L, 11511L)>
     Public Sub DownloadBringsBibliographicDataIntoTheLocalDatabase(ByVal byHost As Boolean, ByVal memId As Long, ByVal docId As Long)
         Sql("delete from Mem where MemId = " & memId & "; delete from DocRel where MemId = " & memId & "; delete from Title where DocId = " & docId & "; delete from SgtFilter where DocId = " & docId)
-        Dim final As String = ""
+        Dim final As String = "", formName As String = Nothing
         Dim onPage = Sub(page As Control)
                          If Find(Of Control)(page, Glob(2388)) IsNot Nothing Then Click(Find(Of Control)(page, Glob(87)))
                          Dim done As Label = All(page).OfType(Of Label).FirstOrDefault(Function(l) l.Visible AndAlso l.Text.EndsWith(Glob(620)))
@@ -224,12 +224,14 @@ Public Class JobsDownloadTests
             AddHandler t.Tick, Sub()
                                    Dim f = Application.OpenForms.OfType(Of FormDownloadProgress).FirstOrDefault(Function(x) x.Visible)
                                    If f Is Nothing Then Return
+                                   formName = f.Name
                                    onPage(f)
                                    If final <> "" OrElse sw.Elapsed.TotalSeconds > 30 Then f.Close()
                                End Sub
             t.Start()
             Assert.Equal(1, meItf.DownloadMem(False))
             t.Dispose()
+            Assert.Equal("FormDownloadProgress", formName)    ' the window as its designer lays it out
         Else
             WithList({memId}, Sub(f)
                                   Item(f, "AllToolStripMenuItem").PerformClick()
@@ -290,22 +292,32 @@ Public Class JobsDownloadTests
     End Sub
 
     ''' <summary>
-    ''' Job 27's import keeps the data of families the server has regrouped (FamRescue.PreRun, on a
-    ''' database with FRel and the download's fmRelAll attached as qXml): members 1081 and 1101 of the old
-    ''' family 900008 have gone to families 8 and 10, 1091 of 900009 to 9. The rows of one old family need
-    ''' not come one after the other; each old family is listed once with all its new ones.
+    ''' Job 27's import keeps the data of families the server has regrouped (FamRescue.PreRun and PostRun,
+    ''' on a main database with the download's fmRelAll attached as qXml): members 1081 and 1101 of the old
+    ''' family 900008 have gone to families 8 and 10, 1091 of 900009 to 9 while 1092 stays. The rows of one
+    ''' old family need not come one after the other; each new family gets the old one's segments, and
+    ''' 900009, which keeps a member, keeps its own.
     ''' </summary>
     <Fact>
     Public Sub FamilyRescueTakesAnOldFamilyWhoseRowsComeApart()
-        Dim dbFile As String = Path.GetTempFileName
+        Dim dbFile As String = Path.Combine(Path.GetTempPath, "famrsc_" & Guid.NewGuid.ToString("N") & ".db")
+        Example.Program.CreateDb(dbFile, "MainDb.sql")
         Dim db As New IxsaLix.Data.Database.Connector
         Assert.True(db.AttachDb(dbFile, ":memory:", "qXml"))
-        db.Execute("create table FRel (FamId integer, MemId integer)")
-        db.Execute("insert into FRel values (900008, 1081), (900009, 1091), (900008, 1101)")
+        db.Execute("insert into FRel values (900008, 1081), (900009, 1091), (900008, 1101), (900009, 1092)")
+        db.Execute("insert into Fam (FamId) values (900008), (900009)")
+        db.Execute("insert into FamSgt (FamId, SgtId) values (900008, 5), (900009, 6)")
         db.Execute("create table qXml.fmRelAll (frafid integer, framid integer)")
         db.Execute("insert into qXml.fmRelAll values (8, 1081), (9, 1091), (10, 1101)")
         Try
-            Assert.True(New FamRescue().PreRun(db, "qXml"))
+            Dim rescue As New FamRescue()
+            Assert.True(rescue.PreRun(db, "qXml"))
+            Assert.True(rescue.PostRun(db))
+            Dim rs = db.GetRecordSet("select FamId, SgtId from FamSgt order by FamId"), sgts As New List(Of String)
+            While rs.ReadNext
+                sgts.Add(rs.ValNum("FamId") & ":" & rs.ValNum("SgtId"))
+            End While
+            Assert.Equal({"8:5", "9:6", "10:5", "900009:6"}, sgts)
         Finally
             db.Close()
             File.Delete(dbFile)
@@ -314,7 +326,7 @@ Public Class JobsDownloadTests
 
     ''' <summary>
     ''' Job 28: Itf.DownloadFullText writes the claims, description and abstract of a document into
-    ''' the main database.
+    ''' the main database; when the database cannot take them, the download reports the failure.
     ''' </summary>
     <Fact>
     Public Sub FullTextDownloadWritesTheTexts()
@@ -325,6 +337,13 @@ Public Class JobsDownloadTests
         Assert.StartsWith("1. A conveyor comprising a belt", CStr(Sql("select Clm from ClmSum where DocId = 11611")))
         Assert.NotEqual("", CStr(Sql("select Dsc from Dsc where DocId = 11611")))
         Assert.StartsWith("A tracking device detects", CStr(Sql("select Abst from Abst where DocId = 11611")))
+        ' a main database that cannot take the claims fails the download
+        Sql("alter table ClmSum rename to ClmSumAway")
+        Try
+            Assert.False(meItf.DownloadFullText(c, True, True, True))
+        Finally
+            Sql("alter table ClmSumAway rename to ClmSum")
+        End Try
     End Sub
 
     ''' <summary>
