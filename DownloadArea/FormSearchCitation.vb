@@ -130,18 +130,28 @@ Public Class FormSearchCitation
         Set(value As Integer)
             If (value And 1) = 1 Then
                 Me.chkSrchRpt.Checked = True
+            Else
+                Me.chkSrchRpt.Checked = False
             End If
             If (value And 2) = 2 Then
                 Me.chkCitedByApp.Checked = True
+            Else
+                Me.chkCitedByApp.Checked = False
             End If
             If (value And 4) = 4 Then
                 Me.chkRevealByExam.Checked = True
+            Else
+                Me.chkRevealByExam.Checked = False
             End If
             If (value And 8) = 8 Then
                 Me.chkRevealByOpp.Checked = True
+            Else
+                Me.chkRevealByOpp.Checked = False
             End If
             If (value And 16) = 16 Then
                 Me.chkArticcle115.Checked = True
+            Else
+                Me.chkArticcle115.Checked = False
             End If
         End Set
     End Property

@@ -36,6 +36,7 @@ Public Class FormSearchWordList
         ' Set before initDone is True, so optLimit_ValueChanged does not write this value to the
         ' options.
         optLimit.Value = WORD_SEARCH_LIMIT
+        If Glob.Options.OptionInt("SearchWordListLimit") > 0 Then optLimit.Value = Glob.Options.OptionInt("SearchWordListLimit")
         optHalfTransparent.Checked = Glob.Options.OptionBool("SearchWordListHalfTrans")
         optLimitText.Checked = Glob.Options.OptionBool("SearchWordListLimitEnabled")
         SetLimitEnabled(optLimitText.Checked)
@@ -146,7 +147,7 @@ Public Class FormSearchWordList
         ' This runs off the UI thread, so the controls are changed through BeginInvoke.
         txtSearchWord.BeginInvoke(New SetCtrlEnabledHandler(AddressOf SetCtrlEnabled), txtSearchWord, False)
         btnSearch.BeginInvoke(New SetCtrlEnabledHandler(AddressOf SetCtrlEnabled), btnSearch, False)
-        strRes = Glob.Server.GetWordListFromSvr(searchWord, WORD_SEARCH_LIMIT)
+        strRes = Glob.Server.GetWordListFromSvr(searchWord, If(optLimitText.Checked, optLimit.Value, WORD_SEARCH_LIMIT))
 
         txtSearchWord.BeginInvoke(New SetCtrlEnabledHandler(AddressOf SetCtrlEnabled), txtSearchWord, True)
         btnSearch.BeginInvoke(New SetCtrlEnabledHandler(AddressOf SetCtrlEnabled), btnSearch, True)

@@ -36,18 +36,18 @@ Public Class FormSemantikSearch
 
         countLst = lst.Count
 
-        clmnWord = New DataGridViewColumn
+        clmnWord = New DataGridViewTextBoxColumn
         clmnWord.Width = 45
         clmnWord.SortMode = DataGridViewColumnSortMode.Automatic
         clmnWord.HeaderText = "Word"
         clmnWord.Name = "clmWord"
 
-        clmnCount = New DataGridViewColumn
+        clmnCount = New DataGridViewTextBoxColumn
         clmnCount.SortMode = DataGridViewColumnSortMode.Automatic
         clmnCount.HeaderText = "Count"
         clmnCount.Name = "clmCount"
 
-        clmnScore = New DataGridViewColumn
+        clmnScore = New DataGridViewTextBoxColumn
         clmnScore.SortMode = DataGridViewColumnSortMode.Automatic
         clmnScore.HeaderText = "Score"
         clmnScore.Name = "clmScore"
@@ -84,7 +84,7 @@ Public Class FormSemantikSearch
     Public Function serverFunct(ByVal memLst() As Long, ByVal srchStr As String) As Boolean
 
         Dim result As String = ""
-        Dim free As Boolean = Nothing
+        Dim free As Boolean = True
         Dim ci As New SipServerComm.SimpleInterface
 
         Dim inpSource As IxsaLix.Data.XML.Manager
@@ -172,6 +172,8 @@ Public Class FormSemantikSearch
     Private Sub lstWords_CellMouseDoubleClick(ByVal sender As Object, _
                                               ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles lstWords.CellMouseDoubleClick
 
+        ' A double-click on the column header has no row to take a word from.
+        If e.RowIndex < 0 Then Exit Sub
         If firstClick = True Then
             ctrlPhrase.Text = ctrlPhrase.Text & lstWords.Rows.Item(e.RowIndex).Cells(0).Value
             firstClick = False

@@ -762,15 +762,18 @@ Public Class SearchHistoryManager
             Dim searchQuery As String = Xml.ValStr("searchQuery")
             Dim xm As New XML.Manager(searchQuery)
             If Not xm.IsValid Then
-              ' A stored query that does not parse as XML is read again as raw XML. It is wrapped
-              ' in an <xml> root so that a fragment with several elements loads, and its InnerText
-              ' becomes the query.
+              ' A stored query that does not parse as XML is repaired where its result name reads
+              ' <none>. If it still does not parse, it is read again as raw XML, wrapped in an <xml>
+              ' root so that a fragment with several elements loads, and its InnerText becomes the
+              ' query.
               searchQuery = searchQuery.Replace("<sveresname><none></sveresname>", "<sveresname>none</sveresname>")
               xm = New XML.Manager(searchQuery)
-              searchQuery = Xml.ValXml("searchQuery")
-              Dim xd As New XmlDocument
-              xd.LoadXml("<xml>" & searchQuery & "</xml>")
-              searchQuery = xd.FirstChild.InnerText
+              If Not xm.IsValid Then
+                searchQuery = Xml.ValXml("searchQuery")
+                Dim xd As New XmlDocument
+                xd.LoadXml("<xml>" & searchQuery & "</xml>")
+                searchQuery = xd.FirstChild.InnerText
+              End If
             End If
             shEty.searchQuery = searchQuery
             If shEty.type = SearchQueryType.cSearch Then

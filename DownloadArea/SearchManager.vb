@@ -354,10 +354,10 @@ Partial Public Class SearchManager
 
         MeGlob.Glob.SearchHistory.SetResult(searchResult, ftTerms)
         SetSearchWordHightlighting(ftTerms)
-        ReadSearchResult(searchResult)
+        MeGlob.Glob.FormOverView.Invoke(New Handlers.TwoParameterHandler(AddressOf ReadSearchResult), New Object() {searchResult, True})
         ' This has to run after ReadSearchResult, because it saves serverTabId and resultMaxCount,
         ' which SetResultInfo sets from this result.
-        SaveSearchResultSet(sObj)
+        MeGlob.Glob.FormOverView.Invoke(New Handlers.OneParameterHandler(AddressOf SaveSearchResultSet), New Object() {sObj})
     End Sub
 
     Private Sub StartTreeSearch(ByVal sObj As Types.Search.Object)

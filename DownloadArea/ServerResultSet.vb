@@ -224,9 +224,9 @@ Public Class ServerResultSet : Inherits Hashtable
           Call .ShowYesNo(glob.LanguageManager.GetTxt(2307))
           If .ClickedButton Is .Buttons.Yes Then
             replacedOld = True
-            ' Save's parameters are (key, svrTabId), so tabId goes in as the key and the existing
-            ' set's key as svrTabId.
-            Return Me.Save(name, tabId, r.Key, srchAllCnt)
+            ' Save's parameters are (key, svrTabId), so the tab id (still in key) goes in as the key
+            ' and the existing set's key as svrTabId; key receives the key Save settles on.
+            Return Me.Save(name, key, r.Key, srchAllCnt)
           End If
         End With
         Return False

@@ -350,7 +350,7 @@ Public Class JobsAnalyseTests
     ''' </summary>
     <Fact>
     Public Sub KeyWordsAndSemanticSearchOfTheSelectedPatents()
-        Dim words As Integer = 0, phrase As String = "", tab As Long = 0, hits As Long() = {}
+        Dim words As Integer = 0, phrase As String = "", tab As Long = 0, hits As Long() = {}, sel As Long() = {}, searched As Boolean = False
         Dim semantik = Function() Shown(Of DownloadArea.FormSemantikSearch)()
         Drive({1011, 1021, 1031},
               (Function() Rows().Length = 3, Sub()
@@ -363,14 +363,21 @@ Public Class JobsAnalyseTests
                                                                           End Sub),
               (Function() semantik() IsNot Nothing, Sub()
                                                         Dim lst As DataGridView = M(semantik(), "lstWords")
+                                                        ' a double-click on the header first (row -1, as the grid reports it), which adds no word
+                                                        GetType(DownloadArea.FormSemantikSearch).GetMethod("lstWords_CellMouseDoubleClick", ANY).Invoke(semantik(), {lst, New DataGridViewCellMouseEventArgs(0, -1, 1, 1, New MouseEventArgs(MouseButtons.Left, 2, 1, 1, 0))})
                                                         GetType(DataGridView).GetMethod("OnCellMouseDoubleClick", ANY).Invoke(lst, {New DataGridViewCellMouseEventArgs(0, 0, 1, 1, New MouseEventArgs(MouseButtons.Left, 2, 1, 1, 0))})
                                                         phrase = M(semantik(), "ctrlPhrase").Text
                                                         tab = meGlob.Search.serverTabId
+                                                        sel = meGlob.ResultList.GetSelMemIds()
                                                         Click(M(semantik(), "cmdStrtSearch"))
                                                     End Sub),
-              (Function() meGlob.Search.serverTabId <> tab AndAlso Rows().Length > 0, Sub() hits = Rows()))
+              (Function() meGlob.Search.serverTabId <> tab AndAlso Rows().Length > 0, Sub()
+                                                                                          hits = Rows()
+                                                                                          searched = semantik().serverFunct(sel, phrase)
+                                                                                      End Sub))
         Assert.True(words > 0)
         Assert.NotEqual("", phrase)
+        Assert.True(searched)
         Assert.True(hits.Length > 0 AndAlso hits.All(Function(m) {1011L, 1021L, 1031L}.Contains(m)), String.Join(",", hits))
     End Sub
 
@@ -411,7 +418,7 @@ Public Class JobsAnalyseTests
 
     ''' <summary>
     ''' Job 41: the search dialog's Word Index button opens the word list; a search there lists the index
-    ''' words that begin with the term and counts them in the title.
+    ''' words that begin with the term, no more than the ticked result limit, and counts them in the title.
     ''' </summary>
     <Fact>
     Public Sub WordIndexListsTheWordsOfATerm()
@@ -425,13 +432,16 @@ Public Class JobsAnalyseTests
                                                  End Sub),
               (Function() lst() IsNot Nothing, Sub()
                                                    CType(M(lst(), "txtSearchWord"), TextBox).Text = "impel"
+                                                   ' the result limit ticked and set to one word (of impeller and impellers)
+                                                   M(lst(), "optLimitText").Checked = True
+                                                   M(lst(), "optLimit").Value = 1
                                                    Click(M(lst(), "btnSearch"))
                                                End Sub),
               (Function() CType(M(lst(), "txtWordList"), Control).Text.Contains("impeller"), Sub()
                                                                                                words = CType(M(lst(), "txtWordList"), Control).Text
                                                                                                title = lst().Text
                                                                                            End Sub))
-        Assert.All(words.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries), Sub(w) Assert.StartsWith("impel", w))
+        Assert.Equal({"impeller"}, words.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries))
         Assert.EndsWith(": " & words.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries).Length, title)
     End Sub
 

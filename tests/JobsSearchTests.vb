@@ -218,6 +218,27 @@ Public Class JobsSearchTests
         Assert.Contains(1032L, ids)
         Assert.Contains(1283L, ids)
         Assert.DoesNotContain(1011L, ids)
+        ' Shown again from the history, an entry without a selection mask clears the form's ticked boxes.
+        Glob.Search.SetCitationForm(New SearchHistoryManager.SearchCitationEntry(0, 0, True, False, False, False, 0, 0, 0, {1011L}))
+        Dim mask As Integer = Glob.FormCitation.SelMask
+        Glob.FormCitation.SelMask = 31
+        Assert.Equal(0, mask)
+    End Sub
+
+    ''' <summary>
+    ''' A history entry loaded from the server whose stored query names its result set &lt;none&gt; (not
+    ''' XML) is read with the name repaired.
+    ''' </summary>
+    <Fact>
+    Public Sub HistoryRepairsAStoredQueryWithoutResultName()
+        Dim x As New IxsaLix.Data.XML.Manager
+        x.AddTable("shEntry")
+        x.AddField("searchQuery")
+        x.AddNew()
+        x.Value("searchQuery") = "<q><sveresname><none></sveresname></q>"
+        Dim e As New SearchHistoryManager.SearchHistoryEntry With {.type = SearchHistoryManager.SearchQueryType.patNo}
+        Glob.SearchHistory.SetShEtySearchQuery(e, x.Source)
+        Assert.Equal("<q><sveresname>none</sveresname></q>", e.searchQuery)
     End Sub
 
     ''' <summary>
