@@ -2732,59 +2732,62 @@ Partial Public Class SipResultList
             ' Each pass moves up to 101 ids per data kind (0 To 100 inclusive) from the queues
             ' into one batch. An id whose member has left the list is dropped too, or the loop would
             ' spin on it.
-            For idx As Long = 0 To 100
+            ' The queues are taken under the lock that DetermineIdsToDownload refills them under.
+            SyncLock (threadDataDwnldLck)
+                For idx As Long = 0 To 100
 
 
-                If Me.titListToLoad.Count > 0 Then
-                    memId = Me.titListToLoad(0)
-                    If Me.memberList.ContainsKey(memId) Then
-                        docId = Me.memberList(memId).DocId
-                        docsToDownload.Add(New DocDataDownload.Document(docId, memId, _
-                                                                        DocDataDownload.DownloadParameter.TitleOnly))
-                        titleMemIds.Add(memId)
-                        isDataAdded = True
+                    If Me.titListToLoad.Count > 0 Then
+                        memId = Me.titListToLoad(0)
+                        If Me.memberList.ContainsKey(memId) Then
+                            docId = Me.memberList(memId).DocId
+                            docsToDownload.Add(New DocDataDownload.Document(docId, memId, _
+                                                                            DocDataDownload.DownloadParameter.TitleOnly))
+                            titleMemIds.Add(memId)
+                            isDataAdded = True
+                        End If
+                        Me.titListToLoad.Remove(memId)
                     End If
-                    Me.titListToLoad.Remove(memId)
-                End If
 
-                If Me.abstListToLoad.Count > 0 Then
-                    memId = Me.abstListToLoad(0)
-                    If Me.memberList.ContainsKey(memId) Then
-                        docId = Me.memberList(memId).DocId
-                        docsToDownload.Add(New DocDataDownload.Document(docId, memId, _
-                                                                        DocDataDownload.DownloadParameter.AbstractOnly))
-                        abstMemIds.Add(memId)
-                        isDataAdded = True
+                    If Me.abstListToLoad.Count > 0 Then
+                        memId = Me.abstListToLoad(0)
+                        If Me.memberList.ContainsKey(memId) Then
+                            docId = Me.memberList(memId).DocId
+                            docsToDownload.Add(New DocDataDownload.Document(docId, memId, _
+                                                                            DocDataDownload.DownloadParameter.AbstractOnly))
+                            abstMemIds.Add(memId)
+                            isDataAdded = True
 
+                        End If
+                        Me.abstListToLoad.Remove(memId)
                     End If
-                    Me.abstListToLoad.Remove(memId)
-                End If
 
-                If Me.imgListToLoad.Count > 0 Then
-                    memId = Me.imgListToLoad(0)
-                    If Me.memberList.ContainsKey(memId) Then
-                        docId = Me.memberList(memId).DocId
-                        docsToDownload.Add(New DocDataDownload.Document(docId, memId, _
-                                                                        DocDataDownload.DownloadParameter.ImageOnly))
-                        imgMemIds.Add(memId)
-                        isDataAdded = True
+                    If Me.imgListToLoad.Count > 0 Then
+                        memId = Me.imgListToLoad(0)
+                        If Me.memberList.ContainsKey(memId) Then
+                            docId = Me.memberList(memId).DocId
+                            docsToDownload.Add(New DocDataDownload.Document(docId, memId, _
+                                                                            DocDataDownload.DownloadParameter.ImageOnly))
+                            imgMemIds.Add(memId)
+                            isDataAdded = True
+                        End If
+                        Me.imgListToLoad.Remove(memId)
                     End If
-                    Me.imgListToLoad.Remove(memId)
-                End If
 
-                If Me.famCmtListToLoad.Count > 0 Then
-                    memId = Me.famCmtListToLoad(0)
-                    If Me.memberList.ContainsKey(memId) Then
-                        docId = Me.memberList(memId).DocId
-                        docsToDownload.Add(New DocDataDownload.Document(docId, memId, _
-                                                                        DocDataDownload.DownloadParameter.FamilyComment))
-                        cmtMemIds.Add(memId)
-                        isDataAdded = True
+                    If Me.famCmtListToLoad.Count > 0 Then
+                        memId = Me.famCmtListToLoad(0)
+                        If Me.memberList.ContainsKey(memId) Then
+                            docId = Me.memberList(memId).DocId
+                            docsToDownload.Add(New DocDataDownload.Document(docId, memId, _
+                                                                            DocDataDownload.DownloadParameter.FamilyComment))
+                            cmtMemIds.Add(memId)
+                            isDataAdded = True
+                        End If
+                        Me.famCmtListToLoad.Remove(memId)
                     End If
-                    Me.famCmtListToLoad.Remove(memId)
-                End If
 
-            Next
+                Next
+            End SyncLock
 
             ' Abort flags are checked between all steps, so Clear and ShowResult do not have to
             ' wait for a whole batch.
@@ -2853,11 +2856,17 @@ Partial Public Class SipResultList
                     Me.memberDataStatList(m).Image = True
                 Next
 
+                For Each m As Long In cmtMemIds
+                    Me.memberDataStatList(m).FamCmt = True
+                Next
+
                 If Me.thAbortLst.Count > 0 Then Exit While
 
                 abstMemIds = New List(Of Long)
                 imgMemIds = New List(Of Long)
                 titleMemIds = New List(Of Long)
+                cmtMemIds = New List(Of Long)
+                docsToDownload = New List(Of DocDataDownload.Document)
                 isReady = True
 
                 If Me.thAbortLst.Count > 0 Then Exit While
@@ -2989,15 +2998,17 @@ Partial Public Class SipResultList
         Dim cmts() As Long = {}
 
         ' Each call replaces the pending queues, so ids of rows scrolled out of view before their
-        ' batch was taken are dropped.
-        abstListToLoad.Clear()
-        imgListToLoad.Clear()
-        titListToLoad.Clear()
-        famCmtListToLoad.Clear()
+        ' batch was taken are dropped. The lock keeps DoDataDownload from taking ids meanwhile.
+        SyncLock (threadDataDwnldLck)
+            abstListToLoad.Clear()
+            imgListToLoad.Clear()
+            titListToLoad.Clear()
+            famCmtListToLoad.Clear()
 
-        GetNextMemberList(title, absts, imgs, cmts, 1000000, opt)
+            GetNextMemberList(title, absts, imgs, cmts, 1000000, opt)
 
-        AddDataToDownload(title, absts, imgs, cmts)
+            AddDataToDownload(title, absts, imgs, cmts)
+        End SyncLock
     End Sub
 
 
