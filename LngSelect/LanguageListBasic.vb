@@ -161,6 +161,7 @@ Public Class LanguageListBasic
         Try
             ' A new connector is opened for each uncached id.
             Dim db As IxsaLix.Data.Database.Connector = New IxsaLix.Data.Database.Connector
+            db.Connect(meDBPath)
             Dim rs As IxsaLix.Data.Database.RecordSet = db.GetRecordSet(sql)
 
             If rs.ReadNext Then

@@ -26,22 +26,24 @@ Public Class DbAccess
     End Property
 
     ''' <summary>
-    ''' GetOraPar returning True marks an Oracle connection and fills oNme, oPw and oDb. Errors are
-    ''' swallowed, so sipDb may stay unconnected.
+    ''' GetOraPar returning True marks an Oracle connection and fills oNme, oPw and oDb. A failed
+    ''' connection is passed on; other errors are swallowed.
     ''' </summary>
     Public Sub Init(ByVal iDbPath As String)
+        Dim connectEx As Exception = Nothing
         On Error GoTo Err
         sipDb = New IxsaLix.Data.Database.Connector
         oraFill = New AIFillOra
 
         If IxsaLix.Data.Database.SipConnection.GetOraPar(iDbPath, oNme, oPw, oDb) Then
-            sipDb.Connect(iDbPath)
+            sipDb.Connect(iDbPath, connectEx)
             oraFill.Init(oNme, oPw, oDb)
             isOra = True
         Else
-            sipDb.Connect(iDbPath)
+            sipDb.Connect(iDbPath, connectEx)
         End If
 Err:
+        If connectEx IsNot Nothing Then Throw connectEx
     End Sub
 
     ''' <summary>

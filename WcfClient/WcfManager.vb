@@ -18,8 +18,8 @@ Public Class WcfManager
 
                 'We have to check both, the getInternProxyObj and not getInternProxyObj, proxy objects!
                 If getInternProxyObj Then
-                    If proxyIntern Is Nothing Then
-                        ' No Intern-WCF proxyobject exists -> create one
+                    If proxyIntern Is Nothing OrElse forceNewProxyObj Then
+                        ' No Intern-WCF proxyobject exists, or a new one is forced -> create one
                         Call Log.SvrLog.Wrte("getting intern wcf object!", False)
                         proxyIntern = GetNewProxyObj(True)
                         Return proxyIntern

@@ -21,6 +21,17 @@ Public Class LanguageTests
         End Sub
     End Class
 
+    ''' <summary>
+    ''' The base list on its own, reading the database that its settings file would name.
+    ''' </summary>
+    Private Class BaseList
+        Inherits LanguageListBasic
+        Public Shared Db As String
+        Protected Overrides Function GetDbpath() As String
+            Return Db
+        End Function
+    End Class
+
     Public Sub New()
         Dim db As String = IO.Path.Combine(meDir, "Lng.db")
         Using cn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & db)
@@ -50,6 +61,8 @@ Public Class LanguageTests
         Assert.Equal(InavLanguage.EN, en.Language)
         Assert.Equal("", en.GetTxt(1))                              ' an id without a row
         Assert.Equal("Granted", New LngSelect.ExtendedInterface(en).Granted)
+        BaseList.Db = IO.Path.Combine(meDir, "Lng.db")
+        Assert.Equal("File", New BaseList().Item(327))                 ' the base list reads English without a language
     End Sub
 
     <Fact>

@@ -94,6 +94,8 @@ Public Class QuickXmlTests
         Assert.Equal({"8|2001", "9|"}, Rows(vDb, "frel"))    ' an empty field stays NULL
         Assert.Equal({"601||A & B"}, Rows(vDb, "title"))    ' the text of all its chunks
         Assert.Equal(2, Rows(vDb, "ipc").Length)    ' no ipc clean-up here
+        ' a database that is not there fails the import instead of taking nothing in
+        Assert.ThrowsAny(Of IO.FileNotFoundException)(Function() (New QuickXml.Itf).XmlToDb(vXml, , Path.Combine(meDir, "missing.db")))
     End Sub
 
     <Fact>
