@@ -128,13 +128,13 @@ Public Class FamRescue
   ''' a famid column.
   ''' </summary>
   Private Sub DuplicateFamRecords(dbSrc As IxsaLix.Data.Database.Connector, tbl As String, famEty As TypeFamIdRescue)
+    dbSrc.Execute("create temp table FamCopy as select * from " & tbl & " where famid = " & famEty.oldFamId)
     For pos As Long = 1 To famEty.newFamIdLst.Count
       Dim newFamId As Long = CLng(famEty.newFamIdLst.Item(pos))
-      dbSrc.Execute("create temp table FamCopy as select * from " & tbl & " where famid = " & famEty.oldFamId)
       dbSrc.Execute("Update FamCopy set famid = " & newFamId)
       dbSrc.Execute("insert into " & tbl & " select * from FamCopy")
-      dbSrc.Execute("drop table FamCopy")
     Next
+    dbSrc.Execute("drop table FamCopy")
   End Sub
 
   Private Function CopyRecord(rsIn As IxsaLix.Data.Database.RecordSet,
